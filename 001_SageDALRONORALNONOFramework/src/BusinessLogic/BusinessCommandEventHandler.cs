@@ -1,0 +1,4 @@
+namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
+{
+    public delegate void BusinessCommandEventHandler(object param);
+}

@@ -1,0 +1,5 @@
+namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
+{
+    [System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Naming", "CA1724:TypeNamesShouldNotMatchNamespaces")]
+    public delegate void SavedEventHandler(object sender, SavedEventArgs e);
+}

@@ -1,0 +1,4 @@
+namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
+{
+    public enum SecurityOperation : int { Load, Save, Delete };
+}

@@ -1,0 +1,46 @@
+using System;
+using System.Runtime.Serialization;
+using System.Text;
+
+namespace Sage.DALRONO.RALNONO.Framework.DataTypes
+{
+    /// <summary>
+    /// Thrown when validation produced problems; the message joins all problem messages.
+    /// </summary>
+    [Serializable]
+    public sealed class ValidationException : FrameworkException
+    {
+        private readonly ValidationProblemList m_problemList;
+
+        public ValidationException(ValidationProblemList problemList)
+        {
+            m_problemList = problemList;
+        }
+
+        public ValidationException(SerializationInfo info, StreamingContext context)
+            : base(info, context)
+        { }
+
+        public ValidationProblemList ProblemList
+        {
+            get { return m_problemList; }
+        }
+
+        public override string Message
+        {
+            get
+            {
+                StringBuilder builder = new StringBuilder();
+                foreach (ValidationProblem problem in ProblemList)
+                {
+                    if (builder.Length != 0)
+                    {
+                        builder.Append("\r\n");
+                    }
+                    builder.Append(problem.Message);
+                }
+                return builder.ToString();
+            }
+        }
+    }
+}

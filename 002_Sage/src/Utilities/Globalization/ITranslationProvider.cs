@@ -1,0 +1,7 @@
+namespace Sage.Utilities.Globalization
+{
+	public interface ITranslationProvider
+	{
+		string TranslateString(string sourceString);
+	}
+}

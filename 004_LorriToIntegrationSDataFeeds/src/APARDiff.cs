@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds
+{
+    public class APARDiff
+    {
+        public APARDiff()
+        {
+        }
+    }
+}

@@ -1,0 +1,57 @@
+Partial Class FmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainerMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainerPanel2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TabControlMain As System.Windows.Forms.TabControl
+    Friend WithEvents tabUsers As System.Windows.Forms.TabPage
+    Friend WithEvents tabReports As System.Windows.Forms.TabPage
+    Friend WithEvents lstUsers As System.Windows.Forms.CheckedListBox
+    Friend WithEvents btnAddUser As System.Windows.Forms.Button
+    Friend WithEvents btnDeleteUser As System.Windows.Forms.Button
+    Friend WithEvents lstReports As System.Windows.Forms.CheckedListBox
+    Friend WithEvents panelRoles As System.Windows.Forms.Panel
+    Friend WithEvents boxRoles As System.Windows.Forms.GroupBox
+    Friend WithEvents btnDeleteRole As System.Windows.Forms.Button
+    Friend WithEvents btnAddRole As System.Windows.Forms.Button
+    Friend WithEvents treeRoles As System.Windows.Forms.TreeView
+    Friend WithEvents tipInfoUsers As System.Windows.Forms.ToolTip
+    Friend WithEvents tipInfoReports As System.Windows.Forms.ToolTip
+    Friend WithEvents tipInfoGeneral As System.Windows.Forms.ToolTip
+    Friend WithEvents rtfOutput As System.Windows.Forms.RichTextBox
+    Friend WithEvents chkAllUsers As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAllReports As System.Windows.Forms.CheckBox
+    Friend WithEvents tipRoles As System.Windows.Forms.ToolTip
+    Friend WithEvents lblHelp As System.Windows.Forms.Label
+    Friend WithEvents ContextMenuStripRoles As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItemRoles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnRenameUser As System.Windows.Forms.Button
+    Friend WithEvents lblChangePassword As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblOCSReports As System.Windows.Forms.Label
+    Friend WithEvents panelAdvancedHider As System.Windows.Forms.Panel
+    Friend WithEvents btnManageUsers As System.Windows.Forms.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSecurityParadigm As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSecurityOn As System.Windows.Forms.CheckBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents panelLoading As System.Windows.Forms.Panel
+    Friend WithEvents TimerMain As System.Windows.Forms.Timer
+    Friend WithEvents lblPassword As System.Windows.Forms.Label
+    Friend WithEvents btnSetPassword As System.Windows.Forms.Button
+    Friend WithEvents txtPassword As System.Windows.Forms.TextBox
+    Friend WithEvents tipPassword As System.Windows.Forms.ToolTip
+    Friend WithEvents lblUserOneClickSelect As System.Windows.Forms.Label
+    Friend WithEvents lblSecManEnabled As System.Windows.Forms.Label
+    Friend WithEvents lblSearch As System.Windows.Forms.Label
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenHelpFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gbSortBy As System.Windows.Forms.GroupBox
+    Friend WithEvents gbSortByOrder As System.Windows.Forms.GroupBox
+    Friend WithEvents rbSortDesc As System.Windows.Forms.RadioButton
+    Friend WithEvents rbSortAsc As System.Windows.Forms.RadioButton
+    Friend WithEvents rbSortName As System.Windows.Forms.RadioButton
+    Friend WithEvents rbSortId As System.Windows.Forms.RadioButton
+End Class

@@ -1,0 +1,3 @@
+Public Class CSupport
+
+End Class

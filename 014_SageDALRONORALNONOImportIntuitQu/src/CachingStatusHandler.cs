@@ -1,0 +1,9 @@
+using System;
+
+namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
+{
+	/// <summary>
+	/// Delegate release caching status event
+	/// </summary>
+	public delegate void CachingStatusHandler(object sender, CachingStatusEventArgs e);
+}

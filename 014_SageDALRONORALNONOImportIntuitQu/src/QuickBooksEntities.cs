@@ -1,0 +1,60 @@
+namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
+{
+	/// <summary>
+	/// QuickBooks list entities identifier
+	/// </summary>
+	public enum QuickBooksEntities : int
+	{
+		Currency,
+		Company,
+		ChartOfAccount,
+		Settings,
+		Budget,
+		CustomerMessage,
+		CustomerJob,
+		CustomerType,
+		JobType,
+		Employee,
+		QBClass,
+		InventoryItem,
+		InventoryLine,
+		TaxCode,
+		ShipVia,
+		Vendor,
+		VendorType,
+		PayrollItem,
+		Payroll,
+		PaymentMethods,
+		PaymentSettings,
+		PaymentTerms,
+		SalesRep,
+		ToDoNote,
+		PriceLevel,
+		SalesTaxes,
+		LiabilityPayment,
+		LiabilityAdjust,
+		PayrollYTD,
+		PurchaseOrder,
+		VendorCredit,
+		ItemReceipts,
+		InventoryReceipts,
+		VendorPayment,
+		UnpaidAPInvoices,
+		PurchasesInvoices,
+		CardCharges,
+		Estimates,
+		SalesOrder,
+		Invoices,
+		ReceiptsAgainstRevenues,
+		ReceiptsAgainstInvoices,
+		Deposits,
+		CustomerCredit,
+		Journal,
+		InventoryAdjustment,
+		InventoryAssembly,
+		UnpaidARInvoices,
+		FundTransfer,
+		SalesTaxPayment
+	}
+
+}

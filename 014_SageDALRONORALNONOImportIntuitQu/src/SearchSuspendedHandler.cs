@@ -1,0 +1,9 @@
+using System;
+
+namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
+{
+	/// <summary>
+	/// Delegate for handling the QuickBooks database file found event.
+	/// </summary>
+	public delegate void SearchSuspendedHandler(object sender, SearchArgs e);
+}

@@ -1,0 +1,72 @@
+using System;
+using System.Data;
+
+namespace Simply.Conversion.Verification
+{
+    /// <summary>
+    /// Extends SqlBuilderUtility agaisnt generic sql database producer 
+    /// using SQL statements for MySQL compliant
+    /// </summary>
+    internal class MySqlBuilderUtility : SqlBuilderUtility
+    {
+        /// <summary>
+        /// Constructor for the MySqlBuilderUtility class, calls the Reset function
+        /// </summary>
+        public MySqlBuilderUtility()
+        {
+        }
+
+        /// <summary>
+        /// Either converts a string to an appropriate string for SQL statements or returns 
+        /// the string for other objects
+        /// this function overrides the GetObjectString from a parent class
+        /// </summary>
+        /// <param name="value">The object to convert or return</param>
+        /// <returns>The appropriate string or object</returns>
+        protected override string GetObjectString(object value)
+        {
+            if (value == null)
+            {
+                return "NULL";
+            }
+
+            if (value is SqlColumnNameDataType)
+            {
+                SqlColumnNameDataType columnName = (SqlColumnNameDataType)value;
+
+                string str = "";
+                if (columnName.TableName != null)
+                {
+                    str += columnName.TableName + ".";
+                }
+                if (columnName.ColumnName == null)
+                {
+                    str += "*";
+                }
+                else
+                {
+                    str += columnName.ColumnName;
+                }
+                return str;
+            }
+            else if (value is DataColumn)
+            {
+                DataColumn column = (DataColumn)value;
+                return string.Format("{0}.{1}", column.Table.TableName, column.ColumnName);
+            }
+            else if (value is string)
+            {
+                string str = (string)value;
+                // MySQL uses double quote for string literals. Double it up
+                // if it needs to be escaped, and escape backslashes.
+                return string.Format("\"{0}\"", str.Replace("\\", "\\\\").Replace("\"", "\"\""));
+            }
+            else if (value is DateTime)
+            {
+                DateTime date = (DateTime)value;
+                return string.Format("'{0}-{1}-{2}'", date.Year, date.Month, date.Day);
+            }
+            return value.ToString();
+        }
+    }
+}

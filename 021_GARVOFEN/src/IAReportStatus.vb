@@ -1,0 +1,7 @@
+Public Interface IAReportStatus
+    ''' <summary>
+    ''' Listeners receive only the message text, with no sender argument.
+    ''' </summary>
+    Event Status(ByVal Message As String)
+
+End Interface

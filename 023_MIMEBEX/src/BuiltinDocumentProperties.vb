@@ -1,0 +1,96 @@
+Imports DocumentFormat.OpenXml.Packaging
+Imports System.Xml.Linq
+Imports System.IO
+Imports System.Linq
+
+''' <summary>
+''' BuiltinDocumentProperty extraction and update.
+''' </summary>
+Public Class BuiltinDocumentProperties
+    Private mobjOXMLDoc As SpreadsheetDocument
+    Private mxdocCore As XDocument
+    Private WithEvents mobjDocCurrProp As BuiltinDocumentProperty
+#Region "Constructor, Init etc"
+    Friend Sub New(ByVal OXMLDoc As SpreadsheetDocument)
+        Me.mobjOXMLDoc = OXMLDoc
+        mxdocCore = XDocument.Load(New System.IO.StreamReader(mobjOXMLDoc.CoreFilePropertiesPart.GetStream))
+    End Sub
+
+    Friend ReadOnly Property XDoc() As System.Xml.Linq.XDocument
+        Get
+            Return mxdocCore
+        End Get
+    End Property
+
+
+    ''' <summary>
+    ''' Matching ignores case, so "Title" and "TITLE" both map to dc:title. Any other name throws.
+    ''' </summary>
+    Private Function GetBuiltInPropTagName(ByVal propertyName As String) As String
+        propertyName = LCase(propertyName)
+        Select Case propertyName
+            Case "title"
+                Return "dc:title"
+            Case "author"
+                Return "dc:creator"
+            Case "comments"
+                Return "dc:description"
+            Case Else
+                Throw New System.Exception("Unknown BuiltinDocumentProperty " & propertyName)
+        End Select
+    End Function
+
+#End Region
+    ''' <summary>
+    ''' Document property has String type value in file core.xml
+    ''' </summary>
+    ''' <param name="Index">Properyname e.g. "Title"</param>
+    ''' <value>String value for document property in file core.xml</value>
+    ''' <returns>BuiltinDocumentProperty</returns>
+    Public ReadOnly Property Item(ByVal Index As Object) As BuiltinDocumentProperty
+        Get
+            ' Each call replaces the single WithEvents field, so only the most recently returned
+            ' property is still wired to the handlers below.
+            mobjDocCurrProp = New BuiltinDocumentProperty(GetBuiltInPropTagName(Index))
+            Return mobjDocCurrProp
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Gets value from file core.xml element 
+    ''' </summary>
+    Private Sub mobjDocCurrProp_ValueGet(ByVal elementTagName As String) Handles mobjDocCurrProp.ValueGet
+        ' The prefix is dropped and elements are matched by local name only, so "dc:title" matches
+        ' any element named title, whatever its namespace. The first match wins, and the element
+        ' must exist.
+        Dim tagName As String = Mid(elementTagName, InStr(elementTagName, ":") + 1)
+        Dim xc As XElement = (From x As XElement In XDoc.Descendants Where x.Name.LocalName = tagName).FirstOrDefault
+        mobjDocCurrProp.SetReadValue(xc.Value)
+    End Sub
+
+    ''' <summary>
+    ''' Sets String value for elemnt in xml file docProps/core.xml 
+    ''' </summary>
+    Private Sub mobjDocCurrProp_ValueSet(ByVal elementTagName As String, ByVal value As String) Handles mobjDocCurrProp.ValueSet
+        ' This searches below the root, so the root element itself is never matched.
+        Dim tagName As String = Mid(elementTagName, InStr(elementTagName, ":") + 1)
+        Dim xc As XElement = (From x As XElement In XDoc.Root.Descendants Where x.Name.LocalName = tagName).FirstOrDefault
+        xc.Value = value
+        ' Writing back what the element now holds keeps the cached value the same as the XML.
+        mobjDocCurrProp.SetReadValue(xc.Value)
+    End Sub
+
+
+#Region "Save"
+
+    ''' <summary>
+    ''' File docProps/core.xml Save
+    ''' </summary>
+    Friend Sub Save()
+
+        ' FileMode.Create replaces the whole part, so the document in memory must hold every
+        ' property.
+        XDoc.Save(New System.IO.StreamWriter(mobjOXMLDoc.CoreFilePropertiesPart.GetStream(System.IO.FileMode.Create, System.IO.FileAccess.Write)))
+    End Sub
+#End Region
+End Class

@@ -1,0 +1,32 @@
+Imports System.Xml
+Imports DocumentFormat.OpenXml
+Imports DocumentFormat.OpenXml.Packaging
+Imports System.Xml.Linq
+
+Partial Public Class Workbook
+
+    Private Sub LoadWBFromFile()
+        Dim wbDoc As XmlDocument
+
+        '-- Load workbook part 
+        wbDoc = New XmlDocument()
+        wbDoc.Load(Me.OXMLDocument.WorkbookPart.GetStream())
+
+        ' WBXDocument is a parsed copy. Edits to it reach the package only when written back.
+        Me.WBXDocument = XDocument.Parse(wbDoc.OuterXml)
+
+        '-- Load the shared strings.
+        Dim chartsPart As SharedStringTablePart = gMainWorkbook.OXMLDocument.WorkbookPart.SharedStringTablePart
+
+        ' A package may have no shared string part, and then mssxDoc is left as it was.
+        If chartsPart IsNot Nothing Then
+            If chartsPart.SharedStringTable IsNot Nothing Then
+                Dim ssDoc As New XmlDocument
+                ssDoc.Load(chartsPart.GetStream)
+                mssxDoc = XDocument.Parse(ssDoc.OuterXml)
+            End If
+        End If
+
+    End Sub
+
+End Class

@@ -1,0 +1,14 @@
+namespace Sage.DALRONO.RALNONO.Framework.DataTypes
+{
+	public static class CopyrightAndVersionInfo
+	{
+		public const string AssemblyConfiguration = "";
+		public const string AssemblyCompany = "Sage";
+		public const string AssemblyProduct = "LorriTo Accounting 2012";
+		public const string AssemblyCopyright = "© 2011 Sage Software Canada, Ltd. All Rights Reserved.";
+		public const string AssemblyTrademark = "LorriTo Accounting is a registered trademark of Sage Software, Inc. or its affiliated entities.";
+		public const string AssemblyComments = "Release C \n 19.00.0.3.0011";
+		public const string AssemblyVersion = "19.0.0.3";
+		public const string AssemblyFileVersion = "19.0.0.3";
+	}
+}

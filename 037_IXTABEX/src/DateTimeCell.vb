@@ -1,0 +1,54 @@
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports System.Math
+Imports System.Windows.Forms
+
+
+''' <summary>
+''' Text cell that holds DateTime values. It is edited with DateTimeEditingControl and displayed in
+''' DateTimeFormatString.
+''' </summary>
+Public Class DateTimeCell
+    Inherits DataGridViewTextBoxCell
+
+    Dim gStrCustomFormat As String = DateTimeColumn.DateTimeFormatString
+
+    Public Sub New()
+        MyBase.New()
+        Me.Style.Format = gStrCustomFormat
+    End Sub
+
+    Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
+        Dim objDateTimePicker As DateTimeEditingControl
+
+        MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+        objDateTimePicker = CType(DataGridView.EditingControl, DateTimeEditingControl)
+        objDateTimePicker.CustomFormat = gStrCustomFormat
+        ' The picker takes the cell's stored Value rather than initialFormattedValue. That value
+        ' must convert to DateTime or the cast throws.
+        objDateTimePicker.Value = CType(Me.Value, DateTime)
+    End Sub
+
+    Public Overrides ReadOnly Property EditType() As System.Type
+        Get
+            Return GetType(DateTimeEditingControl)
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ValueType As Type
+        Get
+            Return GetType(DateTime)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' New rows start at the current date and time.
+    ''' </summary>
+    Public Overrides ReadOnly Property DefaultNewRowValue As Object
+        Get
+            Return DateTime.Now
+        End Get
+    End Property
+End Class

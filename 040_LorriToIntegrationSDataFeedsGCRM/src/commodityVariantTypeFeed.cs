@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+	public class commodityVariantTypeFeed : Sage.Common.Syndication.Feed<commodityVariantTypeFeedEntry>
+	{
+		public commodityVariantTypeFeed()
+		{
+		}
+	}
+}

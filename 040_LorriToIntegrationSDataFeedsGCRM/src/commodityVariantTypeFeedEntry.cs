@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+	public class commodityVariantTypeFeedEntry : commodityVariantTypeFeedEntrySchema
+	{
+		public commodityVariantTypeFeedEntry()
+		{
+		}
+	}
+}

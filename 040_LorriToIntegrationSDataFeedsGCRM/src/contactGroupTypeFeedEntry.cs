@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+	public class contactGroupTypeFeedEntry : contactGroupTypeFeedEntrySchema
+	{
+		public contactGroupTypeFeedEntry()
+		{
+		}
+	}
+}

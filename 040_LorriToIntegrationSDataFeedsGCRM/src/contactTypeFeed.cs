@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+	public class contactTypeFeed : Sage.Common.Syndication.Feed<contactTypeFeedEntry>
+	{
+		public contactTypeFeed()
+		{
+		}
+	}
+}

@@ -1,0 +1,9 @@
+using Sage.Common.Metadata;
+using Sage.Common.Syndication;
+
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+    public class projectTypeFeed : Feed<projectTypeFeedEntry>
+    {
+    }
+}

@@ -1,0 +1,9 @@
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+    public class salesOrderLineTypeFeedEntry : salesOrderLineTypeFeedEntrySchema
+    {
+        public salesOrderLineTypeFeedEntry()
+        {
+        }
+    }
+}

@@ -1,0 +1,11 @@
+using Sage.Common.Syndication;
+
+namespace LorriTo.Integration.SData.Feeds.GCRM
+{
+    public class salesReturnLineTypeFeed : Feed<salesReturnLineTypeFeedEntry>
+    {
+        public salesReturnLineTypeFeed()
+        {
+        }
+    }
+}

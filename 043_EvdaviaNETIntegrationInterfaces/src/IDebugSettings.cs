@@ -1,0 +1,7 @@
+namespace Evdavia.NET.Integration.Interfaces
+{
+    public interface IDebugSettings
+    {
+        bool ShellDebugMode { get; set; }
+    }
+}

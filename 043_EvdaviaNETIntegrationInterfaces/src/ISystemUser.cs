@@ -1,0 +1,7 @@
+namespace Evdavia.NET.Integration.Interfaces
+{
+    public interface ISystemUser
+    {
+        string User { get; set; }
+    }
+}

@@ -1,0 +1,7 @@
+namespace Evdavia.UNISQL.Interfaces
+{
+    public interface ILiteralSELECTField
+    {
+        string Alias { get; set; }
+    }
+}

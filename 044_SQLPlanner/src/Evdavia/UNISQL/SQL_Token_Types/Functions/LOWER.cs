@@ -1,0 +1,49 @@
+using SQL_Planner.Interfaces;
+using SQL_Planner;
+
+namespace Evdavia.UNISQL.SQL_Token_Types.Functions
+{
+    public class LOWER:ISQLEater
+        ,IFunction1Arg
+    {
+
+        #region ISQLEater Members
+
+        public EatResult TryEat(string SQLDinner)
+        {
+            EatResult eatResult = new EatResult();
+
+            eatResult.Eater = this;
+            eatResult.AteSomething = false;
+            eatResult.AtePortion = "";//eat portion must always be init or if not found must be the empty string
+
+            if (SQLDinner.Length >= 6 &&
+                string.Compare(SQLDinner.Substring(0, 6), "LOWER(", true) == 0)
+            {
+                eatResult.AteSomething = true;
+                eatResult.AtePortion = SQLDinner.Substring(0, 5);
+            }
+
+            AtePortion = eatResult.AtePortion;
+            AteResult = eatResult;
+
+            return eatResult;
+
+        }
+
+        public EatResult AteResult { get; set; }
+
+        public string AtePortion { get; set; }
+
+        #endregion
+
+        #region IFunction Members
+
+        #endregion
+
+        public override string ToString()
+        {
+            return "LOWER";
+        }
+    }
+}

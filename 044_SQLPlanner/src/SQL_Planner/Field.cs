@@ -1,0 +1,7 @@
+namespace SQL_Planner
+{
+    class Field
+    {
+        string Name { get; set; }
+    }
+}

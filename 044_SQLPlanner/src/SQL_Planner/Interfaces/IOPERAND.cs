@@ -1,0 +1,7 @@
+namespace SQL_Planner.Interfaces
+{
+    public interface IOperand
+    {
+        string Alias { get; set; }
+    }
+}

@@ -1,0 +1,45 @@
+using Evdavia.UNISQL.SQL_Token_Types.Database;
+using Evdavia.UNISQL.SQL_Token_Types.DataTypes;
+using SQL_Planner.Interfaces;
+
+namespace SQL_Planner.SQL_Token_Types.Aggregate_Functions
+{
+    class AVG : ISQLEater, IAggregateFunc, IFunction1Arg, IFunction
+    {
+        public EatResult TryEat(string SQLDinner)
+        {
+            EatResult er = new EatResult();
+
+            er.Eater = this;
+            er.AteSomething = false;
+            er.AtePortion = "";
+
+            if (SQLDinner.Length >= 4 && string.Compare(SQLDinner.Substring(0, 4), "AVG(", true) == 0)
+            {
+                er.AteSomething = true;
+                er.AtePortion = SQLDinner.Substring(0, 3);
+            }
+
+            this.AtePortion = er.AtePortion;
+            this.AteResult = er;
+            return er;
+        }
+
+        public EatResult AteResult
+        {
+            get;
+            set;
+        }
+
+        public string AtePortion
+        {
+            get;
+            set;
+        }
+
+        public override string ToString()
+        {
+            return "AVG";
+        }
+    }
+}
