@@ -94,7 +94,8 @@ Module modMain
             Dim drive = Environment.SystemDirectory
             ' Cuts the last path segment, so "C:\Windows\System32" becomes "C:\Windows".
             ' CASPOL_PATH starts with a backslash to rejoin it.
-            drive = drive.Substring(0, drive.LastIndexOf("\"c))
+            ' Where there is no system folder (Mono on Linux gives ""), the path starts at the root.
+            drive = drive.Substring(0, Math.Max(drive.LastIndexOf("\"c), 0))
             CaspolPath = drive & CASPOL_PATH
 
             'Deal with any passed arguments

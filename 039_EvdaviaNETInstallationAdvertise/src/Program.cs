@@ -101,10 +101,10 @@ namespace Evdavia.NET.Installation.Advertise
         // returns the currently executing path
         private static string getExecutingPath()
         {
-            // CodeBase is a file URI, so GetDirectoryName yields "file:\C:\..." and the prefix is
-            // stripped below.
+            // CodeBase is a file URI, so GetDirectoryName yields "file:\C:\..." (or "file:/..." under
+            // Mono) and the prefix is stripped below.
             string path = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase);
-            path = path.Replace("file:\\", "");
+            path = path.Replace("file:\\", "").Replace("file:", "");
             return path;
         }
     }
