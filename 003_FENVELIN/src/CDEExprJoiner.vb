@@ -9,6 +9,8 @@ Public Class CDEExprJoiner
     Public Enum Types
         ejAND = 1
         ejOR = 2
+        ' The names the callers in other parts use for the same joiners.
+        [And] = ejAND : AndJ = ejAND : eAND = ejAND : [OR] = ejOR
     End Enum
     ReadOnly Property Type() As CDEExprJoiner.Types
         Get

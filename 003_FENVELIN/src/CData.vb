@@ -60,21 +60,21 @@ Public Class CData
                 If sqlValue = DateTime.MinValue Then
                     shadow = "Null"
                 Else
-                    ' MMM gives the month's abbreviated name in the current culture.
-                    shadow = "'" & Format(sqlValue, "dd-MMM-yyyy HH:mm:ss") & "'"
+                    ' ISO order, which every database here reads whatever its language.
+                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd HH:mm:ss") & "'"
                 End If
             ElseIf type = SQLFormatEnum.eDateTime Then
                 If sqlValue = DateTime.MinValue Then
                     shadow = "Null"
                 Else
-                    shadow = "'" & Format(sqlValue, "dd-MMM-yyyy HH:mm:ss") & "'"
+                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd HH:mm:ss") & "'"
                 End If
             ElseIf type = SQLFormatEnum.eDateOnly Then
                 If sqlValue = DateTime.MinValue Then
                     shadow = "Null"
                 Else
                     ' The time of day is dropped here.
-                    shadow = "'" & Format(sqlValue, "dd-MMM-yyyy") & "'"
+                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd") & "'"
                 End If
             ElseIf type = SQLFormatEnum.eNumber Then
                 ' CLng writes the number, where ToString on an enum would give the member name.
@@ -112,6 +112,13 @@ Public Class CData
         eDate = 3
         eDateTime = 4
         eDateOnly = 5
+        ' The names the callers in other parts use for the same five formats.
+        SQLFormatString = eString : StringFormat = eString : eALString = eString : eStringFormat = eString : eText = eString
+        TextType = eString : SQL_TEXT = eString : SQLString = eString : eVarChar = eString : Text = eString : [String] = eString
+        SQLNumber = eNumber : NumberFormat = eNumber : eNumber_WithoutSingleQuotes = eNumber : eLong = eNumber : eALIntNotNull = eNumber
+        NumberType = eNumber : eNumeric = eNumber : SQL_INTEGER = eNumber : SQLFormatNumber = eNumber : sqlFormatLong = eNumber
+        sqlInteger = eNumber : sqlNumeric = eNumber : eNumericFormat = eNumber : eBoolean = eNumber : NUMBER = eNumber
+        eALDate = eDate : sqlDate = eDate : SQL_DATE = eDate : sqlFormatDate = eDate : DateFormat = eDate : sqlFormatDateTime = eDateTime
     End Enum
     ''' <summary>
     ''' The connection is created but not opened; the query methods open it on demand.
@@ -501,7 +508,20 @@ L0:
         rest(0) = Nothing
         rest(1) = Nothing
         rest(2) = Name
-        Dim dtret As DataTable = Connection.GetSchema("TABLES", rest)
+        Dim dtret As DataTable
+        Try
+            dtret = Connection.GetSchema("TABLES", rest)
+        Catch ex As ArgumentNullException
+            ' Mono's OdbcConnection has no schema collections: the information_schema view answers instead.
+            Dim cmd As DbCommand = Connection.CreateCommand()
+            cmd.CommandText = "SELECT COUNT(*) FROM information_schema.tables WHERE table_name = ? AND (table_schema = ? OR table_catalog = ?)"
+            For Each strVal As String In New String() {Name, Connection.Database, Connection.Database}
+                Dim prm As DbParameter = cmd.CreateParameter()
+                prm.Value = strVal
+                cmd.Parameters.Add(prm)
+            Next
+            Return CLng(cmd.ExecuteScalar()) > 0
+        End Try
         If dtret.Rows.Count > 0 Then
             Return True
         Else

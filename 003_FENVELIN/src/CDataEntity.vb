@@ -48,7 +48,8 @@ Public MustInherit Class CDataEntity
 
     Private mobjPropList As PropertyInfo()
 
-    Private cmdGetIdentity As New OleDbCommand
+    ' Made on the OLE DB insert path only: an OleDbCommand's finalizer throws where OLE DB is missing (Mono).
+    Private cmdGetIdentity As OleDbCommand
 
     Private mclnStringFieldSizes As New Collections.Specialized.NameValueCollection
 
@@ -225,6 +226,21 @@ Public MustInherit Class CDataEntity
         End Set
     End Property
 
+    ''' <summary>
+    ''' The Name of the derived entity, for lists that hold entities of any type.
+    ''' </summary>
+    Public ReadOnly Property Name() As String
+        Get
+            Dim t As Type = Me.GetType()
+            Do While t IsNot GetType(CDataEntity)
+                Dim p As PropertyInfo = t.GetProperty("Name", BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly Or BindingFlags.IgnoreCase)
+                If p IsNot Nothing Then Return CStr(p.GetValue(Me, Nothing))
+                t = t.BaseType
+            Loop
+            Return Nothing
+        End Get
+    End Property
+
     Public ReadOnly Property IDField() As String
         Get
             Return mstrIDField
@@ -270,7 +286,7 @@ Public MustInherit Class CDataEntity
 #End Region
 
 #Region "setting metadata"
-    Protected Sub AddFieldPropertyMap(ByVal fieldName As String, ByVal propertyName As String, ByVal fieldType As CData.SQLFormatEnum)
+    Protected Sub AddFieldPropertyMap(ByVal fieldName As String, ByVal propertyName As String, Optional ByVal fieldType As CData.SQLFormatEnum = CData.SQLFormatEnum.eString)
         ' Converts between the two enums by numeric value, so their numbers must match. A size of
         ' -1 means no size was given.
         mlstFldPropMappings.Add(New CFieldPropertyMap(fieldName, propertyName, CType(fieldType, FieldTypeEnum), -1, False))
@@ -962,6 +978,7 @@ Public MustInherit Class CDataEntity
 
             ' The identity command must have its text and connection before da.Update, because
             ' HandleRowUpdated fires inside that call.
+            cmdGetIdentity = New OleDbCommand
             cmdGetIdentity.CommandText = "SELECT @@IDENTITY"
             cmdGetIdentity.Connection = db.Connection
 
@@ -991,6 +1008,7 @@ Public MustInherit Class CDataEntity
             objRecordSet.AddNew()
             SetRowObjectValues(objRecordSet)
             objRecordSet.Update()
+            meRecordState = RecordState.eUpdateable
             ID = objRecordSet(mstrIDProperty).Value
             objRecordSet.Close()
             objRecordSet = Nothing

@@ -11,17 +11,17 @@ Imports FENVELIN
 ''' </summary>
 Public Class ALEntity
 #Region "Member Variables"
-	Implements FENVELIN.IAEntity, FENVELIN.IAEditable, FENVELIN.IACustomMethods, FENVELIN.IAFilterChildren, FENVELIN.IAReportStatus, IDisposable
-	Private mobjObject As FENVELIN.IAEntity
+	Implements IAEntity, IAEditable, IACustomMethods, IAFilterChildren, IAReportStatus, IDisposable
+	Private mobjObject As IAEntity
 
-	Private WithEvents mobjStatusReport As FENVELIN.IAReportStatus
+	Private WithEvents mobjStatusReport As IAReportStatus
 
 	Private mobjWorkerBase As ALEntityBase
 	Private mintID As Integer
 	Private mobjUniqueID As Object
 	Private mstrName As String
 	Private mstrClsID As String
-	Private mobjParent As FENVELIN.IAEntity
+	Private mobjParent As IAEntity
 	Private mcolChildren As Collection
 	Private mstrConn As String
 	Private mstrClassID As String
@@ -89,7 +89,7 @@ Public Class ALEntity
 	''' in mcolChildren, so later calls return the first result. An empty set is not cached and
 	''' yields a new empty Collection.
 	''' </summary>
-	Public ReadOnly Property Children() As Collection Implements FENVELIN.IAEntity.Children
+	Public ReadOnly Property Children() As Collection Implements IAEntity.Children
 		Get
 			Dim objNewNode As ALEntity
 			Dim objChildren As ALEntityBase 'Children
@@ -133,7 +133,7 @@ Public Class ALEntity
 		End Get
 	End Property
 
-	Public Property ClsID() As String Implements FENVELIN.IAEntity.ClsID
+	Public Property ClsID() As String Implements IAEntity.ClsID
 		Get
 			Return mstrClsID
 		End Get
@@ -142,13 +142,13 @@ Public Class ALEntity
 		End Set
 	End Property
 
-	Public ReadOnly Property DerivedField(ByVal Name As String) As Object Implements FENVELIN.IAEntity.DerivedField
+	Public ReadOnly Property DerivedField(ByVal Name As String) As Object Implements IAEntity.DerivedField
 		Get
 			Return Nothing
 		End Get
 	End Property
 
-	Public Property UniqueIdentifier() As Object Implements FENVELIN.IAEntity.UniqueIdentifier
+	Public Property UniqueIdentifier() As Object Implements IAEntity.UniqueIdentifier
 		Get
 			Return mobjUniqueID
 		End Get
@@ -162,7 +162,7 @@ Public Class ALEntity
 		End Set
 	End Property
 
-	Public Property Name() As String Implements FENVELIN.IAEntity.Name
+	Public Property Name() As String Implements IAEntity.Name
 		Get
 			Return mstrName
 		End Get
@@ -172,7 +172,7 @@ Public Class ALEntity
 		End Set
 	End Property
 
-	Public Property Parent() As FENVELIN.IAEntity Implements FENVELIN.IAEntity.Parent
+	Public Property Parent() As IAEntity Implements IAEntity.Parent
 		Get
 			Return mobjParent
 		End Get
@@ -182,7 +182,7 @@ Public Class ALEntity
 		End Set
 	End Property
 
-	Public Property TypeKEY() As String Implements FENVELIN.IAEntity.TypeKEY
+	Public Property TypeKEY() As String Implements IAEntity.TypeKEY
 		Get
 			Return mstrTypeKey
 		End Get
@@ -192,7 +192,7 @@ Public Class ALEntity
 		End Set
 	End Property
 
-	Public Property TypeName() As String Implements FENVELIN.IAEntity.TypeName
+	Public Property TypeName() As String Implements IAEntity.TypeName
 		Get
 			Return mstrTypeName
 		End Get
@@ -201,28 +201,28 @@ Public Class ALEntity
 			If mobjObject IsNot Nothing Then mobjObject.TypeName = Value
 		End Set
 	End Property
-	Public ReadOnly Property EditFields() As FENVELIN.CFieldPropertyMap() Implements FENVELIN.IAEditable.EditFields
+	Public ReadOnly Property EditFields() As FENVELIN.CFieldPropertyMap() Implements IAEditable.EditFields
 		Get
 			If _EditableObject IsNot Nothing Then Return _EditableObject.EditFields Else Return Nothing
 		End Get
 	End Property
 
-	Public ReadOnly Property HasEdits() As Boolean Implements FENVELIN.IAEditable.HasEdits
+	Public ReadOnly Property HasEdits() As Boolean Implements IAEditable.HasEdits
 		Get
 			Return _EditableObject IsNot Nothing
 		End Get
 	End Property
 
-	Public Sub Update(ByVal Fields() As FENVELIN.CFieldPropertyMap) Implements FENVELIN.IAEditable.Update
+	Public Sub Update(ByVal Fields() As FENVELIN.CFieldPropertyMap) Implements IAEditable.Update
 		If _EditableObject IsNot Nothing Then _EditableObject.Update(Fields)
 	End Sub
 
-	Public Function ValueField(ByVal strPropertyName As String) As Object Implements FENVELIN.IAEditable.ValueField
+	Public Function ValueField(ByVal strPropertyName As String) As Object Implements IAEditable.ValueField
 		' There is no Nothing check here, so call it only when HasEdits is True.
 		Return _EditableObject.ValueField(strPropertyName)
 	End Function
 	''' <summary>
-	''' Returns the base object only when it implements PLLIB.IEditable or FENVELIN.IAEditable,
+	''' Returns the base object only when it implements PLLIB.IEditable or IAEditable,
 	''' otherwise Nothing. With Option Strict Off, calls on the result bind late to whichever
 	''' interface it has.
 	''' </summary>
@@ -231,7 +231,7 @@ Public Class ALEntity
 			'if a PL object, then IEditable...else IAEditable
 			If TypeOf Me._BaseObject Is PLLIB.IEditable Then
 				Return Me._BaseObject
-			ElseIf TypeOf Me._BaseObject Is FENVELIN.IAEditable Then
+			ElseIf TypeOf Me._BaseObject Is IAEditable Then
 				Return Me._BaseObject
 			End If
 
@@ -241,15 +241,15 @@ Public Class ALEntity
 	''' FENVELIN is checked first, so an object implementing both uses IACustomMethods. An object
 	''' implementing neither does nothing.
 	''' </summary>
-	Public Sub ExecMethod(ByVal Name As Object) Implements FENVELIN.IACustomMethods.ExecMethod
-		If TypeOf _BaseObject Is FENVELIN.IACustomMethods Then
+	Public Sub ExecMethod(ByVal Name As Object) Implements IACustomMethods.ExecMethod
+		If TypeOf _BaseObject Is IACustomMethods Then
 			CType(_BaseObject, IACustomMethods).ExecMethod(Name)
 		ElseIf TypeOf _BaseObject Is PLLIB.ICustomMethods Then
 			CType(_CustomMethodObject, PLLIB.ICustomMethods).ExecMethod(Name)
 		End If
 	End Sub
 
-	Public ReadOnly Property HasMethods() As Boolean Implements FENVELIN.IACustomMethods.HasMethods
+	Public ReadOnly Property HasMethods() As Boolean Implements IACustomMethods.HasMethods
 		Get
 			' True only when MethodCallList is an array. Objects with neither interface report
 			' False.
@@ -261,7 +261,7 @@ Public Class ALEntity
 		End Get
 	End Property
 
-	Public ReadOnly Property MethodCallList() As Object Implements FENVELIN.IACustomMethods.MethodCallList
+	Public ReadOnly Property MethodCallList() As Object Implements IACustomMethods.MethodCallList
 		Get
 			If Me.HasMethods Then
 				If TypeOf _BaseObject Is PLLIB.ICustomMethods Then
@@ -274,7 +274,7 @@ Public Class ALEntity
 			End If
 		End Get
 	End Property
-	Public ReadOnly Property MethodDescList() As Object Implements FENVELIN.IACustomMethods.MethodDescList
+	Public ReadOnly Property MethodDescList() As Object Implements IACustomMethods.MethodDescList
 		Get
 			If HasMethods Then
 				If TypeOf _BaseObject Is PLLIB.ICustomMethods Then
@@ -287,7 +287,7 @@ Public Class ALEntity
 			End If
 		End Get
 	End Property
-	Public ReadOnly Property UsesToolbar() As Object Implements FENVELIN.IACustomMethods.UsesToolbar
+	Public ReadOnly Property UsesToolbar() As Object Implements IACustomMethods.UsesToolbar
 		Get
 			' Late-bound with no interface check, so the base object must expose UsesToolbar.
 			Return _BaseObject.UsesToolbar
@@ -323,15 +323,15 @@ Public Class ALEntity
 			If Not mobjWorkerBase Is Nothing Then
 				mobjWorkerBase._BaseObject = Value
 			Else
-				mobjObject = CType(Value, FENVELIN.IAEntity)
+				mobjObject = CType(Value, IAEntity)
 				' Assigning the WithEvents field is what connects the object's Status event to the
 				' relay below.
-				If TypeOf Value Is FENVELIN.IAReportStatus Then mobjStatusReport = CType(Value, FENVELIN.IAReportStatus)
+				If TypeOf Value Is IAReportStatus Then mobjStatusReport = CType(Value, IAReportStatus)
 			End If
 		End Set
 	End Property
 #Region "IAFilterChildren Members"
-	Public ReadOnly Property CanBeFiltered() As Boolean Implements FENVELIN.IAFilterChildren.CanBeFiltered
+	Public ReadOnly Property CanBeFiltered() As Boolean Implements IAFilterChildren.CanBeFiltered
 		Get
 			' PL objects never report filtering.
 			If mobjObject IsNot Nothing AndAlso TypeOf mobjObject Is IAFilterChildren Then
@@ -342,7 +342,7 @@ Public Class ALEntity
 
 	'if the object can be filtered, then the list will be filtered based on FilterCriteria
 	'The criteria is in a standard and simple format consisting of AND and field=value pairs
-	Public Property FilterCriteria() As String Implements FENVELIN.IAFilterChildren.FilterCriteria
+	Public Property FilterCriteria() As String Implements IAFilterChildren.FilterCriteria
 		Get
 			If CanBeFiltered Then
 				Return CType(mobjObject, IAFilterChildren).FilterCriteria
@@ -357,7 +357,7 @@ Public Class ALEntity
 
 #Region "Status Reporting"
 
-	Public Event Status(ByVal Message As String) Implements FENVELIN.IAReportStatus.Status
+	Public Event Status(ByVal Message As String) Implements IAReportStatus.Status
 	''' <summary>
 	''' Re-raises the inner object's messages as this wrapper's own Status event.
 	''' </summary>
@@ -366,7 +366,7 @@ Public Class ALEntity
 	End Sub
 #End Region
 
-	Public Property ConnectionString() As String Implements FENVELIN.IAEntity.ConnectionString
+	Public Property ConnectionString() As String Implements IAEntity.ConnectionString
 		Get
 			Return mstrConn
 		End Get

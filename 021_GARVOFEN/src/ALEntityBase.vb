@@ -74,7 +74,7 @@ Public Class ALEntityBase
 			' The connection string and INI file are applied before the first Refresh below.
 			If TypeOf mobjCOMIbrowsable Is PLLIB.ISnapDetails Then
 				oISD = CType(mobjCOMIbrowsable, PLLIB.ISnapDetails)
-				oISD.INIFile = "C:\Program Files\Evdavia60Beta\Evdavia.ini"
+				oISD.INIFile = My.MySettings.Default.INIFile
 				oISD.ConnectionString = ConnString
 				oISD = Nothing
 			End If

@@ -4,30 +4,30 @@
 ''' they need.
 ''' </summary>
 Public Class ALInheritableBase
-	Implements FENVELIN.IAEntity
+	Implements IAEntity
 
-#Region "FENVELIN.IAEntity Implementation"
+#Region "IAEntity Implementation"
 
 	Private mstrName As String
 	Private mobjUniqueID As Object
 	Private mstrTypeKey As String
 	Private mstrTypeName As String
-	Private mobjParent As FENVELIN.IAEntity
+	Private mobjParent As IAEntity
 	Private mstrConnString As String
 	Private mstrClsID As String
 
 	'Parent - name of the parent (returns an object)
-	Public Overridable Property Parent() As FENVELIN.IAEntity Implements FENVELIN.IAEntity.Parent
+	Public Overridable Property Parent() As IAEntity Implements IAEntity.Parent
 		Get
 			Return mobjParent
 		End Get
-		Set(ByVal Value As FENVELIN.IAEntity)
+		Set(ByVal Value As IAEntity)
 			mobjParent = Value
 		End Set
 	End Property
 
 	'UniqueIdentifier - Identifier for this class
-	Public Overridable Property UniqueIdentifier() As Object Implements FENVELIN.IAEntity.UniqueIdentifier
+	Public Overridable Property UniqueIdentifier() As Object Implements IAEntity.UniqueIdentifier
 		Get
 			Return mobjUniqueID
 		End Get
@@ -38,14 +38,14 @@ Public Class ALInheritableBase
 
 	'Children - children of this node - call the children property and return the corresponding
 	'objects
-	Public Overridable ReadOnly Property Children() As Microsoft.VisualBasic.Collection Implements FENVELIN.IAEntity.Children
+	Public Overridable ReadOnly Property Children() As Microsoft.VisualBasic.Collection Implements IAEntity.Children
 		Get
 			Return New Microsoft.VisualBasic.Collection
 		End Get
 	End Property
 
 	'Name - Name of the class
-	Public Overridable Property Name() As String Implements FENVELIN.IAEntity.Name
+	Public Overridable Property Name() As String Implements IAEntity.Name
 		Get
 			Return mstrName
 		End Get
@@ -55,7 +55,7 @@ Public Class ALInheritableBase
 	End Property
 
 	'TypeName - Friendly TypeName
-	Public Overridable Property TypeName() As String Implements FENVELIN.IAEntity.TypeName
+	Public Overridable Property TypeName() As String Implements IAEntity.TypeName
 		Get
 			Return mstrTypeName
 		End Get
@@ -65,7 +65,7 @@ Public Class ALInheritableBase
 	End Property
 
 	'Typekey - internal PL type key
-	Public Overridable Property TypeKEY() As String Implements FENVELIN.IAEntity.TypeKEY
+	Public Overridable Property TypeKEY() As String Implements IAEntity.TypeKEY
 		Get
 			Return mstrTypeKey
 		End Get
@@ -75,7 +75,7 @@ Public Class ALInheritableBase
 	End Property
 
 	'Derived property
-	Public Overridable ReadOnly Property DerivedField(ByVal Name As String) As Object Implements FENVELIN.IAEntity.DerivedField
+	Public Overridable ReadOnly Property DerivedField(ByVal Name As String) As Object Implements IAEntity.DerivedField
 		Get
 			Return Nothing
 		End Get
@@ -83,7 +83,7 @@ Public Class ALInheritableBase
 
 	'ClsID - returns the class ID of the object.  This is an abstract method,
 	'which will be implemented in the deriving class
-	Public Overridable Property ClsID() As String Implements FENVELIN.IAEntity.ClsID
+	Public Overridable Property ClsID() As String Implements IAEntity.ClsID
 		Get
 			' Nothing is turned into an empty string so the Length test below cannot throw.
 			If mstrClsID Is Nothing Then mstrClsID = ""
@@ -104,7 +104,7 @@ Public Class ALInheritableBase
 		End Set
 	End Property
 
-	Public Overridable Property ConnectionString() As String Implements FENVELIN.IAEntity.ConnectionString
+	Public Overridable Property ConnectionString() As String Implements IAEntity.ConnectionString
 		Get
 			Return mstrConnString
 		End Get

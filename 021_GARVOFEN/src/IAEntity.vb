@@ -11,4 +11,5 @@ Public Interface IAEntity
     Property TypeKEY() As String
     Property TypeName() As String
     Property ConnectionString() As String
+    ReadOnly Property DerivedField(ByVal Name As String) As Object
 End Interface
