@@ -2,6 +2,7 @@ namespace Sage.Utilities.DynamicCode
 {
     using System;
     using System.Collections.Generic;
+    using System.Diagnostics.SymbolStore;
     using System.Reflection;
     using System.Reflection.Emit;
     using System.Text;
