@@ -156,6 +156,9 @@ Public Class CData
     ''' </summary>
     Private Function GetRightConnectionForConnectionString(ByVal connString As String) As DbConnection
         Try
+            ' A string without a provider is no OLE DB string, as OleDbConnection itself would say;
+            ' under Mono the half-made OleDbConnection's finalizer would end the process.
+            If connString.IndexOf("Provider=", StringComparison.OrdinalIgnoreCase) < 0 Then Throw New ArgumentException("No OLE DB provider")
             Dim con As New OleDbConnection(connString)
             mstrProviderType = "OLEDB"
             Return con

@@ -151,6 +151,7 @@ namespace SQL_Planner
             bigMix = Refine(bigMix, typeof(FIRSTTABLE));
             bigMix = Refine(bigMix, typeof(INNERJOIN));
             bigMix = Refine(bigMix, typeof(LEFTJOIN));
+            bigMix = Refine(bigMix, typeof(FULLJOIN));
             bigMix = Refine(bigMix, typeof(StringLiteralField));
             bigMix = Refine(bigMix, typeof(NumberLiteralField));
 

@@ -184,9 +184,9 @@ namespace SQL_Planner
                         //White space tokens no longer need to be separate tokens to UNKOWNWORDs
                         AteSomething = true;
                         CurrentUnknown = null;
+                        TokenEater.AteResult.OriginalBeforeEatPtr = CharactersProcessed;
                         CharactersProcessed += ER.AtePortion.Length;
                         FROMCLAUSE = FROMCLAUSE.Substring(ER.AtePortion.Length);
-                        TokenEater.AteResult.OriginalBeforeEatPtr = CharactersProcessed;
                         //ADD Result to pile and remove from remaining string
                         Sink.Add(TokenEater);
                         Utilities.LastEaten = TokenEater;
@@ -220,6 +220,7 @@ namespace SQL_Planner
                     }
                     CurrentUnknown.AtePortion += FROMCLAUSE.Substring(0, 1);
                     FROMCLAUSE = FROMCLAUSE.Substring(1);
+                    CharactersProcessed++;
                 }
             }
             // Measure Performance of Eaters

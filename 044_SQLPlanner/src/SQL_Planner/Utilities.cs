@@ -12,7 +12,7 @@ namespace SQL_Planner
 {
     public class Utilities
     {
-        public enum SQLExecutionContext { Native, WorkerDB };
+        public enum SQLExecutionContext { Native, WorkerDB, Access, ADOSchemaRecordset, FROMClause };
 
         static Utilities()
         {

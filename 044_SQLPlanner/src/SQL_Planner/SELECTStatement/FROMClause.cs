@@ -104,7 +104,7 @@ namespace SQL_Planner.SELECTStatement
                 {
                     fromTable = ((FIRSTTABLE)ispe).Table.TableName;
                     fromTableAlias = ((FIRSTTABLE)ispe).Table.AliasName;
-                    if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.enuExecutionContext.Access)
+                    if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.Access)
                     {
                         if (sFROMClause != "")
                         {
@@ -131,7 +131,7 @@ namespace SQL_Planner.SELECTStatement
                     fromTable = ((IJOIN)ispe).Table.TableName;
                     fromTableAlias = ((IJOIN)ispe).Table.AliasName;
 
-                    if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.enuExecutionContext.Access)
+                    if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.Access)
                     {
                         if (sFROMClause != "")
                         {
@@ -166,7 +166,7 @@ namespace SQL_Planner.SELECTStatement
                     }
                 }
             }
-            if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.enuExecutionContext.Access)
+            if (Utilities.IsOldSQLJoinStyle() && Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.Access)
             {
                 result = "FROM " + sFROMClause;
             }

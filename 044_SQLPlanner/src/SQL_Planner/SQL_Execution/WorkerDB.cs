@@ -7,7 +7,9 @@ using System.Data.Common;
 using System.Data.OleDb;
 using System.Data.Odbc;
 using System.IO;
+using System.Text.RegularExpressions;
 using System.Windows.Forms;
+using System.Configuration;
 
 namespace SQL_Planner.SQL_Execution
 {
@@ -16,6 +18,9 @@ namespace SQL_Planner.SQL_Execution
         private string _workerDBConnStr;
         private string _dbType;
         private string _workerDBFile;
+        // The database server that holds the worker database when the host's config names one (WorkerDBServer,
+        // an ODBC connection string); null for a worker file. That server is MariaDB here, in place of SQL CE.
+        private string _workerDBServer;
         internal bool Interactive { get; set; }
         internal Evdavia.UNISQL.GUI.fmProgress ProgressForm { get; set; }
         public WorkerDB(string dbType)
@@ -26,6 +31,11 @@ namespace SQL_Planner.SQL_Execution
 
         public void Delete()
         {
+            if (_workerDBServer != null)
+            {
+                new FENVELIN.CData(_workerDBServer).ExecuteScalar("DROP DATABASE " + _workerDBFile);
+                return;
+            }
             File.Delete(_workerDBFile);
         }
 
@@ -38,7 +48,15 @@ namespace SQL_Planner.SQL_Execution
                 Directory.CreateDirectory(mydocs);
             }
 
-            if (_dbType == "ACCESS")
+            if (_dbType == "SQLCE" && !String.IsNullOrEmpty(ConfigurationManager.AppSettings["WorkerDBServer"]))
+            {
+                // A new database on the worker server; the connection reads SQL CE's bracketed names there.
+                _workerDBServer = ConfigurationManager.AppSettings["WorkerDBServer"];
+                _workerDBFile = "alcworker_" + DateTime.Now.Ticks;
+                new FENVELIN.CData(_workerDBServer).ExecuteScalar("CREATE DATABASE " + _workerDBFile);
+                _workerDBConnStr = _workerDBServer + ";Database=" + _workerDBFile + ";InitStmt=SET sql_mode='MSSQL'";
+            }
+            else if (_dbType == "ACCESS")
             {
                 Type objCatType = Type.GetTypeFromProgID("ADOX.Catalog");
                 object objCat = Activator.CreateInstance(objCatType);
@@ -332,7 +350,8 @@ namespace SQL_Planner.SQL_Execution
             int numRows = dataTable.Rows.Count;
             int numx = 0;
 
-            ProgressForm.ShowCancel();
+            if (Interactive)
+                ProgressForm.ShowCancel();
             foreach (System.Data.DataRow row in dataTable.Rows)
             {
                 string InsertSQL = "INSERT INTO " + tableName + " VALUES(";
@@ -358,7 +377,7 @@ namespace SQL_Planner.SQL_Execution
                         else
                         {
                             System.DateTime formattedDateValue = (DateTime)row[z];
-                            InsertSQLValues += "'" + formattedDateValue.ToString("dd/MMM/yyyy HH:mm:ss") + "'";
+                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss") + "'";
                         }
                     }
                     else if (dataTable.Columns[z].DataType == typeof(bool))
@@ -409,8 +428,11 @@ namespace SQL_Planner.SQL_Execution
             }
 
             conn.Close();
-            ProgressForm.HideProgress();
-            ProgressForm.HideCancel();
+            if (Interactive)
+            {
+                ProgressForm.HideProgress();
+                ProgressForm.HideCancel();
+            }
         }
       
         public void CreateTableFromDataTable(DataTable dataTable, string tableName)
@@ -463,7 +485,8 @@ namespace SQL_Planner.SQL_Execution
             int numRows = dataTable.Rows.Count;
             int numx = 0;
 
-            ProgressForm.ShowCancel();
+            if (Interactive)
+                ProgressForm.ShowCancel();
             foreach (System.Data.DataRow row in dataTable.Rows)
             {
                 string InsertSQL = @"INSERT INTO " + tableName + "(" + fieldNames + ") VALUES(";
@@ -489,7 +512,7 @@ namespace SQL_Planner.SQL_Execution
                         else
                         {
                             System.DateTime formattedDateValue = (DateTime)row[z];
-                            InsertSQLValues += "'" + formattedDateValue.ToString("dd/MMM/yyyy HH:mm:ss") + "'";
+                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss") + "'";
                         }
                     }
                     else if (dataTable.Columns[z].DataType == typeof(bool))
@@ -540,16 +563,51 @@ namespace SQL_Planner.SQL_Execution
             {
                 // ignore
             }
-            ProgressForm.HideProgress();
-            ProgressForm.HideCancel();
+            if (Interactive)
+            {
+                ProgressForm.HideProgress();
+                ProgressForm.HideCancel();
+            }
             conn.Close();
         }
 
         public DataTable ExecuteQuery(string SQL)
         {
             FENVELIN.CData dat = new FENVELIN.CData(_workerDBConnStr);
-            DataTable rs = dat.GetDataTable(SQL);
+            DataTable rs = dat.GetDataTable(_workerDBServer != null ? ToWorkerServerSQL(SQL) : SQL);
             return rs;
+        }
+
+        /// <summary>
+        /// The final query is written in SQL CE's dialect: this writes the forms that MariaDB spells otherwise
+        /// (TOP, DATEPART, DATEADD, GETDATE, LEN, CHARINDEX, ISNULL and CONVERT) the MariaDB way.
+        /// </summary>
+        private static string ToWorkerServerSQL(string SQL)
+        {
+            Match top = Regex.Match(SQL, @"^SELECT( DISTINCT)? TOP\((\d+)\)");
+            if (top.Success)
+                SQL = "SELECT" + top.Groups[1].Value + SQL.Substring(top.Length) + " LIMIT " + top.Groups[2].Value;
+            SQL = Regex.Replace(SQL, @"\bDATEPART\((\w+),", "EXTRACT($1 FROM ", RegexOptions.IgnoreCase);
+            SQL = Regex.Replace(SQL, @"\bDATEADD\(", "TIMESTAMPADD(", RegexOptions.IgnoreCase);
+            SQL = Regex.Replace(SQL, @"\bGETDATE\(\)", "NOW()", RegexOptions.IgnoreCase);
+            SQL = Regex.Replace(SQL, @"\bLEN\(", "CHAR_LENGTH(", RegexOptions.IgnoreCase);
+            SQL = Regex.Replace(SQL, @"\bCHARINDEX\(", "LOCATE(", RegexOptions.IgnoreCase);
+            SQL = Regex.Replace(SQL, @"\bISNULL\(", "IFNULL(", RegexOptions.IgnoreCase);
+
+            // CONVERT(type, value) becomes CAST(value AS type)
+            for (Match cv = Regex.Match(SQL, @"\bCONVERT\((\w+),"); cv.Success; cv = Regex.Match(SQL, @"\bCONVERT\((\w+),"))
+            {
+                int end = cv.Index + cv.Length;
+                for (int depth = 1; depth > 0; end++)
+                {
+                    if (SQL[end] == '(') depth++;
+                    if (SQL[end] == ')') depth--;
+                }
+                string type = cv.Groups[1].Value.ToLower();
+                type = type == "int" ? "SIGNED" : type == "numeric" ? "DECIMAL(18,0)" : type == "nvarchar" ? "CHAR" : type;
+                SQL = SQL.Substring(0, cv.Index) + "CAST(" + SQL.Substring(cv.Index + cv.Length, end - 1 - cv.Index - cv.Length) + " AS " + type + ")" + SQL.Substring(end);
+            }
+            return SQL;
         }
 
         private bool SetProperty(object obj, string propertyName, object val)
@@ -575,8 +633,8 @@ namespace SQL_Planner.SQL_Execution
 
         public object ExecuteADODBQuery(string SQL)
         {
-            Type ConnType = Type.GetTypeFromProgID("ADODB.Connection");
-            Type RecsetType = Type.GetTypeFromProgID("ADODB.Recordset");
+            Type ConnType = typeof(ADODB.Connection);
+            Type RecsetType = typeof(ADODB.Recordset);
 
             var conn = Activator.CreateInstance(ConnType);
             var rs1 = Activator.CreateInstance(RecsetType);
@@ -586,8 +644,8 @@ namespace SQL_Planner.SQL_Execution
             ConnType.InvokeMember("ConnectionString", BindingFlags.SetProperty, null, conn, paraConn);
 
             ConnType.InvokeMember("Open", BindingFlags.InvokeMethod, null, conn, null);
-            RecsetType.InvokeMember("CursorLocation", System.Reflection.BindingFlags.SetProperty, null, rs1, new object[] { 2 });
-            object[] paraRecset = { SQL, conn, 3 /* adOpenStatic */, 1 /*adLockReadOnly */, -1 };
+            RecsetType.InvokeMember("CursorLocation", System.Reflection.BindingFlags.SetProperty, null, rs1, new object[] { ADODB.CursorLocationEnum.adUseServer });
+            object[] paraRecset = { _workerDBServer != null ? ToWorkerServerSQL(SQL) : SQL, conn, ADODB.CursorTypeEnum.adOpenStatic, ADODB.LockTypeEnum.adLockReadOnly, -1 };
             RecsetType.InvokeMember("Open", BindingFlags.InvokeMethod, null, rs1, paraRecset);
             var rs2 = MakeRS((ADODB.Recordset)rs1);
             OpenAndFillRS((ADODB.Recordset)rs1, rs2);

@@ -251,7 +251,7 @@ namespace SQL_Planner.SQL_Patterns
                 if (Utilities.EvdaviaSQLStandardID == (int)Interfaces.SQLStandard.MSSQLServer2005_2010
                     || Utilities.EvdaviaSQLStandardID == (int)Interfaces.SQLStandard.ANSISQL92)
                 {
-                    if (this.Comparator.ToString()=="=" && Utilities.CurrentSQLExecutionContext == SQLInterpreter.DBExecutionContext.FROMClause)
+                    if (this.Comparator.ToString()=="=" && Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.FROMClause)
                     {
                         str = str + " *= ";
                     }
@@ -275,7 +275,7 @@ namespace SQL_Planner.SQL_Patterns
                 if (Utilities.EvdaviaSQLStandardID == (int)Interfaces.SQLStandard.NCR_TERADATA_8_2 ||
                     Utilities.EvdaviaSQLStandardID == (int)Interfaces.SQLStandard.DB2_OS390_7)
                 {
-                    if(Utilities.CurrentSQLExecutionContext == SQLInterpreter.DBExecutionContext.FROMClause)
+                    if(Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.FROMClause)
                     {
                         str = str + " (+) ";
                     }

@@ -128,7 +128,7 @@ namespace SQL_Planner.SQL_Patterns.DatabasePatterns
             {
                 return renamer.Invoke(this);
             }
-            return Utilities.WrapSQLTableOrField(TableName) + "." + Utilities.WrapSQLTableOrField(FieldName) + ((string.IsNullOrEmpty(this.Alias) || Utilities.CurrentSQLExecutionContext == SQLExecutionContext.ADOSchemaRecordset) ? "" : " AS " + this.Alias);
+            return Utilities.WrapSQLTableOrField(TableName) + "." + Utilities.WrapSQLTableOrField(FieldName) + ((string.IsNullOrEmpty(this.Alias) || Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.ADOSchemaRecordset) ? "" : " AS " + this.Alias);
         }
 
         public List<object> TryEatMixed(List<object> tokensOrPatterns, object leftNeighbour, int itsp)

@@ -24,7 +24,7 @@ namespace SQL_Planner.SQL_Token_Types.Keywords
                 {
                 if (String.Compare(SQLDinner.Substring(0, 5), "DESC,", true) == 0)
                 {
-                    if (Utilities.LastEaten == typeof(WhiteSpace))
+                    if (Utilities.LastEaten != null && Utilities.LastEaten.GetType() == typeof(WhiteSpace))
                     {
                     canEat = true;
                     }

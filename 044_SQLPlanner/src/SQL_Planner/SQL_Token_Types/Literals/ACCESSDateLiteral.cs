@@ -66,7 +66,7 @@ namespace SQL_Planner.SQL_Token_Types.Literals
 
         public override string ToString()
         {
-            if (Utilities.CurrentSQLExecutionContext == Utilities.enuExecutionContext.Access)
+            if (Utilities.CurrentSQLExecutionContext == Utilities.SQLExecutionContext.Access)
             {
                 return AtePortion;
             }

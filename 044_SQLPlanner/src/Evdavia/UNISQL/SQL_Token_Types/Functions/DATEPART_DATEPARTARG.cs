@@ -1,5 +1,6 @@
 using System;
 
+using SQL_Planner;
 using SQL_Planner.Interfaces;
 
 namespace Evdavia.UNISQL.SQL_Token_Types.Functions

@@ -1,0 +1,9 @@
+namespace Evdavia.UNISQL.Interfaces
+{
+    /// <summary>
+    /// A data type token (INT, NVARCHAR...) as in CAST(x AS type).
+    /// </summary>
+    public interface IDataType
+    {
+    }
+}
