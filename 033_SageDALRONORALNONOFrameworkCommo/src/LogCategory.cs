@@ -46,7 +46,55 @@ namespace Sage.DALRONO.RALNONO.Framework.Common {
   /// <summary>
   /// Miscellaneous category.
   /// </summary>
-  Misc
+  Misc,
+  /// <summary>
+  /// Business category.
+  /// </summary>
+  Business,
+  /// <summary>
+  /// Business logic category.
+  /// </summary>
+  BusinessLogic,
+  /// <summary>
+  /// Data category.
+  /// </summary>
+  Data,
+  /// <summary>
+  /// Data access category.
+  /// </summary>
+  DataAccess,
+  /// <summary>
+  /// Entity lifetime category.
+  /// </summary>
+  EntityLifetime,
+  /// <summary>
+  /// Exception category.
+  /// </summary>
+  Exception,
+  /// <summary>
+  /// Global category.
+  /// </summary>
+  Global,
+  /// <summary>
+  /// Object model category.
+  /// </summary>
+  ObjectModel,
+  /// <summary>
+  /// Operational category.
+  /// </summary>
+  Operational,
+  /// <summary>
+  /// Performance category.
+  /// </summary>
+  Performance,
+  /// <summary>
+  /// Property category.
+  /// </summary>
+  Property,
+  /// <summary>
+  /// Validation category.
+  /// </summary>
+  Validation
  };
 
 }

@@ -338,7 +338,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common
 		private ILog m_log;
 		private static bool s_IsShutdown;
 		private static bool[] s_CategoryFlags;
-		private static int s_HighestCategory = 10;
+		private static int s_HighestCategory = Enum.GetValues( typeof( LogCategory ) ).Length - 1;
 		private static DateTime s_ConfigTimestamp;
 		private static Logger s_GlobalLog;
 		private static bool s_ConfigFilePresent;
@@ -349,7 +349,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common
 		{
 			FileInfo configFileInfo = new System.IO.FileInfo( Assembly.GetAssembly( typeof( Logger ) ).Location );
 			// want to make sure that it is put in the same area as the assembly
-			s_configFile = string.Format( "{0}\\{1}", configFileInfo.DirectoryName, CONFIG_XML_FILENAME );
+			s_configFile = Path.Combine( configFileInfo.DirectoryName, CONFIG_XML_FILENAME );
 		}
 	}
 }

@@ -1013,17 +1013,17 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 						DbOperationContext dbOperation = null;
 						try
 						{
-							if (RequiresATransaction)
+							if (TransactionManagerFactory.InTransaction)
+							{
+								dbOperation = TransactionManagerFactory.TransactionManager.CurrentDBOperation(this);
+							}
+							else if (RequiresATransaction)
 							{
 								transManager = TransactionManagerFactory.TransactionManager;
 								dbOperation = GetDefaultOperation(true);
 								disposeOperation = true;
 								transManager.AssignDbOperation(dbOperation);
 								transManager.BeginTransaction();
-							}
-							else if (TransactionManagerFactory.InTransaction)
-							{
-								dbOperation = TransactionManagerFactory.TransactionManager.CurrentDBOperation(this);
 							}
 							else
 							{

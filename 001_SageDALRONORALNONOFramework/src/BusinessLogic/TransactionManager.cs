@@ -219,7 +219,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 					entity.AcceptChanges();
 					continue;
 				}
-				Collections.EntityList1 entityList = itemSubscriber as Collections.EntityList1;
+				Collections.EntityList entityList = itemSubscriber as Collections.EntityList;
 				if (entityList != null)
 				{
 					entityList.AcceptChanges();
@@ -242,7 +242,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 					entity.RejectChanges();
 					continue;
 				}
-				Collections.EntityList1 entityList = itemSubscriber as Collections.EntityList1;
+				Collections.EntityList entityList = itemSubscriber as Collections.EntityList;
 				if (entityList != null)
 				{
 					entityList.RejectChanges();

@@ -319,6 +319,8 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
       {
          // we need to set the new clone's property to the same value as ours
          ValidatingComponent targetClone = (ValidatingComponent)this.Clone();
+         // the clone shows the value being validated, so it does not validate it again
+         targetClone.SkipPropertyLevelValidation = true;
          PropertyInfo property = this.GetType().GetProperty(propertyName);
          MethodInfo setter = property.GetSetMethod(true);
          setter.Invoke(targetClone, new object[] { value });

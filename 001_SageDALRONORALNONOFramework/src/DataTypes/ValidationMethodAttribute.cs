@@ -13,7 +13,10 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
     public enum ValidationResult
     {
         Warning,
-        Error
+        Error,
+        GenericError,
+        ResultFailure,
+        ParseError
     }
 
     [AttributeUsage(AttributeTargets.Property, Inherited = true, AllowMultiple = true)]

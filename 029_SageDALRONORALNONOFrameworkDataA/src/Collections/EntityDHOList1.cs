@@ -15,14 +15,14 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.Collections
 	/// fetch of multiple types is required
 	/// </summary>
 	[Serializable]
- 	public class EntityDHOList1 : IList, ICloneable
+ 	public class EntityDHOList<T> : IList, ICloneable
    	{
 		#region Constructors
 
 		/// <summary>
 		/// Creates a new instance of EntityDHOList
 		/// </summary>
-        public EntityDHOList1()
+        public EntityDHOList()
 			: base()
 		{
 			m_dhoList = new List<EntityDHO>();
@@ -187,7 +187,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.Collections
 			if (this.GetType() != obj.GetType())
 				return false;
 
-			EntityDHOList1 dhoList = obj as EntityDHOList1;
+			EntityDHOList<T> dhoList = obj as EntityDHOList<T>;
 
 			if (this.Count != dhoList.Count)
 				return false;
@@ -223,7 +223,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.Collections
         /// <returns>Deep copy clone of this instance</returns>
         public object Clone()
 		{
-			EntityDHOList1 newDto = new EntityDHOList1();
+			EntityDHOList<T> newDto = new EntityDHOList<T>();
 			foreach (EntityDHO dho in this)
 				newDto.Add((EntityDHO)dho.Clone());
 
@@ -413,7 +413,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.Collections
 			[DebuggerStepThrough]
 			get
             {
-                return S_Log ?? (S_Log = new Logger(typeof(EntityDHOList1)));
+                return S_Log ?? (S_Log = new Logger(typeof(EntityDHOList<T>)));
             }
 		}
 

@@ -75,7 +75,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to DELETE FROM.
+        ///   Looks up a localized string similar to DELETE FROM {0}.
         /// </summary>
         internal static string DeleteFrom {
             get {
@@ -165,7 +165,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT.
+        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d.
         /// </summary>
         internal static string Select {
             get {
@@ -174,7 +174,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT COUNT(*) FROM.
+        ///   Looks up a localized string similar to SELECT COUNT(*) FROM {0}.
         /// </summary>
         internal static string SelectCount {
             get {
@@ -183,7 +183,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT COUNT(*) FROM {0} WHERE {1}.
+        ///   Looks up a localized string similar to SELECT COUNT(*) FROM {0} WHERE.
         /// </summary>
         internal static string SelectCountWhere {
             get {
@@ -192,7 +192,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d {2} ORDER BY {3}.
+        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d ORDER BY {2}.
         /// </summary>
         internal static string SelectWithOrderBy {
             get {
@@ -201,7 +201,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d {2} ORDER BY {3} OFFSET {4} ROWS FETCH NEXT {5} ROWS ONLY.
+        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d ORDER BY {2} OFFSET 0 ROWS FETCH NEXT {3} ROWS ONLY.
         /// </summary>
         internal static string SelectWithOrderByAndLimit {
             get {
@@ -219,7 +219,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d WHERE {2} OFFSET {3} ROWS FETCH NEXT {4} ROWS ONLY.
+        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d WHERE {2} OFFSET 0 ROWS FETCH NEXT {3} ROWS ONLY.
         /// </summary>
         internal static string SelectWithWhereAndLimit {
             get {
@@ -237,7 +237,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess.SQLStrings {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d WHERE {2} ORDER BY {3} OFFSET {4} ROWS FETCH NEXT {5} ROWS ONLY.
+        ///   Looks up a localized string similar to SELECT d.{0} FROM {1} d WHERE {2} ORDER BY {3} OFFSET 0 ROWS FETCH NEXT {4} ROWS ONLY.
         /// </summary>
         internal static string SelectWithWhereAndOrderByAndLimit {
             get {

@@ -13,7 +13,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections
 	/// logic for performing bulk insert, update, and delete operations, as well as validation.
 	/// </summary>
     /// <typeparam name="T">The type used by the underlying collection of data handler objects (DHOs).</typeparam>
-	public abstract class EntityList<T> : IBasicList, IList, ICollection, IEnumerable, ICloneable
+	public abstract class EntityList<T> : EntityList, IBasicList, IList, ICollection, IEnumerable, ICloneable
 	{
 		private static Logger S_Log;
 		private EntityDHOList<T> m_dhos;
@@ -187,7 +187,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections
 		/// Invoked when an object is successfully saved to a Database.
 		/// This method typically is not called directly.
 		/// </summary>
-		public void AcceptChanges()
+		public override void AcceptChanges()
 		{
             m_deletedEntities.Clear();
 			foreach(Entity e in m_entityList)
@@ -200,7 +200,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections
 		/// that the object's properties should be returned to their state
 		/// after the last call to AcceptChanges.
 		/// </summary>
-		public void RejectChanges()
+		public override void RejectChanges()
 		{
 			foreach(Entity e in m_entityList)
 			{
