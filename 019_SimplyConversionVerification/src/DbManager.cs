@@ -44,11 +44,11 @@ namespace Simply.Conversion.Verification
         {
             if (MySqlFiles.IsFileValid(dbPath))
             {
-                return GetDbEngine(dbPath, "winsim", "<MYSQL_PASSWORD>", isExclusive);
+                return GetDbEngine(dbPath, "winsim", Properties.Settings.Default.MySqlPassword, isExclusive);
             }
             else
             {
-                return GetDbEngine(dbPath, "winsim", "<JET_PASSWORD>", isExclusive);
+                return GetDbEngine(dbPath, "winsim", Properties.Settings.Default.JetPassword, isExclusive);
             }
         }
     }

@@ -10,6 +10,8 @@ using Simply.ConnectionManagerService;
 using Simply.ConnectionManagerServiceClient;
 
 namespace Simply.Conversion.Verification {
+	using ConnectionManagerServiceClient = global::Simply.ConnectionManagerServiceClient.ConnectionManagerServiceClient;
+
 	class MySqlDbEngine : DbEngine {
 		#region "Private Members"
 		bool m_removedOrphanedFile;
@@ -115,9 +117,9 @@ namespace Simply.Conversion.Verification {
 				string key;
 				foreach (DataRow row in schemaTable.Rows) {
 					key = (string)row["Key_name"];
-					bIsUnique = (long)row["Non_unique"] == 0;
+					bIsUnique = Convert.ToInt64(row["Non_unique"]) == 0;
 					bIsPrimary = key == "PRIMARY";
-					long iSequence = (long)row["Seq_in_index"];
+					long iSequence = Convert.ToInt64(row["Seq_in_index"]);
 					string column = (string)row["Column_name"];
 
 					if (constraints.ContainsKey(key)) {

@@ -32,6 +32,21 @@ namespace Simply.Conversion.Verification
         }
 
         /// <summary>
+        /// Build a SQL statement for copying an existing table to a new table
+        /// this function overrides the BuildCopyTableSqlString from a parent class:
+        /// MySQL has no SELECT INTO a table
+        /// </summary>
+        /// <param name="srcTableName">The name of the table to copy from</param>
+        /// <param name="newTableName">The name of the table to copy to</param>
+        /// <returns>A string with the SQL statement to perform the operation</returns>
+        public override string BuildCopyTableSqlString(string srcTableName, string newTableName)
+        {
+            SqlBuilderUtility.Reset();
+            SqlBuilderUtility.AppendString(string.Format("CREATE TABLE {0} SELECT * FROM {1}", newTableName, srcTableName));
+            return SqlBuilderUtility.GetSqlString();
+        }
+
+        /// <summary>
         /// Build a SQL statement for adding a unique constraint to a table
         /// this function overrides the BuildAddConstraintSqlString from a 
         /// parent class
@@ -187,7 +202,14 @@ namespace Simply.Conversion.Verification
             }
             else if (column.DataType.Name.Equals("Byte[]"))
             {
-                typeStr = string.Format("VARBINARY({0})", column.MaxLength);
+                if (column.MaxLength == -1)
+                {
+                    typeStr = "longblob";
+                }
+                else
+                {
+                    typeStr = string.Format("VARBINARY({0})", column.MaxLength);
+                }
             }
             else if (column.DataType.Name.Equals("DateTime"))
             {

@@ -21,7 +21,7 @@ namespace Simply.Conversion.Verification
 
         public override void CheckRecords()
         {
-            const string checkerTableName = "titrec";
+            const string checkerTableName = "tITRec";
 
             string query = "";
             SqlBuilder sqlBuilder = base.DbEngine.GetSqlBuilder();

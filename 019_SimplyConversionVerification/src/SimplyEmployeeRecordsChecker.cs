@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using Simply.Data.Common;
+using System.Data.Common;
 
 namespace Simply.Conversion.Verification
 {

@@ -1,5 +1,5 @@
 using System;
-using Simply.Data.Common;
+using System.Data.Common;
 
 namespace Simply.Conversion.Verification
 {
@@ -39,7 +39,7 @@ namespace Simply.Conversion.Verification
         /// </summary>
         /// <param name="dbEngine">Database engine type</param>
         /// <returns>True if checker is valid for the database engine and false otherwise</returns>
-        public override bool IsValidForEngine(Simply.Data.Common.DbEngine dbEngine)
+        public override bool IsValidForEngine(DbEngine dbEngine)
         {
             return DbEngineDifferences.CreateDifferences(dbEngine).CanVerifyNullRecords;
         }

@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using LorriTo;
-using LorriTo.Data;
 using LorriTo.Globals;
 using System.Data.SqlClient;
 using System.Data.Common;

@@ -1,4 +1,4 @@
-using Simply.Data.Common;
+using System.Data.Common;
 
 namespace Simply.Conversion.Verification
 {

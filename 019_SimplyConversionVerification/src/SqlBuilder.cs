@@ -154,7 +154,7 @@ namespace Simply.Conversion.Verification
         /// <param name="srcTableName">The name of the table to copy from</param>
         /// <param name="newTableName">The name of the table to copy to</param>
         /// <returns>A string with the SQL statement to perform the operation</returns>
-        public string BuildCopyTableSqlString(string srcTableName, string newTableName)
+        public virtual string BuildCopyTableSqlString(string srcTableName, string newTableName)
         {
             SqlBuilderUtility.Reset();
             SqlBuilderUtility.AppendString(string.Format("SELECT * INTO {0} FROM {1}", newTableName, srcTableName));
@@ -404,7 +404,7 @@ namespace Simply.Conversion.Verification
         /// <param name="fromTable">The table to select from</param>
         /// <param name="selectFields">An array of strings representing the columns to select</param>
         /// <returns>A string with the SQL statement to perform the operation</returns>
-        public string BuildSelectSqlString(string fromTable, string[] selectFields)
+        public string BuildSelectSqlString(string fromTable, params string[] selectFields)
         {
             return BuildSelectSqlString(fromTable, SqlBuilderUtility.ConvertToColumnNameList(fromTable, selectFields));
         }

@@ -2,7 +2,7 @@ using System;
 
 namespace CyveVo.SimplyVerInfo
 {
-    internal static class AssemblyDefines
+    public static class AssemblyDefines
     {
         public const string AssemblyCopyright = "© 2011 Sage Software Canada, Ltd. All Rights Reserved.";
         public const string AssemblyConfiguration = "";
