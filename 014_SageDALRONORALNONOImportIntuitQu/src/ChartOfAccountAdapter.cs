@@ -1,5 +1,4 @@
 using System.Data;
-using Sage.BIFoundation;
 using RALNONOAdapter=Sage.DALRONO.RALNONO;
 
 

@@ -1,5 +1,4 @@
 using System.Data;
-using Sage.BIFoundation;
 using RALNONOAdapter = Sage.DALRONO.RALNONO;
 
 namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks

@@ -1,5 +1,4 @@
 using System;
-using Sage.BIFoundation;
 using RALNONOAdapter = Sage.DALRONO.RALNONO;
 
 namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks

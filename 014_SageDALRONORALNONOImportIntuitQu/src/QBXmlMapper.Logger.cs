@@ -70,7 +70,7 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks {
         private static void ConfigureAppender(log4net.Appender.FileAppender appender, log4net.Filter.FilterSkeleton filter, string name)
         {
             appender.Name = name;
-            appender.File = s_logPath + @"\" + INTUIT_LOG_FILENAME;
+            appender.File = System.IO.Path.Combine(s_logPath, INTUIT_LOG_FILENAME);
             appender.AppendToFile = true;
             appender.AddFilter(filter);
 

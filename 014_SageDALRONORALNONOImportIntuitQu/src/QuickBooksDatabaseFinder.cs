@@ -3,7 +3,6 @@ using System.Threading;
 using System.Diagnostics;
 using System.IO;
 using System.Collections;
-using Sage.BIFoundation;
 using System.Collections.Generic;
 using RALNONOAdapter = Sage.DALRONO.RALNONO;
 

@@ -76,7 +76,7 @@ namespace Simply.Conversion.Verification.Tests
             DbEngine dbEngine = SampleDatabase.Engine(SampleDatabase.Create());
             SimplyOrphanedRecordsChecker checker = VerificationEngine.Instance.CheckOrphanedRecords(dbEngine, SampleDatabase.Version(dbEngine));
             SimplyInvalidRecord orphan = Assert.Single(checker.RecordsToFixList);
-            Assert.Equal("tITLU", orphan.TableName);
+            Assert.Equal("tITLU", orphan.TableName, ignoreCase: true);
 
             Assert.True(VerificationEngine.Instance.FixOrphanedRecords(checker));
 

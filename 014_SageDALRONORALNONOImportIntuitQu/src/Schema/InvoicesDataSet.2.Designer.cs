@@ -4,7 +4,7 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks.Schema {
     /// <summary>
     ///Represents a strongly typed in-memory cache of data.
     ///</summary>
-    public partial class InvoicesDataSet : global::System.Data.DataSet, Sage.DALRONO.RALNONO.Import.Schema.ITransactionLinkFromDataSet, Sage.DALRONO.RALNONO.Import.Schema.ITransactionDataSet {
+    public partial class InvoicesDataSet : global::System.Data.DataSet, ITransactionLinkFromDataSet, ITransactionDataSet {
         
         /// <summary>
         ///Represents the strongly named DataTable class.

@@ -1,4 +1,3 @@
-using Sage.DALRONO.RALNONO.Framework.DataTypes.DataSets;
 using System;
 using System.CodeDom.Compiler;
 using System.Collections;
@@ -869,10 +868,10 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks.Schema
       private DataColumn columnOriginalKey;
       private DataColumn columnEntity2Type;
       private DataColumn columnCustJob;
-      private InvoicesDataSet.TranLinesRowChangeEventHandler tranLinesRowChangingHandler;
-      private InvoicesDataSet.TranLinesRowChangeEventHandler tranLinesRowChangedHandler;
-      private InvoicesDataSet.TranLinesRowChangeEventHandler tranLinesRowDeletingHandler;
-      private InvoicesDataSet.TranLinesRowChangeEventHandler tranLinesRowDeletedHandler;
+      private InvoicesDataSet.TranLinesRowChangeEventHandler TranLinesRowChangingEvent;
+      private InvoicesDataSet.TranLinesRowChangeEventHandler TranLinesRowChangedEvent;
+      private InvoicesDataSet.TranLinesRowChangeEventHandler TranLinesRowDeletingEvent;
+      private InvoicesDataSet.TranLinesRowChangeEventHandler TranLinesRowDeletedEvent;
 
       [DebuggerNonUserCode]
       public TranLinesDataTable()

@@ -18,7 +18,6 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks.Schema {
         ///</summary>
         public partial class TranLinesRow : global::System.Data.DataRow {
             
-            private TranLinesDataTable tableTranLines;
 
             [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
             public void SetPayMethNull() {
