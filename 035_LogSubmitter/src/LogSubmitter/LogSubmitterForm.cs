@@ -7,7 +7,7 @@ namespace LogSubmitter
 {
     public partial class LogSubmitterForm : Form
     {
-        protected const string ServiceUrl = "http://updates.vendor.example/LogSubmitter/Service.asmx";
+        protected static readonly string ServiceUrl = System.Configuration.ConfigurationManager.AppSettings["LogSubmitterServiceUrl"] ?? "http://updates.vendor.example/LogSubmitter/Service.asmx";
         protected const int PACKETSIZE = 5120;
         protected short m_dbVersion;
         protected string m_fileName;

@@ -10,6 +10,7 @@ namespace simupload
 {
     public class SimUploadClient : Form
     {
+        private static readonly string ServiceUrl = System.Configuration.ConfigurationManager.AppSettings["HelpDataServiceUrl"] ?? "http://update.helpdata.example/helpdatasubmitter/Service.asmx";
         private string m_HelpDataFilePath;
         private string m_SimplyYear;
         private string m_SimplyCountry;
@@ -89,7 +90,7 @@ namespace simupload
 
                 Service myService = new Service();
 
-                myService.Url = "http://update.helpdata.example/helpdatasubmitter/Service.asmx";
+                myService.Url = ServiceUrl;
 
                 myService.CookieContainer = new CookieContainer();
 

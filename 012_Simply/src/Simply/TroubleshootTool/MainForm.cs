@@ -140,6 +140,7 @@ namespace Simply.TroubleshootTool
             // Hook navigation filter
             m_webBrowser.DocumentCompleted += WebBrowser_DocumentCompleted; 
             m_htmlUI.RefreshUI();
+            CompleteWithoutBrowserEngine();
    
             BringAppToFront();
 
@@ -181,10 +182,18 @@ namespace Simply.TroubleshootTool
             IntPtr appHandle = Handle;
 
             //I'm guessing that some of this is overkill
-            ShowWindow(appHandle, 1);  //1 is show
+            try
+            {
+                ShowWindow(appHandle, 1);  //1 is show
 
-            SetForegroundWindow(appHandle);
-            SetActiveWindow(appHandle);
+                SetForegroundWindow(appHandle);
+                SetActiveWindow(appHandle);
+            }
+            catch (Exception ex) when (ex is DllNotFoundException || ex is EntryPointNotFoundException)
+            {
+                // no user32 (Mono): the form's own activation does the same
+                Activate();
+            }
         }
 
         /// <summary>
@@ -443,6 +452,19 @@ namespace Simply.TroubleshootTool
         private void StartOver_Click(object sender, EventArgs e)
         {
             this.m_htmlUI.MoveTo(NavigationModel.INDEXID);
+            CompleteWithoutBrowserEngine();
+        }
+
+        /// <summary>
+        /// Where no browser engine runs the page (Mono), the document never completes:
+        /// do what its completion does, which finds that scripts can't run.
+        /// </summary>
+        private void CompleteWithoutBrowserEngine()
+        {
+            if (Type.GetType("Mono.Runtime") != null)
+            {
+                ShowLowSecurityControls();
+            }
         }
 
         /// <summary>
