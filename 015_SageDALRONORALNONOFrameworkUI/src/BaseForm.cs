@@ -6,9 +6,6 @@ using System.Drawing;
 using System.Runtime.InteropServices;
 
 using Sage.DALRONO.RALNONO.Framework.Common;
-using Sage.DALRONO.RALNONO.Framework.Common.Logger;
-using Sage.DALRONO.RALNONO.Framework.Common.Exceptions;
-using Sage.DALRONO.RALNONO.Framework.Common.Utilities;
 using Sage.DALRONO.RALNONO.Framework.Common.Win32;
 using Sage.DALRONO.RALNONO.Framework.UI.Binding;
 

@@ -40,6 +40,8 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                 {
                     value.Margin = Padding.Empty;
                     ToolStripControlHost item = new ToolStripControlHost(value);
+                    // shown with the drop down (Mono's ToolStripControlHost leaves a hidden control hidden)
+                    value.Visible = true;
                     item.Margin = Padding.Empty;
                     item.Padding = Padding.Empty;
                     this.Items.Add(item);

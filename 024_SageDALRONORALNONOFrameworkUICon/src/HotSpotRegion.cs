@@ -257,6 +257,20 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 
 
         /// <summary>
+        /// Mono's RichTextBox raises no ContentsResized; there the height of the text is reported when it changes.
+        /// </summary>
+        protected override void OnTextChanged(EventArgs e)
+        {
+            base.OnTextChanged(e);
+            if (Environment.OSVersion.Platform != PlatformID.Win32NT)
+            {
+                OnContentsResized(new ContentsResizedEventArgs(
+                    new Rectangle(0, 0, Width, GetPositionFromCharIndex(TextLength).Y + Font.Height)));
+            }
+        }
+
+
+        /// <summary>
         /// Returns the length of the displayed text of a hotspot,
         /// after mnemonic processing.
         /// </summary>
@@ -374,7 +388,9 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
         {
             // hide caret for the overall control...
             // avoid what looks like a focus rect on screen
-            HotSpotRegion.Win32._HideCaret(this.Handle);
+            // (user32 is Windows only; elsewhere the region, which passes its focus on, shows no caret)
+            if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+                HotSpotRegion.Win32._HideCaret(this.Handle);
         }
 
         protected HotSpotInfo[] ParseMarkupText(string markupText)

@@ -10,7 +10,6 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 {
 	#region Helper Functions for Markup Text Controls
 
-	public enum Enum_HotSpotType { Text, Solid, Dashed }
 
 	/// <summary>
 	/// A way to pass Hotspot information around.

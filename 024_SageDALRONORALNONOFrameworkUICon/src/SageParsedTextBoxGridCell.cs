@@ -472,7 +472,7 @@ public string CustomEditFormat
 
 		protected void Reformat(String formatSpecifier, IFormatProvider formatInfo)
 		{
-			m_formattedValue = GetFormattedValue(formatSpecifier, formatInfo);
+			m_formattedValue = GetFormattedValue(formatSpecifier, Value as Nullable<T>, formatInfo);
 		}
 		#endregion Protected		
 	}
