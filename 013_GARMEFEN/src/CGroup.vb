@@ -1,7 +1,7 @@
 Option Explicit On
 
 Imports System.Runtime.InteropServices
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 
 ''' <summary>
 ''' Browses folder rows from the groups table. Refresh must run before any other IBrowsable member,
@@ -25,12 +25,12 @@ Friend Class CGroup
         eETLUnion = 10
     End Enum
 
-    Private daDataAdapter As OleDbDataAdapter
+    Private daDataAdapter As OdbcDataAdapter
     Private dsDataSet As DataSet
     Private dvData As DataView
     Private miCurrRow As Integer
     Private moChildren As IBrowsable
-    Private loadCommand As OleDb.OleDbCommand
+    Private loadCommand As Odbc.OdbcCommand
     Private moParent As IBrowsable
 
     Private mlngLoginID As Long
@@ -69,7 +69,7 @@ Friend Class CGroup
         Dim tbl As DataTable
 
         'Blank object first
-        daDataAdapter = New OleDbDataAdapter
+        daDataAdapter = New OdbcDataAdapter
         If Not dvData Is Nothing Then
             dvData.Dispose()
             dvData = Nothing
@@ -389,7 +389,7 @@ Friend Class CGroup
     ''' <summary>
     ''' Ordering by id after name keeps folders with the same name in a fixed order.
     ''' </summary>
-    Private Function GetLoadCommand() As OleDbCommand
+    Private Function GetLoadCommand() As OdbcCommand
         Dim strSelect As String
         strSelect = "SELECT grp.* " & vbNewLine
         strSelect = strSelect & "FROM groups grp" & vbNewLine
@@ -397,7 +397,7 @@ Friend Class CGroup
 
         ' Uses GConfig.SVDConnectionString, not this instance's ConnectionString. Refresh disposes
         ' the new connection.
-        loadCommand = New OleDbCommand(strSelect, New OleDbConnection(GConfig.SVDConnectionString))
+        loadCommand = New OdbcCommand(strSelect, New OdbcConnection(GConfig.SVDConnectionString))
         loadCommand.CommandType = CommandType.Text
 
         GetLoadCommand = loadCommand

@@ -4,7 +4,7 @@ Imports Microsoft.VisualBasic
 Imports System.Data.OleDb
 Imports System
 
-Class CLanguage
+Public Class CLanguage
 	Inherits FENVELIN.CDataEntity
 
 	Private mstrName As String

@@ -36,6 +36,8 @@ Friend Class COperator
         eNotInSubQuery
         eInParallelQuery
         eNotInParallelQuery
+        eStartLogicBreaker
+        eEndLogicBreaker
     End Enum
 	
 	Private dvData As DataView

@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports FenveLinObjects
 
 Friend Class CReport
@@ -90,7 +90,7 @@ Friend Class CReport
 #End Region
 
 #Region "Data Declarations"
-    Dim daDataAdapter As OleDbDataAdapter
+    Dim daDataAdapter As OdbcDataAdapter
     Dim dsDataSet As DataSet
     Dim dvData As DataView
     Dim miCurrRow As Integer
@@ -100,14 +100,14 @@ Friend Class CReport
     Dim mblnOverRideHiddenFlag As Boolean
 #End Region
 
-    Private loadCommand As OleDbCommand
-    Private connectionCommand As OleDbCommand
-    Private connectionTypeCommand As OleDbCommand
-    Private containerCommand As OleDbCommand
+    Private loadCommand As OdbcCommand
+    Private connectionCommand As OdbcCommand
+    Private connectionTypeCommand As OdbcCommand
+    Private containerCommand As OdbcCommand
 
 #Region "Data Functions"
 
-    Private ReadOnly Property IBrowsable_Children() As IBrowsable Implements IBrowsable.Children
+    Private ReadOnly Property Children() As IBrowsable Implements IBrowsable.Children
         Get
             If moChildren Is Nothing Then
                 moChildren = New CRptEntityGrp
@@ -124,7 +124,7 @@ Friend Class CReport
         Dim dtData As DataTable
         Dim csSec As CSecurity
 
-        daDataAdapter = New OleDbDataAdapter
+        daDataAdapter = New OdbcDataAdapter
 
         With daDataAdapter
 
@@ -280,7 +280,7 @@ Friend Class CReport
         End Get
     End Property
 
-    Private Property IBrowsable_Parent() As IBrowsable Implements IBrowsable.Parent
+    Private Property Parent() As IBrowsable Implements IBrowsable.Parent
         Get
             Return moParent
         End Get
@@ -289,7 +289,7 @@ Friend Class CReport
         End Set
     End Property
 
-    Private ReadOnly Property IBrowsable_ID() As Integer Implements IBrowsable.ID
+    Private ReadOnly Property ID() As Integer Implements IBrowsable.ID
         Get
             Return dvData.Item(miCurrRow).Item("ID")
         End Get
@@ -351,7 +351,7 @@ Friend Class CReport
             Dim oConnection As CCon
             Dim oBrowsable As IBrowsable
 
-            daDataAdapter = New OleDbDataAdapter
+            daDataAdapter = New OdbcDataAdapter
 
             With daDataAdapter
 
@@ -410,7 +410,7 @@ Friend Class CReport
             Dim oConType As CConType
             Dim oBrowsable As IBrowsable
 
-            daDataAdapter = New OleDbDataAdapter
+            daDataAdapter = New OdbcDataAdapter
 
             With daDataAdapter
 
@@ -470,7 +470,7 @@ Friend Class CReport
             Dim oContainer As CContainer
             Dim oBrowsable As IBrowsable
 
-            daDataAdapter = New OleDbDataAdapter
+            daDataAdapter = New OdbcDataAdapter
 
             With daDataAdapter
 
@@ -660,7 +660,7 @@ Friend Class CReport
 
     End Function
 
-    Private Function GetLoadCommand() As OleDbCommand
+    Private Function GetLoadCommand() As OdbcCommand
 
         Dim strSQL As String
 
@@ -709,7 +709,7 @@ Friend Class CReport
             If TypeOf moParent Is CGroup Then
                 strSQL = strSQL & ", " & vbCrLf & "gd.id AS gd_id, " & vbCrLf & "gd.group_id AS gd_group_id, " & vbCrLf & "gd.member_id AS gd_member_id, " & vbCrLf & "gd.member_type AS gd_member_type, " & vbCrLf & "gd.add_dt_stamp AS gd_add_dt_stamp, " & vbCrLf & "gd.mod_dt_stamp AS gd_mod_dt_stamp " & vbCrLf
                 strSQL = strSQL & "FROM report rp" & vbCrLf
-                strSQL = strSQL & "INNER JOIN group_detail gd " & vbCrLf & "ON rp.id = gd.member_id " & vbCrLf & "WHERE member_type = " & enumRptEntityGroups.eReport & vbCrLf & " and rp.published = 0 "
+                strSQL = strSQL & "INNER JOIN group_detail gd " & vbCrLf & "ON rp.id = gd.member_id " & vbCrLf & "WHERE member_type = " & CGroup.enumGroupEntities.eReport & vbCrLf & " and rp.published = 0 "
             Else
                 strSQL = strSQL & "FROM report rp" & vbCrLf
             End If
@@ -720,7 +720,7 @@ Friend Class CReport
         strSQL = strSQL & "ORDER BY rp.name, rp.id" & vbCrLf
         strSQL = strSQL & ";" & vbCrLf
 
-        loadCommand = New OleDbCommand(strSQL, New OleDbConnection(GConfig.SVDConnectionString))
+        loadCommand = New OdbcCommand(strSQL, New OdbcConnection(GConfig.SVDConnectionString))
 
         loadCommand.CommandType = CommandType.Text
 
@@ -728,39 +728,39 @@ Friend Class CReport
 
     End Function
 
-    Private Function GetConnectionCommand(ByVal lngMyContainer As Long) As OleDbCommand
+    Private Function GetConnectionCommand(ByVal lngMyContainer As Long) As OdbcCommand
 
         Dim strSQL As String
 
         strSQL = "SELECT connection_info_id FROM [container] WHERE id = " & lngMyContainer
 
-        connectionCommand = New OleDbCommand(strSQL, New OleDbConnection(GConfig.SVDConnectionString))
+        connectionCommand = New OdbcCommand(strSQL, New OdbcConnection(GConfig.SVDConnectionString))
         connectionCommand.CommandType = CommandType.Text
 
         Return connectionCommand
 
     End Function
 
-    Private Function GetConnectionTypeCommand(ByVal lngMyConnection As Long) As OleDbCommand
+    Private Function GetConnectionTypeCommand(ByVal lngMyConnection As Long) As OdbcCommand
 
         Dim strSQL As String
 
         strSQL = "SELECT connection_type_id FROM [connection_info] WHERE id = " & lngMyConnection
 
-        connectionTypeCommand = New OleDbCommand(strSQL, New OleDbConnection(GConfig.SVDConnectionString))
+        connectionTypeCommand = New OdbcCommand(strSQL, New OdbcConnection(GConfig.SVDConnectionString))
         connectionTypeCommand.CommandType = CommandType.Text
 
         Return connectionTypeCommand
 
     End Function
 
-    Private Function GetContainerCommand() As OleDbCommand
+    Private Function GetContainerCommand() As OdbcCommand
 
         Dim strSQL As String
 
-        strSQL = "SELECT entity_id FROM report_entity WHERE report_id = " & ID & " AND report_entity_type_id = " & enumRptEntityGroups.eFrom
+        strSQL = "SELECT entity_id FROM report_entity WHERE report_id = " & ID & " AND report_entity_type_id = " & enumRptEntityGroups.eSourceContainer
 
-        containerCommand = New OleDbCommand(strSQL, New OleDbConnection(GConfig.SVDConnectionString))
+        containerCommand = New OdbcCommand(strSQL, New OdbcConnection(GConfig.SVDConnectionString))
         containerCommand.CommandType = CommandType.Text
 
         Return containerCommand
@@ -927,7 +927,7 @@ Friend Class CReport
                 ReDim Preserve GetParameters(UBound(GetParameters) + 1)
             End If
 
-            GetParameters(UBound(GetParameters)) = oRptParam
+            GetParameters.SetValue(oRptParam, UBound(GetParameters))
 
         Next
 
@@ -1428,7 +1428,7 @@ Friend Class CReport
         End If
 
         Children.Refresh()
-        Children.SSeek(enumReportEntites.eTable)
+        Children.SSeek(enumRptEntityGroups.eSourceContainer)
 
         oContainerProxy = Children.Children
         oContainerProxy.CastMe.ReportID = ID
@@ -1607,7 +1607,7 @@ Friend Class CReport
 
     End Function
 
-    Private ReadOnly Property IBrowsable_raw_data() As System.Data.DataRowView Implements IBrowsable.raw_data
+    Private ReadOnly Property raw_data() As System.Data.DataRowView Implements IBrowsable.raw_data
         Get
             Return dvData.Item(miCurrRow)
         End Get
@@ -1788,7 +1788,7 @@ Friend Class CReport
         oFilters = Children
 
         oFilters.CastBrowsable().Refresh()
-        oFilters.CastBrowsable().SSeek(enumReportEntites.eFilter)
+        oFilters.CastBrowsable().SSeek(enumRptEntityGroups.eParameter)
 
         oFilter = oFilters.CastBrowsable().Children
         oFilter.ReportID = ID

@@ -1,21 +1,21 @@
 Option Strict Off
 Option Explicit On
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports FENVELIN
 Imports System.IO
 
 Public Class CRequest
 	Inherits IPassesInConnectionString
-	Implements FENVELIN.IBrowsable
+	Implements IBrowsable
 
 
-	Private daDataAdapter As OleDbDataAdapter
+	Private daDataAdapter As OdbcDataAdapter
 	Private dsDataSet As DataSet
 	Private dvData As DataView
 	Private Const Table As String = "request"
-    Private loadCommand As OleDbCommand
-    Private insertCommand As OleDbCommand
-    Private updateCommand As OleDbCommand
+    Private loadCommand As OdbcCommand
+    Private insertCommand As OdbcCommand
+    Private updateCommand As OdbcCommand
 
 	'Browsing
 	Private miCurrRow As Integer
@@ -60,7 +60,7 @@ Public Class CRequest
 
 			dsDataSet.Tables(Table).Rows.Add(drRow)
 
-			AddHandler daDataAdapter.RowUpdated, New OleDbRowUpdatedEventHandler(AddressOf OnRowUpdated)
+			AddHandler daDataAdapter.RowUpdated, New OdbcRowUpdatedEventHandler(AddressOf OnRowUpdated)
 			Try
 				daDataAdapter.Update(dsDataSet, Table)
 				Return miIdentity
@@ -84,9 +84,9 @@ Public Class CRequest
 
 	End Function
 
-	Private Sub OnRowUpdated(ByVal sender As Object, ByVal e As OleDbRowUpdatedEventArgs)
-		Dim cmd As OleDbCommand
-		cmd = New OleDbCommand("SELECT @@IDENTITY", e.Command.Connection)
+	Private Sub OnRowUpdated(ByVal sender As Object, ByVal e As OdbcRowUpdatedEventArgs)
+		Dim cmd As OdbcCommand
+		cmd = New OdbcCommand("SELECT @@IDENTITY", e.Command.Connection)
 
 		miIdentity = 0
 
@@ -96,7 +96,7 @@ Public Class CRequest
 		End If
 	End Sub
 
-	Private Function GetLoadCommand() As OleDbCommand
+	Private Function GetLoadCommand() As OdbcCommand
 		'Create the command object
 
 		Try
@@ -112,7 +112,7 @@ Public Class CRequest
 
 			strSQL &= " ORDER BY " & mstrOrder
 
-            loadCommand = New OleDbCommand(strSQL, New OleDbConnection(GConfig.SVDConnectionString))
+            loadCommand = New OdbcCommand(strSQL, New OdbcConnection(GConfig.SVDConnectionString))
 
 
 			'Set the command type to text
@@ -126,33 +126,33 @@ Public Class CRequest
 
 	End Function
 
-	Private Function GetInsertCommand() As OleDbCommand
+	Private Function GetInsertCommand() As OdbcCommand
 
 		Try
 			'Create the command object
-            insertCommand = New OleDbCommand( _
+            insertCommand = New OdbcCommand( _
                 "Insert into request " _
                     & "(name, ReportID, TimeLogged, StartTime, UserName, UserPassword, ParameterString, FileFormat, ExternalDataFile) " _
                     & "Values(?,?,?,?,?,?,?,?,?)", _
-                     New OleDbConnection(GConfig.SVDConnectionString))
+                     New OdbcConnection(GConfig.SVDConnectionString))
 
             insertCommand.CommandType = CommandType.Text
 
             With insertCommand.Parameters
-                .Add("@ReportName", OleDbType.VarWChar, 50, "name")
-                .Add("@ReportID", OleDbType.Integer)
+                .Add("@ReportName", OdbcType.NVarChar, 50, "name")
+                .Add("@ReportID", OdbcType.Int)
                 .Item("@ReportID").SourceColumn = "ReportID"
-                .Add("@TimeLogged", OleDbType.DBTimeStamp)
+                .Add("@TimeLogged", OdbcType.DateTime)
                 .Item("@TimeLogged").SourceColumn = "TimeLogged"
-                .Add("@StartTime", OleDbType.DBTimeStamp)
+                .Add("@StartTime", OdbcType.DateTime)
                 .Item("@StartTime").SourceColumn = "StartTime"
-                .Add("@User", OleDbType.VarWChar, 50, "UserName")
-                .Add("@Password", OleDbType.VarWChar, 50, "UserPassword")
-                .Add("@ParameterString", OleDbType.LongVarWChar)
+                .Add("@User", OdbcType.NVarChar, 50, "UserName")
+                .Add("@Password", OdbcType.NVarChar, 50, "UserPassword")
+                .Add("@ParameterString", OdbcType.NText)
                 .Item("@ParameterString").SourceColumn = "ParameterString"
-                .Add("@FileFormat", OleDbType.Integer)
+                .Add("@FileFormat", OdbcType.Int)
                 .Item("@FileFormat").SourceColumn = "FileFormat"
-                .Add("@ExternalDataFile", OleDbType.LongVarWChar)
+                .Add("@ExternalDataFile", OdbcType.NText)
                 .Item("@ExternalDataFile").SourceColumn = "ExternalDataFile"
 
             End With
@@ -382,19 +382,19 @@ Public Class CRequest
 		End Try
 	End Sub
 
-	Private Function GetUpdateCommand() As OleDbCommand
+	Private Function GetUpdateCommand() As OdbcCommand
 
 		'Create the comannd object
-        updateCommand = New OleDbCommand("Update request SET Status = @Status, Outputfile = @Outputfile WHERE id = @ID and status=@OldStatus", New OleDbConnection(GConfig.SVDConnectionString))
+        updateCommand = New OdbcCommand("Update request SET Status = ?, Outputfile = ? WHERE id = ? and status=?", New OdbcConnection(GConfig.SVDConnectionString))
 
         With updateCommand
             .CommandType = CommandType.Text
-            Dim pCollection As OleDbParameterCollection = updateCommand.Parameters
+            Dim pCollection As OdbcParameterCollection = updateCommand.Parameters
 
-            pCollection.Add(New OleDbParameter("@Status", OleDbType.Integer))
-            pCollection.Add(New OleDbParameter("@Outputfile", OleDbType.VarChar))
-            pCollection.Add(New OleDbParameter("@ID", OleDbType.Integer))
-            pCollection.Add(New OleDbParameter("@OldStatus", OleDbType.Integer))
+            pCollection.Add(New OdbcParameter("@Status", OdbcType.Int))
+            pCollection.Add(New OdbcParameter("@Outputfile", OdbcType.VarChar))
+            pCollection.Add(New OdbcParameter("@ID", OdbcType.Int))
+            pCollection.Add(New OdbcParameter("@OldStatus", OdbcType.Int))
 
             pCollection.Item("@Status").SourceColumn = "Status"
             pCollection.Item("@Status").SourceVersion = DataRowVersion.Current
@@ -412,15 +412,15 @@ Public Class CRequest
 
 
 	'Browsing functions
-	Private Function CastMe() As Object Implements FENVELIN.IBrowsable.CastMe
+	Private Function CastMe() As Object Implements IBrowsable.CastMe
 	End Function
 
-	Private ReadOnly Property Children() As FENVELIN.IBrowsable Implements FENVELIN.IBrowsable.Children
+	Private ReadOnly Property Children() As IBrowsable Implements IBrowsable.Children
 		Get
 		End Get
 	End Property
 
-	Private ReadOnly Property EOF() As Boolean Implements FENVELIN.IBrowsable.EOF
+	Private ReadOnly Property EOF() As Boolean Implements IBrowsable.EOF
 		Get
 			If miCurrRow = dvData.Count Then
 				EOF = True
@@ -430,45 +430,45 @@ Public Class CRequest
 		End Get
 	End Property
 
-	Private ReadOnly Property ID() As Integer Implements FENVELIN.IBrowsable.ID
+	Private ReadOnly Property ID() As Integer Implements IBrowsable.ID
 		Get
 			Return dvData(miCurrRow)("id")
 		End Get
 	End Property
 
-	Private Sub MoveFirst() Implements FENVELIN.IBrowsable.MoveFirst
+	Private Sub MoveFirst() Implements IBrowsable.MoveFirst
 		miCurrRow = 0
 	End Sub
 
-	Private Sub MoveLast() Implements FENVELIN.IBrowsable.MoveLast
+	Private Sub MoveLast() Implements IBrowsable.MoveLast
 		miCurrRow = dvData.Count - 1
 	End Sub
 
-	Private Sub MoveNext() Implements FENVELIN.IBrowsable.MoveNext
+	Private Sub MoveNext() Implements IBrowsable.MoveNext
 		miCurrRow += 1
 	End Sub
 
-	Private Sub MovePrevious() Implements FENVELIN.IBrowsable.MovePrevious
+	Private Sub MovePrevious() Implements IBrowsable.MovePrevious
 		miCurrRow -= 1
 	End Sub
 
-    Private ReadOnly Property Name() As String Implements FENVELIN.IBrowsable.Name
+    Private ReadOnly Property Name() As String Implements IBrowsable.Name
         Get
             Return dvData(miCurrRow)("Name")
         End Get
     End Property
 
-	Private Property Parent() As FENVELIN.IBrowsable Implements FENVELIN.IBrowsable.Parent
+	Private Property Parent() As IBrowsable Implements IBrowsable.Parent
 		Get
 		End Get
-		Set(ByVal Value As FENVELIN.IBrowsable)
+		Set(ByVal Value As IBrowsable)
 		End Set
 	End Property
 
 
-	Private Sub Refresh() Implements FENVELIN.IBrowsable.Refresh
+	Private Sub Refresh() Implements IBrowsable.Refresh
 
-		daDataAdapter = New OleDbDataAdapter
+		daDataAdapter = New OdbcDataAdapter
 		If Not dvData Is Nothing Then
 			dvData.Dispose()
 			dvData = Nothing
@@ -501,7 +501,7 @@ Public Class CRequest
 
 	End Sub
 
-	Private Function SSeek(ByVal ID As Long) As Boolean Implements FENVELIN.IBrowsable.SSeek
+	Private Function SSeek(ByVal ID As Long) As Boolean Implements IBrowsable.SSeek
 	End Function
 
     Public Sub GetRequestsByUser(ByVal strUserName As String, ByVal strPassword As String)
@@ -584,12 +584,12 @@ Public Class CRequest
         End Get
     End Property
 
-    Private ReadOnly Property raw_data() As System.Data.DataRowView Implements FENVELIN.IBrowsable.raw_data
+    Private ReadOnly Property raw_data() As System.Data.DataRowView Implements IBrowsable.raw_data
         Get
             raw_data = dvData(miCurrRow)
         End Get
     End Property
-    Private ReadOnly Property NoData() As Boolean Implements FENVELIN.IBrowsable.NoData
+    Private ReadOnly Property NoData() As Boolean Implements IBrowsable.NoData
         Get
             'youre bof you have no data
             Return IIf(dvData.Count = 0, True, False)

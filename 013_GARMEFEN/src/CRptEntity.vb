@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 
 ''' <summary>
 ''' Browsable list of report_entity rows, optionally limited to one entity group (the parent) and
@@ -14,7 +14,7 @@ Friend Class CRptEntity
     Implements IBrowsable
 
     'local variable(s) to hold property value(s)
-    Private daDataAdapter As OleDb.OleDbDataAdapter 'data adapter used to update data source
+    Private daDataAdapter As Odbc.OdbcDataAdapter 'data adapter used to update data source
     Private dsDataSet As DataSet 'dataset used for updates
     Private dvData As DataView 'dataview used for traversal, searching and sorting
     ''' <summary>
@@ -26,9 +26,9 @@ Friend Class CRptEntity
     Private moParent As IBrowsable 'reference to parent object
     Private mstrFilter As String ' current filter
     Private miReportID As Integer
-    Private loadCommand As System.Data.OleDb.OleDbCommand
+    Private loadCommand As System.Data.Odbc.OdbcCommand
 
-    Private lookupCommand As OleDbCommand
+    Private lookupCommand As OdbcCommand
     Public Enum eAggregators
         eNone = 0
         eMax = 1
@@ -146,7 +146,7 @@ Friend Class CRptEntity
         Dim lstrFilter As String
         '--------------------------------------------------------------/
 
-        daDataAdapter = New OleDb.OleDbDataAdapter() 'instantiate a new data adapater
+        daDataAdapter = New Odbc.OdbcDataAdapter() 'instantiate a new data adapater
         If Not dvData Is Nothing Then 'already have a data view, so just dispose
             dvData.Dispose() 'dispose of a reference to the dataview
             dvData = Nothing 'declare it nothing
@@ -358,7 +358,7 @@ Friend Class CRptEntity
     ''' report_entity_type_id = 3 AND report_id=12. UNION ALL then adds the group-3 entities of
     ''' every report listed as a union sub-report of report 12.
     ''' </summary>
-    Private Function GetLoadCommand() As OleDbCommand
+    Private Function GetLoadCommand() As OdbcCommand
         ' produce the SQL for the command
         Dim lsSQL As String
 
@@ -395,10 +395,10 @@ Friend Class CRptEntity
         End If
         ' In a UNION the ORDER BY applies to the combined result, so sub-report rows sort under
         ' their own report_id.
-        lsSQL = lsSQL & "ORDER BY re.report_id, re.report_entity_type_id, re.sequence_id" & vbCrLf
+        lsSQL = lsSQL & "ORDER BY report_id, report_entity_type_id, sequence_id" & vbCrLf
         lsSQL = lsSQL & ";" & vbCrLf
         'create the command object
-        loadCommand = New OleDbCommand(lsSQL, New OleDbConnection(GConfig.SVDConnectionString))
+        loadCommand = New OdbcCommand(lsSQL, New OdbcConnection(GConfig.SVDConnectionString))
         loadCommand.CommandType = CommandType.Text
 
         GetLoadCommand = loadCommand

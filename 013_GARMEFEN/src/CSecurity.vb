@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports System.Data.Odbc
 Imports System.Data.SqlClient
 Public Class CSecurity
     Inherits IPassesInConnectionString
@@ -14,12 +14,12 @@ Public Class CSecurity
 
     Public Function CheckUserExists(ByVal strusername As String, ByVal strpassword As String, ByRef strMsg As String) As Boolean
 
-        Dim oCmd As OleDbCommand
-        Dim odRead As OleDbDataReader
+        Dim oCmd As OdbcCommand
+        Dim odRead As OdbcDataReader
         Dim intCount As Integer
 
 
-        oCmd = New OleDbCommand("Select name, id, pswd from accesor where name = ?", New OleDbConnection(GConfig.SVDConnectionString))
+        oCmd = New OdbcCommand("Select name, id, pswd from accesor where name = ?", New OdbcConnection(GConfig.SVDConnectionString))
         oCmd.Parameters.AddWithValue("@name", If(strusername, ""))
         mlngLoginID = 0
 
@@ -55,10 +55,10 @@ Public Class CSecurity
     End Function
 
     Public Function CheckSecurityOn() As Boolean
-        Dim oCmd As OleDbCommand
+        Dim oCmd As OdbcCommand
         Dim intCount As Integer
 
-        oCmd = New OleDbCommand("Select security_on from master", New OleDbConnection(GConfig.SVDConnectionString))
+        oCmd = New OdbcCommand("Select security_on from master", New OdbcConnection(GConfig.SVDConnectionString))
         oCmd.Connection.Open()
         intCount = oCmd.ExecuteScalar
 

@@ -4,7 +4,7 @@ Imports FENVELIN
 
 #Region "System Variables"
 
-Public Class CSystemVariable
+<System.Runtime.InteropServices.ProgId("PLPLUGD.CSystemVariable")> Public Class CSystemVariable
 
   ' PURPOSE : To provide a collection of system variables, which can be accessed
   '           using an eval code @VARIABLENAME@ , and return the value of that

@@ -393,7 +393,7 @@ Public Class CSAASSubscriptionUsage
 #Region "Constructors"
     Public Sub New()
         ' Each instance is one record of a subscription being used on a given date.
-        MyBase.New("saas_customer_report_subs_usage ", "id", "ID", New CSAASDB("").ConnectionString, True)
+        MyBase.New("saas_customer_report_subs_usage", "id", "ID", New CSAASDB("").ConnectionString, True)
     End Sub
 #End Region
 

@@ -138,9 +138,9 @@ Module modAdmin
 	Public Function OverRideWrapperForAggs(ByVal Wrapper As String, ByVal AggType As CRptEntity.eAggregators) As String
 		Dim lAggs() As Integer
 		ReDim lAggs(2)
-		lAggs(0) = CRptEntity.eAggregators.raAvg
-		lAggs(1) = CRptEntity.eAggregators.raSum
-		lAggs(2) = CRptEntity.eAggregators.raNone
+		lAggs(0) = CRptEntity.eAggregators.eAvg
+		lAggs(1) = CRptEntity.eAggregators.eSum
+		lAggs(2) = CRptEntity.eAggregators.eNone
 		If modCommonExtensions.IsIn(lAggs, AggType) Then
 			OverRideWrapperForAggs = Wrapper
 		Else

@@ -1,6 +1,31 @@
 Module modCommonExtensions
 
-    Private Declare Ansi Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    ''' <summary>
+    ''' Reads one setting the way the Windows profile call does (the call itself is not to be had
+    ''' here): sections and names match without case, values are trimmed, a missing file, section
+    ''' or name gives lpDefault, and at most nSize - 1 characters are copied. Returns their count.
+    ''' </summary>
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Dim strValue As String = lpDefault
+        Dim blnInSection As Boolean
+        If System.IO.File.Exists(lpFileName) Then
+            For Each strLine As String In System.IO.File.ReadAllLines(lpFileName, System.Text.Encoding.Default)
+                strLine = strLine.Trim()
+                If strLine.StartsWith("[") And strLine.EndsWith("]") Then
+                    blnInSection = String.Compare(strLine.Substring(1, strLine.Length - 2).Trim(), lpApplicationName, True) = 0
+                ElseIf blnInSection And strLine.IndexOf("=") > 0 And Not strLine.StartsWith(";") Then
+                    If String.Compare(strLine.Substring(0, strLine.IndexOf("=")).Trim(), lpKeyName, True) = 0 Then
+                        strValue = strLine.Substring(strLine.IndexOf("=") + 1).Trim()
+                        Exit For
+                    End If
+                End If
+            Next
+        End If
+        If strValue.Length > nSize - 1 Then strValue = strValue.Substring(0, nSize - 1)
+        lpReturnedString.Length = 0
+        lpReturnedString.Append(strValue)
+        Return strValue.Length
+    End Function
 
 #Region "Common Functions"
     ''' <summary>
@@ -45,6 +70,11 @@ Module modCommonExtensions
                 Exit Function
             End If
         Next
+    End Function
+
+    Public Function LikeOperator(ByVal Value As String, ByVal Pattern As String) As Boolean
+        'checks a value against a pattern with the wildcards of Like (* ? # [list])
+        LikeOperator = Value Like Pattern
     End Function
 
     Public Function DoesFileExist(ByVal strName As String, Optional ByVal blnThrowException As Boolean = False) As Boolean

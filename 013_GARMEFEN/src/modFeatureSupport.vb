@@ -29,6 +29,14 @@ Module modFeatureSupport
     Public Const F_CON_TYP_SUPPORT_FLAGS As Long = 16
     Public Const F_CON_USE_DATE_TIME_FORMAT As Long = 17
     ''' <summary>
+    ''' The features the report code asks for by name: union reports are told by the consolidator
+    ''' column, and typed filter values by the filt_type column.
+    ''' </summary>
+    Public Enum enumFeatures
+        UnionReports = F_REP_CONSOLIDATOR
+        Use_IsCorrectType = F_REPENT_FILT_TYPE
+    End Enum
+    ''' <summary>
     ''' One cached state per feature. These start at 0, which is eUninitialised, so each feature is
     ''' queried on its first use.
     ''' </summary>
@@ -354,10 +362,12 @@ Module modFeatureSupport
     ''' the adapter members are late-bound.
     ''' </summary>
     Private Function GetDataValue(ByVal strSQL As String)
-        Dim cmdAny As System.Data.OleDb.OleDbCommand
+        Dim cmdAny As System.Data.Odbc.OdbcCommand
         Dim daAny As Object
-        daAny = New System.Data.OleDb.OleDbDataAdapter
-        cmdAny = New System.Data.OleDb.OleDbCommand(strSQL, New System.Data.OleDb.OleDbConnection(GConfig.SVDConnectionString))
+        daAny = New System.Data.Odbc.OdbcDataAdapter
+        ' MariaDB has no TOP; the probe needs only the column, so any first row will do.
+        strSQL = Replace(strSQL, "SELECT TOP 1 ", "SELECT ")
+        cmdAny = New System.Data.Odbc.OdbcCommand(strSQL, New System.Data.Odbc.OdbcConnection(GConfig.SVDConnectionString))
         cmdAny.CommandType = CommandType.Text
         With daAny
             .SelectCommand = cmdAny

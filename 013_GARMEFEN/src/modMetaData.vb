@@ -31,7 +31,7 @@ Public Module modMetaData
 
         ' The connection is not opened here. Fill opens and closes it, and the Finally block
         ' disposes it.
-        Dim Cmd As New OleDb.OleDbCommand(strSQL, New OleDb.OleDbConnection(modAdmin.GConfig.SVDConnectionString))
+        Dim Cmd As New Odbc.OdbcCommand(strSQL, New Odbc.OdbcConnection(modAdmin.GConfig.SVDConnectionString))
         Cmd.CommandType = CommandType.Text
 
         If oRs IsNot Nothing Then
@@ -39,7 +39,7 @@ Public Module modMetaData
             oRs = Nothing
         End If
 
-        Dim da As New OleDb.OleDbDataAdapter
+        Dim da As New Odbc.OdbcDataAdapter
 
         With da
             Try
@@ -169,10 +169,10 @@ Public Module modMetaData
                           "AND report_entity.report_entity_type_id IN (2,3,4,5,7,8) " & vbCrLf
 
         strSQL = strSQL & "ORDER BY report_entity.sequence_id "
-        Dim Cmd As New OleDb.OleDbCommand(strSQL, New OleDb.OleDbConnection(modAdmin.GConfig.SVDConnectionString))
+        Dim Cmd As New Odbc.OdbcCommand(strSQL, New Odbc.OdbcConnection(modAdmin.GConfig.SVDConnectionString))
         Cmd.CommandType = CommandType.Text
 
-        Dim da As New OleDb.OleDbDataAdapter
+        Dim da As New Odbc.OdbcDataAdapter
 
         If rsExpr IsNot Nothing Then
             rsExpr.Dispose()

@@ -353,7 +353,10 @@ Public Class SecurityManager
     ''' </summary>
     Private Function GetConnectionString() As String
         Dim retval As String = ""
-        If Not String.IsNullOrEmpty(gStrRepositoryPath) Then
+        If Not String.IsNullOrEmpty(gStrRepositoryPath) AndAlso gStrRepositoryPath.Contains("=") Then
+            ' A repository given by its connection string, as where no Jet file database can be had.
+            retval = gStrRepositoryPath
+        ElseIf Not String.IsNullOrEmpty(gStrRepositoryPath) Then
             retval = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & gStrRepositoryPath & ";Jet OLEDB:Database Password=<database-password>;"
         Else
             Throw New Exception("Repository Path Not Set")

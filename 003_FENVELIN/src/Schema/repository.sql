@@ -249,7 +249,7 @@ CREATE TABLE report (
   sys_module VARCHAR(255),
   system_code VARCHAR(255),
   report_code VARCHAR(255),
-  show_in_pastel SMALLINT,
+  show_in_pastel INT,
   access_level INT,
   udf_int_1 INT,
   udf_int_2 INT,
@@ -831,3 +831,40 @@ CREATE FUNCTION CLNG(v TEXT) RETURNS BIGINT RETURN CAST(v AS SIGNED);
 
 -- The repository's one settings row.
 INSERT INTO master (id, name, security_on) VALUES (1, 'Repository', 0);
+
+-- SaaS lookup tables of the business objects (GARMEFEN).
+CREATE TABLE saas_country (
+  id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  name VARCHAR(255)
+);
+
+CREATE TABLE saas_paymentprocessor (
+  id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  name VARCHAR(255)
+);
+
+CREATE TABLE saas_paymentstatus (
+  id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  name VARCHAR(255)
+);
+
+CREATE TABLE saas_purchasemethod (
+  id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  name VARCHAR(255)
+);
+
+CREATE TABLE saas_productprice (
+  id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
+  fk_product_id INT,
+  fk_currencymaster_id INT,
+  fk_currency_id INT,
+  fk_country_id INT,
+  fk_subscription_unit_id INT,
+  fk_subscription_type_id INT,
+  price DOUBLE,
+  effective_date DATETIME,
+  dt_stamp DATETIME
+);
+
+-- A queued request waits (status 0) until the request server takes it.
+ALTER TABLE request ALTER status SET DEFAULT 0;
