@@ -15,12 +15,20 @@ Public Class CINIFile
 #Region "API - Imports"
 
     ''' <summary>
-    ''' ANSI call. It returns the number of characters copied, not counting the terminator, and
-    ''' truncates values longer than the buffer.
+    ''' As the Windows profile call (not to be had here), read by GARMEFEN's settings reader. It
+    ''' returns the number of characters copied, not counting the terminator, and truncates values
+    ''' longer than the buffer.
     ''' </summary>
-    Private Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, _
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, _
                     ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, _
                     ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Dim objSettings As New GARMEFEN.CControl(lpFileName)
+        Dim strValue As String = objSettings(lpKeyName, lpApplicationName)
+        If strValue = "" Then strValue = lpDefault
+        If strValue.Length > nSize - 1 Then strValue = strValue.Substring(0, nSize - 1)
+        lpReturnedString.Append(strValue)
+        Return strValue.Length
+    End Function
     Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Long
 
 #End Region

@@ -3,7 +3,8 @@ Public Module AppPath
         Dim strPath As String
 
         strPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        strPath = strPath.Replace("file:\", "")
+        ' CodeBase is a file URI: "file:\C:\..." on Windows, "file:/..." under Mono.
+        strPath = strPath.Replace("file:\", "").Replace("file:", "")
 
         Return strPath
     End Function
@@ -38,6 +39,19 @@ Public Module AppPath
 
         Return strReversedString
 
+    End Function
+
+    ''' <summary>
+    ''' The connection string of the repository whose file is given. Where no Jet engine is to be had,
+    ''' the repository is a database on a server and its file (evdavia.svd) holds that database's
+    ''' connection string as text; a Jet database file is reached through JetConnectionString.
+    ''' </summary>
+    Public Function RepositoryConnectionString(ByVal RepositoryFile As String, ByVal JetConnectionString As String) As String
+        If System.IO.File.Exists(RepositoryFile) Then
+            Dim strText As String = System.IO.File.ReadAllText(RepositoryFile).Trim()
+            If strText.IndexOf(ChrW(0)) < 0 Then Return strText
+        End If
+        Return JetConnectionString
     End Function
 
 End Module

@@ -81,7 +81,7 @@ Public Class Integrator
     ''' DLL relative to that folder, and [Main] LoaderClass names the type to create in it. A
     ''' missing INI, a blank setting or a missing DLL each throw before anything is loaded.
     ''' </summary>
-    Public Sub LoadLicenseIntegrationLibrary()
+    Public Sub LoadLicenseIntegrationLibrary() Implements ISDKIntegrator.LoadLicenseIntegrationLibrary
         Dim strLoaderIniFile As String
         Dim strLoaderClass As String
         Dim strLoaderFile As String
@@ -96,10 +96,10 @@ Public Class Integrator
 
         If System.IO.File.Exists(strLoaderIniFile) Then
             Dim objConfig As New CINIFile(strLoaderIniFile)
-            strLoaderFile = objConfig.Item("Loader", "Main", "")
+            strLoaderFile = objConfig.Setting("Loader", "Main", "")
             strActualLoaderFile = AppPath.getExecutingPath & "\" & strLoaderFile
 
-            strLoaderClass = objConfig.Item("LoaderClass", "Main", "")
+            strLoaderClass = objConfig.Setting("LoaderClass", "Main", "")
 
             If strLoaderFile <= "" Then
                 Throw New Exception("The Loader setting  has not been set in the [Main] section of the file " & strLoaderIniFile)
@@ -124,7 +124,7 @@ Public Class Integrator
     ''' CreateInstance returns Nothing only when the class name is not found. A class that does not
     ''' implement IIntegrator throws InvalidCastException from CType instead of the message below.
     ''' </summary>
-    Public Sub LoadLicenseIntegrationLibrary(ByVal AssemblyName As String, ByVal IntegrationClassName As String)
+    Public Sub LoadLicenseIntegrationLibrary(ByVal AssemblyName As String, ByVal IntegrationClassName As String) Implements ISDKIntegrator.LoadLicenseIntegrationLibrary
         objLicensorAssembly = Assembly.LoadFrom(AssemblyName)
         ' Keeps the trailing backslash. For example, "C:\App\Lic.dll" gives "C:\App\", unlike the
         ' folder stored by the other overloads, which has none.
@@ -166,10 +166,10 @@ Public Class Integrator
 
         If System.IO.File.Exists(strLoaderIniFile) Then
             Dim objConfig As New CINIFile(strLoaderIniFile)
-            strLoaderFile = objConfig.Item("Loader", "Main", "")
+            strLoaderFile = objConfig.Setting("Loader", "Main", "")
             strActualLoaderFile = LoadPath & "\" & strLoaderFile
 
-            strLoaderClass = objConfig.Item("LoaderClass", "Main", "")
+            strLoaderClass = objConfig.Setting("LoaderClass", "Main", "")
 
             If strLoaderFile <= "" Then
                 Throw New Exception("The Loader setting  has not been set in the [Main] section of the file " & strLoaderIniFile)
@@ -416,7 +416,7 @@ Public Class Integrator
 
         ' The security store is the file evdavia.svd in the repository folder returned by the
         ' licensor.
-        objSecMan = New SecurityManager(Specifics.Repository.Path & "\evdavia.svd")
+        objSecMan = New SecurityManager(RepositoryConnectionString(Specifics.Repository.Path & "\evdavia.svd", Specifics.Repository.Path & "\evdavia.svd"))
 
         ' An empty TenantCode skips tenant creation and is passed on unchanged to the store calls.
         If Not String.IsNullOrEmpty(TenantCode) Then
@@ -450,7 +450,7 @@ Public Class Integrator
     ''' with each part supplied by the licensor. A missing or non-numeric value gives -1. CLng
     ''' rounds halves to even, so "12.5" gives 12.
     ''' </summary>
-    Public Function TrialDaysRemaining() As Long
+    Public Function TrialDaysRemaining() As Long Implements ISDKIntegrator.TrialDaysRemaining
         Dim strViewResult As String = RegValue(Microsoft.Win32.RegistryHive.CurrentUser, "SOFTWARE\" & Specifics.Licensing.IntegrationPartner & "\" & Specifics.WhiteLabelling.ProductName & "\Version " & Specifics.WhiteLabelling.IntegratedProductVersion, "TrialDays")
         If IsNumeric(strViewResult) Then
             Return CLng(strViewResult)

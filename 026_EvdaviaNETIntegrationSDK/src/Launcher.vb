@@ -345,7 +345,7 @@ Public Class Launcher
 
             ' Each argument is wrapped in quotes, so a repository path with spaces stays a
             ' single argument.
-            Dim strConsoleParams As String = """-REPOS=" & Parent.Specifics.Repository.Path & "\evdavia.svd"""
+            Dim strConsoleParams As String = """-REPOS=" & RepositoryConnectionString(Parent.Specifics.Repository.Path & "\evdavia.svd", Parent.Specifics.Repository.Path & "\evdavia.svd") & """"
 
             strConsoleParams &= " ""-APP=BICORE"""
             If Parent.TenantCode > "" Then
@@ -384,7 +384,7 @@ Public Class Launcher
     Public Function LaunchTenantViewer() As Integer Implements ILauncher.LaunchTenantViewer
         If Parent.Specifics.FeautrueSupport.Tenanting Then
 
-            Dim strConsoleParams As String = """-REPOS=" & Parent.Specifics.Repository.Path & "\evdavia.svd"""
+            Dim strConsoleParams As String = """-REPOS=" & RepositoryConnectionString(Parent.Specifics.Repository.Path & "\evdavia.svd", Parent.Specifics.Repository.Path & "\evdavia.svd") & """"
 
             strConsoleParams &= " ""-APP=BICORE"""
             If Parent.TenantCode > "" Then
@@ -424,7 +424,7 @@ Public Class Launcher
                     "Data Source=" & Parent.Specifics.Repository.Path & "\evdavia.svd;" & _
                     "Jet OLEDB:Database Password=@@SVD_PASSWORD@@;"
         strReturn = strReturn.Replace("@@SVD_PASSWORD@@", "<SVD_PASSWORD>")
-        Return strReturn
+        Return RepositoryConnectionString(Parent.Specifics.Repository.Path & "\evdavia.svd", strReturn)
     End Function
 
     Friend Sub DumpResources(ByVal LangCode As String)

@@ -8,6 +8,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
 using FENVELIN;
+using IRepository = Evdavia.NET.Interfaces.IRepository;
 
 namespace Evdavia.NET
 {
@@ -371,7 +372,9 @@ namespace Evdavia.NET
             strParamCmd = strParams;
             strReportName = base.Name + "_" + System.DateTime.Now.ToString("yyyyMMdd_hh_mm_ss_fff");
 
-            return InsertRequest(ConnectionString, iReportID, strReportName, System.DateTime.Now.ToString(), System.DateTime.Now.ToString(), strUserName, strPassword, iFileFormat, strParamCmd, strExternalDataFile, tenantID);
+            // ISO order, which every database reads whatever the language of this machine.
+            string strNow = System.DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss");
+            return InsertRequest(ConnectionString, iReportID, strReportName, strNow, strNow, strUserName, strPassword, iFileFormat, strParamCmd, strExternalDataFile, tenantID);
         }
 
         #endregion Public Methods

@@ -8,6 +8,7 @@ using Evdavia.NET.Interfaces;
 using Evdavia.NET.Types;
 using Evdavia.NET.Integration.SDK;
 using Evdavia.NET.Integration.Interfaces;
+using IRepository = Evdavia.NET.Interfaces.IRepository;
 
 namespace Evdavia.NET
 {
@@ -202,7 +203,8 @@ namespace Evdavia.NET
             get
             {
                 Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus._All_, (this.User), null);
+                // A status below 0 lists the requests of every status.
+                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, (eRequestStatus)(-1), (this.User), null);
                 return Requests;
             }
         }
@@ -212,7 +214,7 @@ namespace Evdavia.NET
             get
             {
                 Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.Pending, (this.User), null);
+                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eWaiting, (this.User), null);
                 return Requests;
             }
         }
@@ -222,7 +224,7 @@ namespace Evdavia.NET
             get
             {
                 Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.Shelled, (this.User), null);
+                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eShelled, (this.User), null);
                 return Requests;
             }
         }
@@ -232,7 +234,7 @@ namespace Evdavia.NET
             get
             {
                 Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.Pending, (this.User), null);
+                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eWaiting, (this.User), null);
                 return Requests;
             }
         }
@@ -264,7 +266,7 @@ namespace Evdavia.NET
         public RequestCollection RunningRequests()
         {
             Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-            RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.Pending, (this.User), null);
+            RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eWaiting, (this.User), null);
             return Requests;
         }
 

@@ -1,10 +1,7 @@
-using Evdavia.NET.Internal;
 using Evdavia.NET.Interfaces;
 using FENVELIN;
-using ALError;
 using Evdavia.NET.Metabase;
 using Evdavia.NET.InternalConnectivity;
-using Evdavia.NET.InternalRepository;
 
 
 namespace Evdavia.NET

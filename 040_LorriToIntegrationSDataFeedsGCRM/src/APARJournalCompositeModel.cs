@@ -15,7 +15,7 @@ using LorriTo.DataTypes;
 using LorriTo.Common;
 using Simply.SData.Utility;
 using Simply.Domain.Utility;
-using Simply.SData.Utility.SDataSyncInfo;
+using static Simply.SData.Utility.SDataSyncInfo;
 using LorriTo.DataAccess;
 using Simply.Domain.Journals.APARJournals.APARSupport;
 

@@ -1,6 +1,6 @@
 using System;
 using Simply.Domain.Ledgers.CustomerLedger;
-using LorriTo.SData.Feeds.GCRM;
+using LorriTo.Integration.SData.Feeds.GCRM;
 using Simply.SData.Utility;
 using Sage.Common.Syndication;
 using Simply.Domain.Ledgers;

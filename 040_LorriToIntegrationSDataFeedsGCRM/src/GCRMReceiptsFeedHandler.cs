@@ -1,6 +1,5 @@
 using System;
 using System.Text;
-using LorriTo.Integration.Utility;
 using Sage.Common.Syndication;
 using Sage.Integration.Messaging.Model;
 using LorriTo.Domain.Entities;
@@ -100,7 +99,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         if (!string.IsNullOrEmpty(receiptTypeFeedEntry.reference2))
           receiptNumber = receiptTypeFeedEntry.reference2.Substring(0, Math.Min(receiptTypeFeedEntry.reference2.Length, 20));
         string richText = string.Format(SimplyLanguage.Instance.GetString("NET_BBIntegration", "NOT_FOUND_DETAIL"), (object) SimplyLanguage.Instance.GetString("NET_BBIntegration", "SYNC_TYPE_CUSTOMER"));
-        throw new SDataDependencyNotFoundException(receiptNumber, richText, SDataSyncInfo.SDataType.Error);
+        throw new SDataDependencyNotFoundException(receiptNumber, richText, SDataSyncInfo.SDataType.Unknown);
       }
       GCRMSalesInvoiceFeedHandler invoiceFeedHandler = new GCRMSalesInvoiceFeedHandler();
       SalesInvoiceCompositeModel invoiceComposite = receiptTypeFeedEntry.originatorDocument.Length > 0 ? (SalesInvoiceCompositeModel) invoiceFeedHandler.FindLocalResourceByUUID((FeedEntry) receiptTypeFeedEntry.originatorDocument[0]) : (SalesInvoiceCompositeModel) null;
@@ -110,11 +109,11 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         if (!string.IsNullOrEmpty(receiptTypeFeedEntry.reference2))
           receiptNumber = receiptTypeFeedEntry.reference2.Substring(0, Math.Min(receiptTypeFeedEntry.reference2.Length, 20));
         string richText = string.Format(SimplyLanguage.Instance.GetString("NET_BBIntegration", "NOT_FOUND_DETAIL"), (object) SimplyLanguage.Instance.GetString("NET_BBIntegration", "SYNC_TYPE_INVOICE"));
-        throw new SDataDependencyNotFoundException(receiptNumber, richText, SDataSyncInfo.SDataType.Error);
+        throw new SDataDependencyNotFoundException(receiptNumber, richText, SDataSyncInfo.SDataType.Unknown);
       }
       try
       {
-        return new Simply.DataAccess.Custom.SDataDataService().GetReceiptHeaderIdFromNameAndRcptNumber(accountCompositeModel.Model.Ledger.ID, receiptTypeFeedEntry.Key);
+        return new LorriTo.DataAccess.Custom.SDataDataService().GetReceiptHeaderIdFromNameAndRcptNumber(accountCompositeModel.Model.Ledger.ID, receiptTypeFeedEntry.Key);
       }
       catch (Exception error)
       {

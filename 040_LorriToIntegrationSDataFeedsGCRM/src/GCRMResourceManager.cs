@@ -11,13 +11,13 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
     {
       switch (abstractResourceKind)
       {
-        case AbstractResourceKind.TradingAccounts:
+        case AbstractResourceKind.Customer:
           return (IFeedHandler) new GCRMTradingAccountFeedHandler();
-        case AbstractResourceKind.SalesInvoices:
+        case AbstractResourceKind.SalesInvoice:
           return (IFeedHandler) new GCRMSalesInvoiceFeedHandler();
-        case AbstractResourceKind.Receipts:
+        case AbstractResourceKind.Receipt:
           return (IFeedHandler) new GCRMReceiptsFeedHandler();
-        case AbstractResourceKind.TaxClasses:
+        case AbstractResourceKind.Tax:
           return (IFeedHandler) new GCRMTaxFeedHandler();
         default:
           throw new ArgumentException("Invalid ResourceKind.");

@@ -177,7 +177,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 				string type = SimplyLanguage.Instance.GetString("NET_BBIntegration", "SYNC_TYPE_CUSTOMER");
 				//Raise error
 				string errorMessage = string.Format(SimplyLanguage.Instance.GetString("NET_BBIntegration", "NOT_FOUND_DETAIL"), type);
-				throw new SDataDependencyNotFoundException(invRef, errorMessage, SDataSyncInfo.SDataType.Journal);
+				throw new SDataDependencyNotFoundException(invRef, errorMessage, SDataSyncInfo.SDataType.Invoice);
 			}
 
 			int resID = 0;

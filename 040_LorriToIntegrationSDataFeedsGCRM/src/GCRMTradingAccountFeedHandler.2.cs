@@ -5,7 +5,6 @@ using Simply.Domain;
 using Simply.Domain.Utility;
 using Simply.Domain.Journals;
 using Simply.Domain.Ledgers.CustomerLedger;
-using Simply.Domain.Ledgers.SupplierLedger;
 using Sage.Common.Syndication;
 using Sage.Integration.Messaging.Model;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections;

@@ -1,9 +1,5 @@
 using Sage.Common.Syndication;
 using Sage.DALRONO.RALNONO.Framework;
-using CyveVo.Domain;
-using CyveVo.SData.Feeds;
-using CyveVo.SData.Utility;
-using Sage.Integration.Server.Model;
 
 namespace LorriTo.Integration.SData.Feeds.GCRM
 {

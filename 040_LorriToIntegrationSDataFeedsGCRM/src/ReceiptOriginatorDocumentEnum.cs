@@ -2,7 +2,7 @@ using System.Xml.Serialization;
 
 namespace LorriTo.Integration.SData.Feeds.GCRM
 {
-    [XmlTypeAttribute(Namespace = "http://schemas.sage.com/crmErp/2008")]
+    [XmlTypeAttribute(Namespace = "http://schemas.crmerp.example/crmErp/2008")]
     public enum ReceiptOriginatorDocumentEnum
 	{
         salesInvoice,

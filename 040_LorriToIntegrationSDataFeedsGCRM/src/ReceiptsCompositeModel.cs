@@ -12,7 +12,7 @@ using LorriTo.Common;
 using LorriTo.DataAccess;
 using Simply.SData.Utility;
 using Simply.Domain.Utility;
-using Simply.SData.Utility.SDataSyncInfo;
+using static Simply.SData.Utility.SDataSyncInfo;
 
 namespace LorriTo.Integration.SData.Feeds.GCRM
 {
@@ -52,7 +52,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         {
             get
             {
-                return SDataSyncInfo.SDataType.ReceiptsType;
+                return SDataSyncInfo.SDataType.Receipt;
             }
         }
 
@@ -176,7 +176,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         }
         public override SDataSyncInfo.SDataType GetRecordType()
         {
-            return SDataSyncInfo.SDataType.ReceiptsType;
+            return SDataSyncInfo.SDataType.Receipt;
         }
 
 

@@ -15,14 +15,12 @@ using LorriTo.Domain.Entities.Collections;
 using LorriTo.Domain.Entities.Support;
 using LorriTo.DataAccess.Support;
 using LorriTo.DataAccess.EntityFilters;
-using LorriTo.Domain.Ledgers.CustomerLedger;
-using LorriTo.SData.Feeds.GCRM;
+using LorriTo.Integration.SData.Feeds.GCRM;
 using Simply.Domain;
 using Simply.Domain.Journals;
 using Simply.Domain.Journals.APARJournals;
 using Simply.Domain.Journals.APARJournals.ARJournals;
 using Simply.Domain.Journals.DataMapping;
-using Simply.Domain.Journals.SQLMapper;
 using Simply.Domain.Ledgers.CustomerLedger;
 using Simply.Domain.Utility;
 using Simply.SData.Utility;
@@ -44,7 +42,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 
         protected override SDataSyncInfo.SDataType SDataType
         {
-            get { return SDataSyncInfo.SDataType.SalesInvoice; }
+            get { return SDataSyncInfo.SDataType.Invoice; }
         }
 
         protected override string BillingBossSyncCurrencyNotOn
@@ -161,7 +159,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
                 {
                     DCTaxTotalLine totalLine = new DCTaxTotalLine();
                     totalLine.TaxAmount = MiscDll.DiscardDecs((double)taxamount.amount, APARLedgerRecord.Currency.DecPlace);
-                    totalLine.TaxAuthID = Simply.Domain.Entities.TaxInfoCache.Instance.GetTaxAuthId(taxamount.name, TaxRevision, true);
+                    totalLine.TaxAuthID = TaxInfoCache.Instance.GetTaxAuthId(taxamount.name, TaxRevision, true);
 
                     // Link taxes by tax authority id, since SIMPLY can accumulate them. 
                     if (taxtotals.ContainsKey(totalLine.TaxAuthID))
@@ -214,7 +212,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 
         public override SDataSyncInfo.SDataType GetRecordType()
         {
-            return SDataSyncInfo.SDataType.SalesInvoice;
+            return SDataSyncInfo.SDataType.Invoice;
         }
 
         protected override APARJournalDiff CreateAPARJournalDiff()

@@ -62,7 +62,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 
         public override SDataSyncInfo.SDataType GetRecordType()
         {
-            return SDataSyncInfo.SDataType.TaxCode;
+            return SDataSyncInfo.SDataType.Tax;
         }
 
         protected override bool SaveModel()

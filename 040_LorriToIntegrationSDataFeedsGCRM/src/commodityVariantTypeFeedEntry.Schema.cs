@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using System.Xml;
 using System.Xml.Serialization;
-using Sage.Common.ComponentModel;
 using Sage.Common.Metadata;
 using Sage.Common.Metadata.Model;
 using Sage.Common.Syndication;
@@ -27,7 +26,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		
 		#region Properties - active
 		private bool _active;
-		[SMEBoolProperty(Label = @"Variant Active Flag", Name = Propertyactive, Namespace = "http://schemas.example/crmErp/2008")]
+		[SMEBoolProperty(Label = @"Variant Active Flag", Name = Propertyactive, Namespace = "http://schemas.crmerp.example/crmErp/2008")]
 		public virtual bool active 
 		{ 
 			get
@@ -43,7 +42,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		
 		#region Properties - reference
 		private string _reference;
-		[SMEMultiLineStringProperty(Label = @"Variant reference", Name = Propertyreference, Namespace = "http://schemas.example/crmErp/2008", DataType = @"string", IsUniqueKey=true)]
+		[SMEMultiLineStringProperty(Label = @"Variant reference", Name = Propertyreference, Namespace = "http://schemas.crmerp.example/crmErp/2008", DataType = @"string", IsUniqueKey=true)]
 		public virtual string reference 
 		{ 
 			get
@@ -59,7 +58,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		
 		#region Properties - reference2
 		private string _reference2;
-		[SMEMultiLineStringProperty(Label = @"Variant Reference2", Name = Propertyreference2, Namespace = "http://schemas.example/crmErp/2008", DataType = @"string")]
+		[SMEMultiLineStringProperty(Label = @"Variant Reference2", Name = Propertyreference2, Namespace = "http://schemas.crmerp.example/crmErp/2008", DataType = @"string")]
 		public virtual string reference2 
 		{ 
 			get
@@ -75,7 +74,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		
 		#region Properties - type
 		private string _type;
-		[SMEMultiLineStringProperty(Label = @"Variant Type", Name = Propertytype, Namespace = "http://schemas.example/crmErp/2008", DataType = @"string")]
+		[SMEMultiLineStringProperty(Label = @"Variant Type", Name = Propertytype, Namespace = "http://schemas.crmerp.example/crmErp/2008", DataType = @"string")]
 		public virtual string type 
 		{ 
 			get
@@ -91,7 +90,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		
 		#region Properties - value
 		private decimal _value;
-		[SMEDecimalProperty(Label = @"Variant Value", Name = Propertyvalue, Namespace = "http://schemas.example/crmErp/2008")]
+		[SMEDecimalProperty(Label = @"Variant Value", Name = Propertyvalue, Namespace = "http://schemas.crmerp.example/crmErp/2008")]
 		public virtual decimal value 
 		{ 
 			get
@@ -108,7 +107,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
 		#region Properties - commodities
 		private commodityTypeFeedEntrySchema[] _commodities;
 		[XmlElement("commodities")]
-		[SMERelationshipProperty(Relationship = RelationshipType.Many, IsCollection = true, Label = @"Variant Commodity", Name = Propertycommodities, Namespace = "http://schemas.example/crmErp/2008")]
+		[SMERelationshipProperty(Relationship = RelationshipType.Many, IsCollection = true, Label = @"Variant Commodity", Name = Propertycommodities, Namespace = "http://schemas.crmerp.example/crmErp/2008")]
 		[SMEResource(Label = @"Variant Commodity")]
 		public virtual commodityTypeFeedEntrySchema[] commodities 
 		{ 

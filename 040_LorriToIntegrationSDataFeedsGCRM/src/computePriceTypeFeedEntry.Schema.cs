@@ -1,7 +1,6 @@
 using System;
 using System.ComponentModel;
 using System.Xml.Serialization;
-using Sage.Common.ComponentModel;
 using Sage.Common.Metadata;
 using Sage.Common.Metadata.Model;
 using Sage.Common.Syndication;

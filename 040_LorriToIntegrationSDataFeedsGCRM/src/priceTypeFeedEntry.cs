@@ -10,7 +10,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
     [Browsable(false)]
     public class priceTypeFeedEntrySchema : FeedEntry
    {
-        [SMEBoolProperty(Label="Price Active Flag", Name="active", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEBoolProperty(Label="Price Active Flag", Name="active", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual bool active
         {
           get
@@ -25,7 +25,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertyactive = "active";
         private bool _active;
         
-        [SMEMultiLineStringProperty(Label="Price Reference", Name="reference", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price Reference", Name="reference", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string reference
         {
           get
@@ -40,7 +40,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertyreference = "reference";
         private string _reference;
         
-        [SMEMultiLineStringProperty(Label="Price Status", Name="status", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price Status", Name="status", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string status
         {
           get
@@ -55,7 +55,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertystatus = "status";
         private string _status;
         
-        [SMEMultiLineStringProperty(Label="Price Customer Supplier Flag", Name="customerSupplierFlag", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price Customer Supplier Flag", Name="customerSupplierFlag", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string customerSupplierFlag
         {
           get
@@ -70,7 +70,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertycustomerSupplierFlag = "customerSupplierFlag";
         private string _customerSupplierFlag;
         
-        [SMERelationshipProperty(Relationship=RelationshipType.Child, IsCollection=true, Label="Price Trading Account", Name="tradingAccounts", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMERelationshipProperty(Relationship=RelationshipType.Child, IsCollection=true, Label="Price Trading Account", Name="tradingAccounts", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         [XmlElement("tradingAccounts")]
         [SMEResource(Label="Price Trading Account")]
         public virtual tradingAccountTypeFeedEntrySchema[] tradingAccounts
@@ -89,7 +89,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         
         [XmlElement("commodity")]
         [SMEResource(Label="Price Commodity")]
-        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price Commodity", Name="commodity", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price Commodity", Name="commodity", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual commodityTypeFeedEntrySchema commodity
         {
           get
@@ -104,7 +104,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertycommodity = "commodity";
         private commodityTypeFeedEntrySchema _commodity;
         
-        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price PriceList", Name="pricelist", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price PriceList", Name="pricelist", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         [XmlElement("pricelist")]
         [SMEResource(Label="Price PriceList")]
         public virtual priceListTypeFeedEntrySchema pricelist
@@ -122,7 +122,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         private priceListTypeFeedEntrySchema _pricelist;
         
         [XmlElement("unitOfMeasure")]
-        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price UnitOfMeasure", Name="unitOfMeasure", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMERelationshipProperty(Relationship=RelationshipType.Reference, Label="Price UnitOfMeasure", Name="unitOfMeasure", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         [SMEResource(Label="Price UnitOfMeasure")]
         public virtual unitOfMeasureTypeFeedEntrySchema unitOfMeasure
         {
@@ -139,7 +139,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         private unitOfMeasureTypeFeedEntrySchema _unitOfMeasure;
         
         [SMEResource(Label="Price Location")]
-        [SMERelationshipProperty(Relationship=RelationshipType.Child, IsCollection=true, Label="Price Location", Name="location", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMERelationshipProperty(Relationship=RelationshipType.Child, IsCollection=true, Label="Price Location", Name="location", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         [XmlElement("location")]
         public virtual locationTypeFeedEntrySchema[] location
         {
@@ -155,7 +155,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertylocation = "location";
         private locationTypeFeedEntrySchema[] _location;
         
-        [SMEMultiLineStringProperty(Label="Price Currency", Name="currency", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price Currency", Name="currency", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string currency
         {
           get
@@ -170,7 +170,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertycurrency = "currency";
         private string _currency;
         
-        [SMEMultiLineStringProperty(Label="Price OperatingCompany Currency", Name="operatingCompanyCurrency", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price OperatingCompany Currency", Name="operatingCompanyCurrency", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string operatingCompanyCurrency
         {
           get
@@ -185,7 +185,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertyoperatingCompanyCurrency = "operatingCompanyCurrency";
         private string _operatingCompanyCurrency;
         
-        [SMEDecimalProperty(Label="Price OperatingCompany Currency Exchange Rate", Name="operatingCompanyCurrencyExchangeRate", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEDecimalProperty(Label="Price OperatingCompany Currency Exchange Rate", Name="operatingCompanyCurrencyExchangeRate", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual decimal operatingCompanyCurrencyExchangeRate
         {
           get
@@ -200,7 +200,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertyoperatingCompanyCurrencyExchangeRate = "operatingCompanyCurrencyExchangeRate";
         private decimal _operatingCompanyCurrencyExchangeRate;
         
-        [SMEMultiLineStringProperty(Label="Price OperatingCompany Currency Exchange Rate Operator", Name="operatingCompanyCurrencyExchangeRateOperator", Namespace="http://schemas.sage.com/crmErp/2008", DataType="string")]
+        [SMEMultiLineStringProperty(Label="Price OperatingCompany Currency Exchange Rate Operator", Name="operatingCompanyCurrencyExchangeRateOperator", Namespace="http://schemas.crmerp.example/crmErp/2008", DataType="string")]
         public virtual string operatingCompanyCurrencyExchangeRateOperator
         {
           get
@@ -215,7 +215,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertyoperatingCompanyCurrencyExchangeRateOperator = "operatingCompanyCurrencyExchangeRateOperator";
         private string _operatingCompanyCurrencyExchangeRateOperator;
         
-        [SMEDateProperty(Label="Price OperatingCompany Currency Exchange Rate Date", Name="operatingCompanyCurrencyExchangeRateDate", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEDateProperty(Label="Price OperatingCompany Currency Exchange Rate Date", Name="operatingCompanyCurrencyExchangeRateDate", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual DateTime operatingCompanyCurrencyExchangeRateDate
         {
           get
@@ -230,7 +230,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertyoperatingCompanyCurrencyExchangeRateDate = "operatingCompanyCurrencyExchangeRateDate";
         private DateTime _operatingCompanyCurrencyExchangeRateDate;
         
-        [SMEDecimalProperty(Label="Price Decimal Places", Name="decimalPlaces", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEDecimalProperty(Label="Price Decimal Places", Name="decimalPlaces", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual decimal decimalPlaces
         {
           get
@@ -245,7 +245,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertydecimalPlaces = "decimalPlaces";
         private decimal _decimalPlaces;
         
-        [SMEDecimalProperty(Label="Price", Name="price", Namespace="http://schemas.sage.com/crmErp/2008", IsMandatory=true)]
+        [SMEDecimalProperty(Label="Price", Name="price", Namespace="http://schemas.crmerp.example/crmErp/2008", IsMandatory=true)]
         public virtual decimal price
         {
           get
@@ -260,7 +260,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string Propertyprice = "price";
         private decimal _price;
         
-        [SMEBoolProperty(Label="Price Includes Tax", Name="includesTax", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEBoolProperty(Label="Price Includes Tax", Name="includesTax", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual bool includesTax
         {
           get
@@ -275,7 +275,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertyincludesTax = "includesTax";
         private bool _includesTax;
         
-        [SMEDateProperty(Label="Price Start Date", Name="startDate", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEDateProperty(Label="Price Start Date", Name="startDate", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual DateTime startDate
         {
           get
@@ -290,7 +290,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         public const string PropertystartDate = "startDate";
         private DateTime _startDate;
         
-        [SMEDateProperty(Label="Price End Date", Name="endDate", Namespace="http://schemas.sage.com/crmErp/2008")]
+        [SMEDateProperty(Label="Price End Date", Name="endDate", Namespace="http://schemas.crmerp.example/crmErp/2008")]
         public virtual DateTime endDate
         {
           get

@@ -1,11 +1,8 @@
 using System.Xml.XPath;
-using Sage.Integration.Server.Model.Feeds.Utility;
 
 namespace LorriTo.Integration.SData.Feeds.GCRM
 {
     using Sage.Common.Syndication;
-    using Sage.Integration.Server.Model.Feeds.Utility;
-    using LorriTo.Integration.SData.Feeds.Utility;
 
     /// <summary>
     /// Define a custom feed for a given module and schema combination.

@@ -1,6 +1,5 @@
 using System.Xml.Serialization;
 using Sage.Common.Metadata;
-using Sage.Common.Metadata.Schema;
 using Sage.Common.Metadata.Model;
 namespace LorriTo.Integration.SData.Feeds.GCRM
 {

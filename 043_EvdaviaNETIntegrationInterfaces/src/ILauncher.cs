@@ -11,6 +11,7 @@ namespace Evdavia.NET.Integration.Interfaces
         int LaunchLicenseManager();
         int LaunchDataDictionary();
         int LaunchSecurityManager();
+        int LaunchSecurityManager(bool BypassSecurityAdmiPassword);
         int LaunchTenantViewer();
 
         int LaunchReport(long ReportID);

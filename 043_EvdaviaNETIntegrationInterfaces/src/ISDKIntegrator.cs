@@ -29,5 +29,9 @@ namespace Evdavia.NET.Integration.Interfaces
 
         string MachineKey { get; }
         void AddSessionVariable(string Name, string Value, bool IncludeInSystemVariables);
+
+        IEventControl EventControl { get; }
+        IDebugSettings DebugSettings { get; }
+        ISplashScreen SplashScreen { get; }
     }
 }

@@ -8,5 +8,6 @@ namespace Evdavia.NET.Integration.Interfaces
         void Show();
         void Close();
         void Status(string Value);
+        System.Drawing.Color StatusColor { get; set; }
     }
 }

@@ -32,6 +32,8 @@ namespace Evdavia.NET.InternalConnectivity
                 _ConnectionString += "Jet OLEDB:Database Password=@@SVD_PASSWORD@@;";
 
                 _ConnectionString = _ConnectionString.Replace("@@SVD_PASSWORD@@", "<svd-database-password>");
+                // Where no Jet engine is to be had, the repository file names the database that holds it.
+                _ConnectionString = AppPath.RepositoryConnectionString(Repository, _ConnectionString);
                 GlobalSessionState.RebuildConnectionStringRequired = false;
             }
             return _ConnectionString;
@@ -42,7 +44,8 @@ namespace Evdavia.NET.InternalConnectivity
         /// </summary>
         internal static string SVDConnectionString(IEvdaviaObject caller)
         {
-            if (string.IsNullOrEmpty(_ConnectionString))
+            // A new Application asks for the string to be made again, as ConnectionString does.
+            if (string.IsNullOrEmpty(_ConnectionString) || GlobalSessionState.RebuildConnectionStringRequired)
             {
                 _ConnectionString = ConnectionString(RepositoryLocation.GetLocation(caller));
             }

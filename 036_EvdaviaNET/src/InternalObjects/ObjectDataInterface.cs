@@ -196,7 +196,8 @@ namespace Evdavia.NET.InternalObjects
             sRepository = RepositoryLocation.GetLocation(caller);
             CData Data = new CData(Connectivity.ConnectionString(sRepository));
 
-            sSQL = "SELECT TOP 1 security_on FROM master";
+            // The first row is the one read; TOP 1 is not known to every database.
+            sSQL = "SELECT security_on FROM master";
 
             objIsSecurityOn = Data.ExecuteScalar(sSQL);
             if (objIsSecurityOn != null)

@@ -3,10 +3,8 @@ using System.Collections;
 using System.Windows.Forms;
 
 using FENVELIN;
-using ALError;
 
 using Evdavia.NET.Interfaces;
-using Evdavia.NET.Internal;
 
 using Evdavia.NET.Metabase;
 using Evdavia.NET.InternalConnectivity;
@@ -49,7 +47,7 @@ namespace Evdavia.NET.InternalRequestObjects
 				tmpGenReport.UserName              = I[5]  is System.DBNull ? "" : (string)I[5];
 				tmpGenReport.UserPassword          = I[6]  is System.DBNull ? "" : (string)I[6];
 				tmpGenReport.ParameterString       = I[7]  is System.DBNull ? "" : (string)I[7];
-				tmpGenReport.Status                = I[8]  is System.DBNull ? eRequestStatus.QUEUED : (eRequestStatus)I[8];
+				tmpGenReport.Status                = I[8]  is System.DBNull ? eRequestStatus.eWaiting : (eRequestStatus)I[8];
 				tmpGenReport.CompletionTime        = I[9]  is System.DBNull ? DateTime.Parse("01 Jan 1900") : (DateTime)I[9];
 				tmpGenReport.ExecutionStatus       = I[10] is System.DBNull ? "" : (string)I[10];
 				tmpGenReport.Errordetails          = I[11] is System.DBNull ? "" : (string)I[11];
@@ -113,7 +111,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			if(requestTableCount > limit)
 			{
-				int[] requestStatus = {(int)eRequestStatus.COMPLETE, (int)eRequestStatus.PARTIALLY_COMPLETED, (int)eRequestStatus.CANCELLED, (int)eRequestStatus.FAILED, (int)eRequestStatus.TERMINATED};
+				int[] requestStatus = {(int)eRequestStatus.eSuccess, (int)eRequestStatus.eDelivered, (int)eRequestStatus.eCancelled, (int)eRequestStatus.eFail, (int)eRequestStatus.eTerminated};
 
 				MDB.ExecuteScalar(SQL.MoveTOPNRequestsToArchive((requestTableCount - limit), requestStatus));
 				MDB.ExecuteScalar(SQL.DeleteRequestTableWhereIDInArchiveTable());
@@ -149,7 +147,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			MDB.ExecuteScalar(SQL.KillHangingShelledRequests((int)Evdavia.NET.Interfaces.eRequestStatus.WORKING, (int)Evdavia.NET.Interfaces.eRequestStatus.TERMINATED));
+			MDB.ExecuteScalar(SQL.KillHangingShelledRequests((int)Evdavia.NET.Interfaces.eRequestStatus.eShelled, (int)Evdavia.NET.Interfaces.eRequestStatus.eTerminated));
 		}
 
 		internal static RequestCollection GetHangingRequestsOrTerminationRequestedRequestObjects(IEvdaviaObject caller, DateTime hangDateCompare)
@@ -158,7 +156,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			System.Data.DataTable results = MDB.GetDataTable(SQL.HangingOrTerminationRequestedRequests((int)Evdavia.NET.Interfaces.eRequestStatus.RUNNING, hangDateCompare));
+			System.Data.DataTable results = MDB.GetDataTable(SQL.HangingOrTerminationRequestedRequests((int)Evdavia.NET.Interfaces.eRequestStatus.eRunning, hangDateCompare));
 
 			RequestCollection GeneratedReportCollection = new RequestCollection();
 			Request tmpGenReport = null;
@@ -175,7 +173,7 @@ namespace Evdavia.NET.InternalRequestObjects
 				tmpGenReport.UserName              = row["UserName"]              is System.DBNull ? "" : (string)row["UserName"];
 				tmpGenReport.UserPassword          = row["UserPassword"]          is System.DBNull ? "" : (string)row["UserPassword"];
 				tmpGenReport.ParameterString       = row["ParameterString"]       is System.DBNull ? "" : (string)row["ParameterString"];
-				tmpGenReport.Status                = row["Status"]                is System.DBNull ? eRequestStatus.QUEUED : (eRequestStatus)row["Status"];
+				tmpGenReport.Status                = row["Status"]                is System.DBNull ? eRequestStatus.eWaiting : (eRequestStatus)row["Status"];
 				tmpGenReport.CompletionTime        = row["CompletionTime"]        is System.DBNull ? DateTime.Parse("01 Jan 1900") : (DateTime)row["CompletionTime"];
 				tmpGenReport.ExecutionStatus       = row["ExecutionStatus"]       is System.DBNull ? "" : (string)row["ExecutionStatus"];
 				tmpGenReport.Errordetails          = row["ErrDescription"]        is System.DBNull ? "" : (string)row["ErrDescription"];
@@ -219,7 +217,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			MDB.ExecuteScalar(SQL.TerminateRequest(requestID, (int)eRequestStatus.TERMINATED, errorDescription));
+			MDB.ExecuteScalar(SQL.TerminateRequest(requestID, (int)eRequestStatus.eTerminated, errorDescription));
 		}
 
 		internal static int GetBusyRequestCount(IEvdaviaObject caller)
@@ -230,7 +228,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			result = (int) MDB.ExecuteScalar(SQL.GetBusyRequestsCount((int)Evdavia.NET.Interfaces.eRequestStatus.RUNNING, (int)Evdavia.NET.Interfaces.eRequestStatus.WORKING));
+			result = (int) MDB.ExecuteScalar(SQL.GetBusyRequestsCount((int)Evdavia.NET.Interfaces.eRequestStatus.eRunning, (int)Evdavia.NET.Interfaces.eRequestStatus.eShelled));
 
 			return result;
 		}

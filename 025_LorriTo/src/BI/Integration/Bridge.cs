@@ -8,7 +8,7 @@ using Simply.Domain.Utility;
 
 namespace LorriTo.BI.Integration
 {
-	public class Bridge : Evdavia.NET.Integration.Base
+	public class Bridge : Evdavia.NET.Integration.Base.Base
 	{
 		Repository m_repos;
 		Licensing m_licensing;

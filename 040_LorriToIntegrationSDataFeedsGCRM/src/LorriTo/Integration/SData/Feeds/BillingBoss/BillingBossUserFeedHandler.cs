@@ -3,7 +3,6 @@ using System.Xml.Serialization;
 using System.Runtime.Serialization.Json;
 
 using Sage.Common.Syndication;
-using Sage.Integration.Syndication;
 using Simply.SData.Utility;
 using Sage.Integration.Messaging.Model;
 using LorriTo.Integration.SData.Feeds;

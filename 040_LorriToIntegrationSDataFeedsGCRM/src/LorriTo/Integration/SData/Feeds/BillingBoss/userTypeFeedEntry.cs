@@ -1,7 +1,6 @@
 using System.ComponentModel;
 using System.Xml.Serialization;
 using Sage.Common.Metadata;
-using Sage.Common.Metadata.Schema;
 using Sage.Common.Metadata.Model;
 namespace LorriTo.Integration.SData.Feeds.BillingBoss
 {
@@ -58,8 +57,8 @@ namespace LorriTo.Integration.SData.Feeds.BillingBoss
 
     [SMEResource(Label="User Bookkeeping Clients")]
     [SMERelationshipProperty(Relationship=RelationshipType.Contains, IsCollection=true, Label="User Bookkeeping Clients", Name="bookkeepingClients", Namespace="http://www.billingboss.com/schemas/sdata")]
-    [XmlArrayItem(typeof(userTypeFeedEntrySchema), ElementName="user", Namespace="http://schemas.sage.com/crmErp/2008")]
-    [XmlArray("bookkeepingClients", Namespace="http://schemas.sage.com/crmErp/2008")]
+    [XmlArrayItem(typeof(userTypeFeedEntrySchema), ElementName="user", Namespace="http://schemas.crmerp.example/crmErp/2008")]
+    [XmlArray("bookkeepingClients", Namespace="http://schemas.crmerp.example/crmErp/2008")]
     public virtual userTypeFeedEntrySchema[] bookkeepingClients
     {
         get {

@@ -1,0 +1,75 @@
+using System.Linq;
+using Evdavia.NET;
+using Evdavia.NET.Interfaces;
+using Xunit;
+
+namespace EvdaviaSdk.Tests
+{
+    [Collection("Repository")]
+    public class ReportTests
+    {
+        static Repository Open()
+        {
+            Repository repository = (Repository)new Application().Repositories[0];
+            repository.Logon("ann", "pw");
+            return repository;
+        }
+
+        static Report Report(Repository repository, string folder, string id)
+        {
+            return (Report)((Folder)repository.Folders[folder]).Reports[id];
+        }
+
+        [Fact]
+        public void ParametersComeFromTheReportDefinition()
+        {
+            Repository repository = Open();
+            new FENVELIN.CData(RepositoryFixture.ConnectionString).ExecTransaction("INSERT INTO request (name, UserName) VALUES ('a', 'bob'), ('b', 'ann'), ('c', 'bob')");
+
+            Parameter user = (Parameter)Report(repository, "1", "1").Parameters.Single();
+            Assert.Equal("User", user.Name);
+            Assert.Equal("ann", user.DefaultValue);
+            Assert.Equal(200, user.DataType);
+            Assert.True(user.HasLookup);
+            Assert.False(user.IsDateLookup);
+            Assert.Equal(new[] { "ann", "bob" }, user.GetLookupData().Select(row => ((object[])row)[0]).ToArray());
+
+            Parameter since = (Parameter)Report(repository, "2", "4").Parameters.Single();
+            Assert.True(since.IsDateLookup);
+
+            // A union report asks for the parameters of its reports.
+            Assert.Equal(new[] { "User", "Since" }, Report(repository, "1", "3").Parameters.Select(p => p.Name).ToArray());
+        }
+
+        [Fact]
+        public void RequestsAreQueuedAndManaged()
+        {
+            Repository repository = Open();
+            Report byUser = Report(repository, "1", "1");
+            int id = byUser.LogRequest(2, "ann");
+
+            Request queued = (Request)repository.PendingRequests[id.ToString()];
+            Assert.Equal(eRequestStatus.eWaiting, queued.Status);
+            Assert.Equal(1, queued.ReportId);
+            Assert.Equal("ann", queued.UserName);
+            Assert.Equal("ann", queued.ParameterString);
+            Assert.Equal(2, queued.FileFormat);
+            Assert.StartsWith("By user_", queued.Name);
+
+            repository.ChangeRequestStatus(id, eRequestStatus.eRunning);
+            Assert.False(repository.PendingRequests.Contains(id.ToString()));
+            repository.TerminateRequest(id, "stopped by the test");
+            Request terminated = (Request)repository.Requests[id.ToString()];
+            Assert.Equal(eRequestStatus.eTerminated, terminated.Status);
+            Assert.Equal("stopped by the test", terminated.Errordetails);
+        }
+
+        [Fact]
+        public void RunningAReportStartsTheEngine()
+        {
+            Repository repository = Open();
+            Assert.True(Report(repository, "1", "1").Run() > 0);
+            Assert.NotNull(RepositoryFixture.EngineLine("-R1 -Iann"));
+        }
+    }
+}
