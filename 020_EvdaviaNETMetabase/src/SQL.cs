@@ -339,7 +339,7 @@ namespace Evdavia.NET.Metabase
 				if (statusStr!="") {statusStr+=", ";}
 				statusStr += item.ToString();
 			}
-			return "insert into request_archive select TOP " + TOPN.ToString() + " * from request where status IN (" + statusStr + ") ORDER BY id";
+			return "insert into request_archive select * from request where status IN (" + statusStr + ") ORDER BY id LIMIT " + TOPN.ToString();
 		}
 		/// <summary>
 		/// Returns a SQL string that will remove Top n request rows from the request archive table.
@@ -348,7 +348,7 @@ namespace Evdavia.NET.Metabase
 		/// <returns>A SQL string to run against a database connection.</returns>
 		public static string DeleteTOPNArchivedRequests(int TOPN)
 		{
-			return "Delete from request_archive where id in (select TOP " + TOPN.ToString() + " id from request_archive order by id)";
+			return "Delete from request_archive order by id LIMIT " + TOPN.ToString();
 		}
 
 
@@ -360,9 +360,9 @@ namespace Evdavia.NET.Metabase
 		public static string MoveRequestsOlderThanToArchive(System.DateTime date)
 		{
 			string mydate ="" ;
-			// Format the date as dd/MMM/yyyy with 24 hour notation for the time portion
-			// ie: 20/Jan/2006 16:00:00
-			mydate = "#" + date.ToString("dd/MMM/yyyy HH:mm:ss") + "#";
+			// Format the date as yyyy-MM-dd with 24 hour notation for the time portion
+			// ie: 2006-01-20 16:00:00
+			mydate = "'" + date.ToString("yyyy-MM-dd HH:mm:ss") + "'";
 			return "insert into request_archive select * from request WHERE (starttime < " + mydate + ")";
 		}
 
@@ -375,7 +375,7 @@ namespace Evdavia.NET.Metabase
 		public static string DeleteRequestsOlderThan(System.DateTime date)
 		{
 			string mydate;
-			mydate = "#" + date.ToString("dd/MMM/yyyy HH:mm:ss") + "#";
+			mydate = "'" + date.ToString("yyyy-MM-dd HH:mm:ss") + "'";
 			return "delete from request WHERE StartTime < " + mydate;
 		}
 
@@ -387,7 +387,7 @@ namespace Evdavia.NET.Metabase
 		public static string DeleteArchivedRequestsOlderThan(System.DateTime date)
 		{
 			string mydate;
-			mydate = "#" + date.ToString("dd/MMM/yyyy HH:mm:ss") + "#";
+			mydate = "'" + date.ToString("yyyy-MM-dd HH:mm:ss") + "'";
 			return "delete from request_archive WHERE StartTime < " + mydate;
 		}
 		
@@ -401,9 +401,9 @@ namespace Evdavia.NET.Metabase
 		public static string HangingOrTerminationRequestedRequests(int runningStatus, System.DateTime hangDateCompare)
 		{
 			string mydate; // we need to format because we can't use parameterization
-			// Format the date as dd/MMM/yyyy with 24 hour notation for the time portion
-			// ie: 20/Jan/2006 16:00:00
-			mydate = "#" + hangDateCompare.ToString("dd/MMM/yyyy HH:mm:ss") + "#";
+			// Format the date as yyyy-MM-dd with 24 hour notation for the time portion
+			// ie: 2006-01-20 16:00:00
+			mydate = "'" + hangDateCompare.ToString("yyyy-MM-dd HH:mm:ss") + "'";
 			return "select * from request WHERE ((status = " + runningStatus.ToString() + " and StartTime < " + mydate + ") or (RequestTerminate = -1 and status = " + runningStatus.ToString() + ")) and ProcessServer = '" + Environment.MachineName + "'";
 		}
 		
@@ -417,8 +417,8 @@ namespace Evdavia.NET.Metabase
 		{
 			return "UPDATE request SET status = " + 
 				terminatedStatus.ToString() + ", " + 
-				"ErrDescription = ErrDescription & 'Request terminated by service startup " + 
-				"process - shelled request disconnected' " + 
+				"ErrDescription = CONCAT_WS('', ErrDescription, 'Request terminated by service startup " + 
+				"process - shelled request disconnected') " + 
 				"WHERE status =" + 
 				shelledStatus.ToString() + " " + 
 				"AND ProcessServer = '" + Environment.MachineName + "'";

@@ -34,11 +34,10 @@ public class SQLTests
     [Fact]
     public void ArchiveStatementsListTheStatusesAndDates()
     {
-        Assert.Equal("insert into request_archive select TOP 10 * from request where status IN (2, 3) ORDER BY id",
+        Assert.Equal("insert into request_archive select * from request where status IN (2, 3) ORDER BY id LIMIT 10",
             SQL.MoveTOPNRequestsToArchive(10, new[] { 2, 3 }));
-        string older = SQL.DeleteRequestsOlderThan(new DateTime(2006, 1, 20, 16, 0, 0));
-        Assert.Contains("StartTime < #20/", older);
-        Assert.EndsWith("/2006 16:00:00#", older);
+        Assert.Equal("delete from request WHERE StartTime < '2006-01-20 16:00:00'",
+            SQL.DeleteRequestsOlderThan(new DateTime(2006, 1, 20, 16, 0, 0)));
         Assert.Equal("UPDATE request SET status = 9, ErrDescription = 'it''s' WHERE id = 4", SQL.TerminateRequest(4, 9, "it's"));
     }
 }
