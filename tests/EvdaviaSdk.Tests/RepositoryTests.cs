@@ -84,5 +84,34 @@ namespace EvdaviaSdk.Tests
             Assert.False(repository.CheckUserExists("T1", "zed", "pw", ref message));
             Assert.Equal("Username Does Not Exist", message);
         }
+
+        [Fact]
+        public void OldAndSurplusFinishedRequestsMoveToTheArchive()
+        {
+            Repository repository = Open();
+            FENVELIN.CData db = new FENVELIN.CData(RepositoryFixture.ConnectionString);
+            db.ExecTransaction("DELETE FROM request_archive");
+            db.ExecTransaction("INSERT INTO request (id, name, status, StartTime) VALUES (901, 'old', 3, '2001-01-01'), " +
+                "(902, 'done', 3, NOW()), (903, 'done too', 3, NOW()), (904, 'waiting', 0, NOW())");
+            try
+            {
+                repository.ArchiveRequestsOlderThan(30);
+                Assert.Equal(1L, System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request_archive WHERE id = 901")));
+                Assert.Equal(0L, System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request WHERE id = 901")));
+
+                long left = System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request"));
+                repository.ApplyRequestTableLimit((int)left - 1);
+                Assert.Equal(left - 1, System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request")));
+                Assert.Equal(0L, System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request_archive WHERE id = 904")));
+
+                repository.ApplyRequestArchiveTableLimit(1);
+                Assert.Equal(1L, System.Convert.ToInt64(db.ExecuteScalar("SELECT COUNT(*) FROM request_archive")));
+            }
+            finally
+            {
+                db.ExecTransaction("DELETE FROM request WHERE id > 900");
+                db.ExecTransaction("DELETE FROM request_archive");
+            }
+        }
     }
 }

@@ -107,7 +107,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			requestTableCount = (int)MDB.ExecuteScalar(SQL.RequestTableRowCount());
+			requestTableCount = Convert.ToInt32(MDB.ExecuteScalar(SQL.RequestTableRowCount()));
 
 			if(requestTableCount > limit)
 			{
@@ -129,7 +129,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			requestTableCount = (int)MDB.ExecuteScalar(SQL.RequestArchiveTableRowCount());
+			requestTableCount = Convert.ToInt32(MDB.ExecuteScalar(SQL.RequestArchiveTableRowCount()));
 
 			if(requestTableCount > limit)
 			{
@@ -228,7 +228,7 @@ namespace Evdavia.NET.InternalRequestObjects
 
 			CData MDB = new CData(Connectivity.ConnectionString(MDBString));
 
-			result = (int) MDB.ExecuteScalar(SQL.GetBusyRequestsCount((int)Evdavia.NET.Interfaces.eRequestStatus.eRunning, (int)Evdavia.NET.Interfaces.eRequestStatus.eShelled));
+			result = Convert.ToInt32(MDB.ExecuteScalar(SQL.GetBusyRequestsCount((int)Evdavia.NET.Interfaces.eRequestStatus.eRunning, (int)Evdavia.NET.Interfaces.eRequestStatus.eShelled)));
 
 			return result;
 		}
