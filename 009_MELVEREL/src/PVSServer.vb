@@ -1,6 +1,5 @@
 Option Explicit On
 Imports System.Runtime.InteropServices
-Imports Microsoft.VisualBasic.Compatibility
 
 ''' <summary>
 ''' Wraps the Pervasive.SQL management calls behind a wrapper for the engine version found at run
@@ -123,22 +122,22 @@ Public Class CPVSServer
     ''' </summary>
     Public Function GetDBName(ByVal Index As Integer, Optional ByVal Attrib As Integer = 1, Optional ByVal DBName As String = "") As Object
         Dim lRet As Integer
-        Dim sName As New VB6.FixedLengthString(255)
+        Dim sName As String = Space(255)
         Dim lNameLen As Integer
 
         lNameLen = 255
         If Attrib = eDBNameAttribute.eDBNA_Name Then
-            lRet = PVSWrapperStup.IPvGetDbName(lConn, Index, lNameLen, sName.Value)
+            lRet = PVSWrapperStup.IPvGetDbName(lConn, Index, lNameLen, sName)
         ElseIf Attrib = eDBNameAttribute.eDBNA_DDF Then
-            lRet = PVSWrapperStup.IPvGetDbDictionaryPath(lConn, DBName, lNameLen, sName.Value)
+            lRet = PVSWrapperStup.IPvGetDbDictionaryPath(lConn, DBName, lNameLen, sName)
         ElseIf Attrib = eDBNameAttribute.eDBNA_DAT Then
-            lRet = PVSWrapperStup.IPvGetDbDataPath(lConn, DBName, lNameLen, sName.Value)
+            lRet = PVSWrapperStup.IPvGetDbDataPath(lConn, DBName, lNameLen, sName)
         End If
         Select Case lRet
             Case P_OK
                 ' Keeps one character fewer than the returned length, so a returned 6 gives 5
                 ' characters. A returned length of 0 would make Left raise on a length of -1.
-                GetDBName = Left(sName.Value, lNameLen - 1)
+                GetDBName = Left(sName, lNameLen - 1)
             Case P_E_INVALID_HANDLE
                 ThrowError("Invalid connection handle.")
             Case P_E_DATA_UNAVAILABLE

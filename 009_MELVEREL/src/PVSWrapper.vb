@@ -33,13 +33,13 @@ Friend Class CPVS7Wrapper
 	''' </summary>
 	Private Declare Function PvDisconnect Lib "W3DBAV75.DLL" (ByRef phConnection As Integer) As Short
 	''' <summary>
-	''' Declare marshals a ByRef String as an ANSI buffer the length of the string passed in. The
-	''' caller must therefore pre-fill DBName to at least pBufSize characters for the native side to
-	''' have room to write. The same holds for the path getters below.
+	''' Declare marshals a ByVal String as an ANSI buffer the length of the string passed in, and copies
+	''' it back. The caller must therefore pre-fill DBName to at least pBufSize characters for the
+	''' native side to have room to write. The same holds for the path getters below.
 	''' </summary>
-	Private Declare Function PvGetDbName Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByRef DBName As String) As Integer
-	Private Declare Function PvGetDbDataPath Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dataPath As String) As Short
-	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dictPath As String) As Short
+	Private Declare Function PvGetDbName Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByVal DBName As String) As Integer
+	Private Declare Function PvGetDbDataPath Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dataPath As String) As Short
+	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dictPath As String) As Short
 	Private Declare Function PvGetDbNamesData Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByRef pCount As Integer) As Short
 	Private Declare Function PvModifyDatabase Lib "W3DBAV75.DLL" (ByVal hConnection As Integer, ByVal dbNameExisting As String, ByVal dbNameNew As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As Integer) As Short
 	
@@ -155,9 +155,9 @@ Friend Class CPVS8Wrapper
     End Function
 	Private Declare Function PvConnectServer Lib "W3DBAV80.DLL" (ByVal serverName As String, ByVal userName As String, ByVal Password As String, ByRef phConnection As Integer) As Short
 	Private Declare Function PvDisconnect Lib "W3DBAV80.DLL" (ByRef phConnection As Integer) As Short
-	Private Declare Function PvGetDbName Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByRef DBName As String) As Integer
-	Private Declare Function PvGetDbDataPath Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dataPath As String) As Short
-	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dictPath As String) As Short
+	Private Declare Function PvGetDbName Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByVal DBName As String) As Integer
+	Private Declare Function PvGetDbDataPath Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dataPath As String) As Short
+	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dictPath As String) As Short
 	Private Declare Function PvGetDbNamesData Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByRef pCount As Integer) As Short
 	Private Declare Function PvModifyDatabase Lib "W3DBAV80.DLL" (ByVal hConnection As Integer, ByVal dbNameExisting As String, ByVal dbNameNew As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As Integer) As Short
 	
@@ -256,9 +256,9 @@ Friend Class CPVS9Wrapper
     End Function
 	Private Declare Function PvConnectServer Lib "W3DBAV90.DLL" (ByVal serverName As String, ByVal userName As String, ByVal Password As String, ByRef phConnection As Integer) As Short
 	Private Declare Function PvDisconnect Lib "W3DBAV90.DLL" (ByRef phConnection As Integer) As Short
-	Private Declare Function PvGetDbName Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByRef DBName As String) As Integer
-	Private Declare Function PvGetDbDataPath Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dataPath As String) As Short
-	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByRef dictPath As String) As Short
+	Private Declare Function PvGetDbName Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal sequence As Integer, ByRef pBufSize As Integer, ByVal DBName As String) As Integer
+	Private Declare Function PvGetDbDataPath Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dataPath As String) As Short
+	Private Declare Function PvGetDbDictionaryPath Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal DBName As String, ByRef pBufSize As Integer, ByVal dictPath As String) As Short
 	Private Declare Function PvGetDbNamesData Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByRef pCount As Integer) As Short
 	Private Declare Function PvModifyDatabase Lib "W3DBAV90.DLL" (ByVal hConnection As Integer, ByVal dbNameExisting As String, ByVal dbNameNew As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As Integer) As Short
 	

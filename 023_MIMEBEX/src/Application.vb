@@ -16,7 +16,7 @@ Public Class Application
         Get
             Dim objDefinedName As MIMEBEX.Name = Nothing
             ' Each entry's Value has the form Sheet!Cells, for example 'Sales 2'!$A$1:$B$3.
-            For i As Integer = mobjWB.Names.Count To mobjWB.Names.Count Step -1
+            For i As Integer = mobjWB.Names.Count To 1 Step -1
                 If mobjWB.Names(i).Name = rangeName Then
                     objDefinedName = mobjWB.Names(i)
                 End If

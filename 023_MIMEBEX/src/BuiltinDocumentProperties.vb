@@ -91,6 +91,17 @@ Public Class BuiltinDocumentProperties
         ' FileMode.Create replaces the whole part, so the document in memory must hold every
         ' property.
         XDoc.Save(New System.IO.StreamWriter(mobjOXMLDoc.CoreFilePropertiesPart.GetStream(System.IO.FileMode.Create, System.IO.FileAccess.Write)))
+        ' Mono's package writes its own copy of the core properties over this part when it closes, so
+        ' the package's properties take the same values.
+        mobjOXMLDoc.PackageProperties.Title = CoreValue("title")
+        mobjOXMLDoc.PackageProperties.Creator = CoreValue("creator")
+        mobjOXMLDoc.PackageProperties.Description = CoreValue("description")
     End Sub
+
+    Private Function CoreValue(ByVal tagName As String) As String
+        Dim xc As XElement = (From x As XElement In XDoc.Root.Descendants Where x.Name.LocalName = tagName).FirstOrDefault
+        If xc Is Nothing Then Return Nothing
+        Return xc.Value
+    End Function
 #End Region
 End Class

@@ -269,7 +269,7 @@ Module modExcelOpenXML
         Next
 
         For i As Integer = LBound(arrayEle) To UBound(arrayEle)
-            number = number + CDbl(arrayEle(i)) * CDbl(Math.Pow(26, UBound(arrayEle) - i))
+            number = number + CDbl(arrayEle(i)) * CDbl(System.Math.Pow(26, UBound(arrayEle) - i))
         Next
 
         Return number

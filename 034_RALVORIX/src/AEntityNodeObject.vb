@@ -71,7 +71,7 @@ Public Class AEntityNodeObject
     ''' Returns Nothing for an empty base type, "ReportManager" or "AdminTool". mobjRef then
     ''' stays Nothing, so every ObjectRef read calls this function again.
     ''' </summary>
-    Private Function GetAEntityObject(ByVal ConnectionString As String) As IAEntity
+    Friend Function GetAEntityObject(ByVal ConnectionString As String) As IAEntity
 
         Select Case mstrBase
             Case ""

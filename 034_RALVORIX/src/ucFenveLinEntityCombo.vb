@@ -1,4 +1,4 @@
-Imports GARVOFEN.modCommonDialog
+Imports RALVORIX.modCommonDialogII
 
 Public Class ucFenveLinEntityCombo
     Inherits ucInheritableSelectControl

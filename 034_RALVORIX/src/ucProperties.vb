@@ -56,18 +56,18 @@ Public Class ucProperties
             'Add a new edit a line
             Select Case prp.EditControlType
               Case GUIEditMethodEnum.ALFileBrowse
-                objEdit = New RALVORIX.ucALFileBrowseToOld()
+                objEdit = New RALVORIX.ucALFileBrowseTo()
                 objEdit.MyValue = mobjEdit.ValueField(prp.PropertyName)
               Case GUIEditMethodEnum.ALTextFileBrowse
-                objEdit = New RALVORIX.ucALFileBrowseToOld()
+                objEdit = New RALVORIX.ucALFileBrowseTo()
                 objEdit.Editable = True
                 objEdit.MyValue = mobjEdit.ValueField(prp.PropertyName)
               Case GUIEditMethodEnum.ALPathBrowse
-                objEdit = New RALVORIX.ucALPathBrowseToObsolete(CStr(mobjEdit.ValueField(prp.PropertyName)), "Select Folder", False, False, False, "")
+                objEdit = New RALVORIX.ucALPathBrowseTo(CStr(mobjEdit.ValueField(prp.PropertyName)), "Select Folder", False, False, False, "")
                 objEdit.Editable = True
                 objEdit.MyValue = mobjEdit.ValueField(prp.PropertyName)
               Case GUIEditMethodEnum.ALSubReportBrowse
-                objEdit = New RALVORIX.ucALPathBrowseToObsolete()
+                objEdit = New RALVORIX.ucALPathBrowseTo()
                 objEdit.MyValue = mobjEdit.ValueField(prp.PropertyName)
               Case GUIEditMethodEnum.ALDate
                 objEdit = New RALVORIX.ucALDate()

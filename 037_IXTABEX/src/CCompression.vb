@@ -1,4 +1,4 @@
-Imports Ionic.Utils.Zip
+Imports Ionic.Zip
 
 ''' <summary>
 ''' Packs a single file into a zip archive using DotNetZip.

@@ -46,6 +46,7 @@ Partial Public Class UcDataGrid
     Private gColorRowColour As Color
     Private gIntLastRowIndex As Integer
     Private gSelectedStyle As DataGridViewCellStyle
+    Private gBlnFormattingCell As Boolean
 #End Region
 
 #Region "Events"
@@ -237,6 +238,10 @@ Partial Public Class UcDataGrid
     End Sub
 
     Private Sub thisDataGridView_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles thisDataGridView.CellValueChanged
+        ' Mono raises this event again for each value written back below, even an unchanged one;
+        ' those nested calls have nothing left to do.
+        If gBlnFormattingCell Then Exit Sub
+        gBlnFormattingCell = True
         Dim cellCurr As DataGridViewCell = thisDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
         Dim lngMaxSize As Long = CType(glstColumns(e.ColumnIndex)(10), Long)
         ' Mid keeps the first lngMaxSize characters. With a size of 5, "Hello World" becomes
@@ -297,6 +302,7 @@ Partial Public Class UcDataGrid
                     End If
                 End If
         End Select
+        gBlnFormattingCell = False
         If SaveMode = SaveModeType.AtCellEdit Then
             Dim objCurrRow As CDataEntity = garrRows(e.RowIndex)
             ' A cell with no value is stored on the record as an empty string.
@@ -706,6 +712,8 @@ Partial Public Class UcDataGrid
     Public Enum SaveModeType
         AtCellEdit
         AtSaveMethodCall
+        ' The names the callers in other parts use for the same modes.
+        Immediate = AtCellEdit : Overwrite = AtSaveMethodCall
     End Enum
 
     Public Enum ColumnDataType
@@ -716,6 +724,8 @@ Partial Public Class UcDataGrid
         DateTimeBoth
         TimeOnly
         CheckBox
+        ' The names the callers in other parts use for the same data types.
+        [STRING] = Text : RString = Text : RInt = NumInt : RDate = DateTime
     End Enum
 
     Public Enum ColumnExtenderType

@@ -6,7 +6,7 @@ Imports System.Drawing.Text.InstalledFontCollection
 Imports System.Drawing.FontFamily
 Imports System.Drawing.Font
 Imports System.Windows.Forms
-Imports APS_Security.CCompression
+Imports IXTABEX.CCompression
 Imports Microsoft.Office.Interop
 Imports System.Reflection
 

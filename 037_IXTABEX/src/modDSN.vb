@@ -9,10 +9,14 @@ Module modDSN
 
     End Function
 
-    Private Declare Function SQLDataSources Lib "ODBC32.DLL" (ByVal henv As Integer, ByVal fDirection As Integer, ByVal szDSN As String, _
-                                                              ByVal cbDSNMax As Integer, ByRef pcbDSN As Integer, ByVal szDescription As String, _
-                                                              ByVal cbDescriptionMax As Integer, ByRef pcbDescription As Integer) As Integer
-    Private Declare Function SQLAllocEnv Lib "ODBC32.DLL" (ByRef env As Integer) As Integer
+    ''' <summary>
+    ''' The environment handle is pointer-sized, and the lengths and return code are 16-bit, as the
+    ''' ODBC API has them.
+    ''' </summary>
+    Private Declare Function SQLDataSources Lib "ODBC32.DLL" (ByVal henv As IntPtr, ByVal fDirection As Short, ByVal szDSN As String, _
+                                                              ByVal cbDSNMax As Short, ByRef pcbDSN As Short, ByVal szDescription As String, _
+                                                              ByVal cbDescriptionMax As Short, ByRef pcbDescription As Short) As Short
+    Private Declare Function SQLAllocEnv Lib "ODBC32.DLL" (ByRef env As IntPtr) As Short
     Private Declare Function GetSystemDirectoryA Lib "kernel32" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
     ''' <summary>
@@ -23,8 +27,8 @@ Module modDSN
     Public Function DSNListMatching(Optional ByVal sDSNType As String = "All") As Array
 
         Dim GetDSN As String, GetDesc As String, sDSNList As Object, sDSN As String, sDesc As String
-        Dim cbDSN As Integer, cbDesc As Integer, hEnv As Integer
-        Dim rc As Integer
+        Dim cbDSN As Short, cbDesc As Short, hEnv As IntPtr
+        Dim rc As Short
 
         GetDSN = New System.Text.StringBuilder().Insert(0, " ", 1024).ToString
         GetDesc = New System.Text.StringBuilder().Insert(0, " ", 1024).ToString

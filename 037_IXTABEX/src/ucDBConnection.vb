@@ -174,7 +174,7 @@ Public Class ucDBConnection
                     CONTROL = New RALVORIX.ucALComputerBrowseTo
 
                 Case DBAddFlagsEnum.ePVDBDSN
-                    CONTROL = New RALVORIX.ucALSelectDSN
+                    CONTROL = New ucALSelectDSN
 
                 Case DBAddFlagsEnum.eADT_NAMEONLY_NETALIAS
                     CONTROL = New ralvorix.ucALEnterText
@@ -229,7 +229,7 @@ Public Class ucDBConnection
                     CONTROL = New RALVORIX.ucALComputerBrowseTo
 
                 Case DBAddFlagsEnum.ePVDBDSN
-                    CONTROL = New RALVORIX.ucALSelectDSN
+                    CONTROL = New ucALSelectDSN
 
                 Case DBAddFlagsEnum.eADT_NAMEONLY_NETALIAS
                     CONTROL = New RALVORIX.ucALEnterText

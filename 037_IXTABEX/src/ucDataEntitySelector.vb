@@ -137,7 +137,7 @@ Public Class ucDataEntitySelectorAuditor
     ''' </summary>
     Friend Overrides Sub Build(ByRef objDataEntity As CDataEntity, Optional ByVal SearchList As Object = Nothing, Optional ByVal OrderByProperty As String = "", Optional ByVal IncludeID As Boolean = False)
         If SearchList Is Nothing Then
-            For Each entity As CDataEntity In objDataEntity.GetListOf(, OrderByProperty)
+            For Each entity As CDataEntity In objDataEntity.GetListOf(Nothing, OrderByProperty)
                 If entity.name Like "Pastel*" Then
                     With lstObjects
                         Dim objNew As ListViewItem
@@ -148,7 +148,7 @@ Public Class ucDataEntitySelectorAuditor
             Next
             ' The second pass fetches the list again and keeps exactly the names the first pass
             ' skipped.
-            For Each entity As CDataEntity In objDataEntity.GetListOf(, OrderByProperty)
+            For Each entity As CDataEntity In objDataEntity.GetListOf(Nothing, OrderByProperty)
                 If Not entity.name Like "Pastel*" Then
                     With lstObjects
                         Dim objNew As ListViewItem

@@ -10,6 +10,15 @@ Public Enum DBAddFlagsEnum
     eSRV = 5
     eOLAPDB = 6
     ePVDBAUTOCREATEPATH = 7
+    ' The names that ucDBConnection's add methods use: the same flags, and three more kinds of
+    ' typed-in entry.
+    eADT_FOLDERPATH = ePath
+    eADT_FILENAME = eFile
+    ePVDBDSN = eDSN
+    ePVDBUSERSPECIFIEDPATH = ePVDB
+    eADT_DRIVEPATH = 8
+    eADT_SPECIFIEDPATH = 9
+    eADT_NAMEONLY_NETALIAS = 10
 End Enum
 
 Public Class ucProcessQueue

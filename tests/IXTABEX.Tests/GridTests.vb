@@ -1,0 +1,84 @@
+<Collection("Repository")>
+Public Class GridTests
+    Private ReadOnly conn As String = RepositoryFixture.ConnectionString
+
+    Private Function NewTenant(ByVal code As String, ByVal name As String) As TenantEntity
+        Dim t As New TenantEntity(conn)
+        t.Code = code
+        t.Name = name
+        t.Save()
+        Return t
+    End Function
+
+    Private Function Loaded(ByVal id As Long) As TenantEntity
+        Dim t As New TenantEntity(conn)
+        Assert.True(t.GetByID(id))
+        Return t
+    End Function
+
+    Private Function NewGrid(ByVal mode As UcDataGrid.SaveModeType) As UcDataGrid
+        Dim grid As New UcDataGrid()
+        grid.Datasource = New TenantEntity(conn)
+        grid.SaveMode = mode
+        grid.AddColumn("Code", "Code", 80, "NEW")
+        grid.AddColumn("Name", "Name", 200, "", UcDataGrid.ColumnDataType.STRING)
+        grid.RenderGrid()
+        Return grid
+    End Function
+
+    Private Function RowOf(ByVal grid As UcDataGrid, ByVal code As String) As Integer
+        For i As Integer = 0 To grid.RowCount - 1
+            If grid.GetCellValue(i, 0) = code Then Return i
+        Next
+        Throw New Exception("No row " & code)
+    End Function
+
+    <Fact>
+    Public Sub SaveGrid_WritesEditedCellsAndAddedRowsToTheirRecords()
+        Dim t = NewTenant("GRID1", "Before")
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.Overwrite)
+        Dim rows As Integer = grid.RowCount
+
+        grid.SetCellValue(RowOf(grid, "GRID1"), 1, "After")
+        grid.AddRow()
+        grid.SetCellValue(rows, 0, "GRID2")
+        grid.SetCellValue(rows, 1, "Added")
+        Assert.Equal("Before", Loaded(t.ID).Name)
+        grid.SaveGrid()
+
+        Assert.Equal("After", Loaded(t.ID).Name)
+        Dim reread = NewGrid(UcDataGrid.SaveModeType.AtSaveMethodCall)
+        Assert.Equal(rows + 1, reread.RowCount)
+        Assert.Equal("Added", reread.GetCellValue(RowOf(reread, "GRID2"), 1))
+    End Sub
+
+    <Fact>
+    Public Sub AtCellEdit_SavesEachEditAtOnce_AndRefusesSaveGrid()
+        Dim t = NewTenant("CELL1", "Before")
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
+
+        grid.SetCellValue(RowOf(grid, "CELL1"), 1, "Edited")
+
+        Assert.Equal("Edited", Loaded(t.ID).Name)
+        Assert.Throws(Of Exception)(Sub() grid.SaveGrid())
+    End Sub
+
+    <Fact>
+    Public Sub NumberColumns_KeepWholeNumbers()
+        Dim grid As New UcDataGrid()
+        grid.Datasource = New TenantEntity(conn)
+        grid.SaveMode = UcDataGrid.SaveModeType.AtSaveMethodCall
+        grid.AddColumn("Code", "Code", 80, "", UcDataGrid.ColumnDataType.RInt)
+        grid.AddColumn("Name")
+        grid.RenderGrid()
+        Dim rows As Integer = grid.RowCount
+        grid.AddRow()
+        grid.AddRow()
+
+        grid.SetCellValue(rows, 0, "2.5")
+        grid.SetCellValue(rows + 1, 0, "abc")
+
+        Assert.Equal("2", grid.GetCellValue(rows, 0))
+        Assert.Equal("0", grid.GetCellValue(rows + 1, 0))
+    End Sub
+End Class
