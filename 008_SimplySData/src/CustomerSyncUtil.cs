@@ -1,5 +1,4 @@
 using System;
-using Sage.Integration.Server.Model;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds.GCRM;
 
@@ -44,6 +43,11 @@ namespace Simply.SData
             date = customer.AuditStamp.Date;
             time = customer.AuditStamp.Time;
             return true;
+        }
+
+        protected override object GetObjectToValidate(LorriTo.Integration.SData.Feeds.SimplyCompositeModel compModel)
+        {
+            return (compModel as TradingAccountCompositeModel).Model.Ledger;
         }
     }
 }

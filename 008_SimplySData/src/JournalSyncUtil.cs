@@ -7,7 +7,6 @@ using Simply.Domain;
 using Simply.Domain.Journals;
 using Simply.Domain.Journals.DataMapping;
 using Simply.Domain.Journals.APARJournals;
-using Simply.Domain.LedgerFiscalPeriod;
 using Simply.Domain.Journals.APARJournals.ARJournals;
 using Simply.Domain.Utility;
 

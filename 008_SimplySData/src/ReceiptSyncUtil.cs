@@ -1,11 +1,9 @@
 using System;
-using Sage.Integration.Server.Model;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds.GCRM;
 using Simply.Domain.Journals;
 using Simply.Domain.Journals.DataMapping;
 using Simply.Domain.Journals.APARJournals;
-using Simply.Domain.LedgerFiscalPeriod;
 using Simply.Domain.Journals.APARJournals.ARJournals;
 
 
@@ -50,6 +48,11 @@ namespace Simply.SData
                  receiptModel.LoadLookupJournal(receiptHeader, false, true);
              }
              return receiptModel;
+         }
+
+         protected override object GetObjectToValidate(LorriTo.Integration.SData.Feeds.SimplyCompositeModel compModel)
+         {
+             return compModel.Data;
          }
     }
 }

@@ -2,14 +2,14 @@ using System;
 using Simply.Domain.Security;
 using Simply.Domain.Utility;
 using Simply.SData.Utility;
-using Simply.SData.Variables;
 using System.IO;
 
 namespace Simply.SData
 {
     public class SDataFactory
     {
-        private const string STUBSERVERINI = "c:\\BBSData.ini";
+        private static readonly string STUBSERVERINI = Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
+            System.Configuration.ConfigurationManager.AppSettings["BBSDataIni"] ?? "c:\\BBSData.ini");
 
         public static bool IgnoreAllCertificateErrors
         {

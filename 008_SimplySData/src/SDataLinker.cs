@@ -10,7 +10,6 @@ using LorriTo.Domain.Entities;
 using Sage.Integration.Messaging.Model;
 using CyveVo.DataAccess.EntityFilters;
 using Sage.DALRONO.RALNONO.Framework.Common;
-using Simply.SData.Variables;
 using LorriTo.Integration.SData.Feeds.GCRM;
 using LorriTo.Domain.Entities.Collections;
 

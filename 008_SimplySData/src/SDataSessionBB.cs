@@ -6,10 +6,8 @@ using System.Net;
 using Sage.Common.Syndication;
 using System.IO;
 using Simply.Domain.Utility;
-using CyveVo.Integration.SData.Simply.Feeds;
 using System.Security.Cryptography.X509Certificates;
 using LorriTo.Integration.SData.Feeds.BillingBoss;
-using LorriTo.Integration.SData.Feeds.Schemas;
 using LorriTo.Common.Interfaces;
 using Simply.SData.Utility;
 

@@ -18,8 +18,6 @@ namespace Simply.SData
         public SDataSyncWorkflow()
         {
             m_session = null;
-
-            this.m_session.ResourceManager = CreateContractResourceManager();
         }
         public SDataSyncWorkflow(SDataSession session)
         {
@@ -31,7 +29,11 @@ namespace Simply.SData
         protected SDataSession SDataSessionInstance
         {
             get { return this.m_session; }
-            set { this.m_session = value; }
+            set
+            {
+                this.m_session = value;
+                this.m_session.ResourceManager = CreateContractResourceManager();
+            }
         }
 
         protected abstract IContractResourceManager CreateContractResourceManager();
@@ -126,11 +128,11 @@ namespace Simply.SData
             AddLinkAndSyncTasks(taskList, AbstractResourceKind.Tax, progressName);
 
             progressName = SimplyLanguage.Instance.GetString("NET_BBIntegration", "SYNC_INVOICES");
-            AddLinkAndSyncTasks(taskList, AbstractResourceKind.CustomerSalesInvoice, progressName);
+            AddLinkAndSyncTasks(taskList, AbstractResourceKind.SalesInvoice, progressName);
 
             progressName = SimplyLanguage.Instance.GetString("NET_BBIntegration", "SYNC_RECEIPTS");
 
-            AddLinkAndSyncTasks(taskList, AbstractResourceKind.CustomerReceipt, progressName);
+            AddLinkAndSyncTasks(taskList, AbstractResourceKind.Receipt, progressName);
 
             SDataFactory.FormatTaskList(taskList);
             return taskList;

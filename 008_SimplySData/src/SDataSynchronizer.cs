@@ -15,7 +15,6 @@ using Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections;
 
 using CyveVo.DataAccess.EntityFilters;
 
-using CyveVo.SData.Feeds;
 
 namespace Simply.SData
 {

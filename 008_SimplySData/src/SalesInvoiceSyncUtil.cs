@@ -1,11 +1,9 @@
 using System;
-using Sage.Integration.Server.Model;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds.GCRM;
 using Simply.Domain.Journals;
 using Simply.Domain.Journals.DataMapping;
 using Simply.Domain.Journals.APARJournals;
-using Simply.Domain.LedgerFiscalPeriod;
 using Simply.Domain.Journals.APARJournals.ARJournals;
 
 
@@ -45,6 +43,11 @@ namespace Simply.SData
             var salesModel = new SalesModel();
             salesModel.InvoiceUtility.LoadLookupJournal(resourceId, false, false);
             return salesModel;
+        }
+
+        protected override object GetObjectToValidate(LorriTo.Integration.SData.Feeds.SimplyCompositeModel compModel)
+        {
+            return compModel.Data;
         }
         
     }

@@ -6,11 +6,11 @@ using System.Xml.Serialization;
 using Sage.Common.Syndication;
 
 using LorriTo.Integration.SData.Feeds;
+using Simply.SData.Utility;
 using Simply.Domain.Utility;
 
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 
-using CyveVo.DataTypes;
 
 namespace Simply.SData
 {

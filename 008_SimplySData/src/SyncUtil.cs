@@ -5,13 +5,11 @@ using Simply.SData.Utility;
 using LorriTo.Domain.Entities;
 using LorriTo.Domain.Entities.Collections;
 using Simply.Domain.Utility;
-using LorriTo.BusinessLogic;
 using LorriTo.Integration.SData.Feeds;
 
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections;
 
-using CyveVo.DataTypes;
 using CyveVo.DataAccess.EntityFilters;
 
 namespace Simply.SData
@@ -26,9 +24,9 @@ namespace Simply.SData
             {
                 case AbstractResourceKind.Customer:
                     return new CustomerSyncUtil();
-                case AbstractResourceKind.CustomerSalesInvoice:
+                case AbstractResourceKind.SalesInvoice:
                     return new SalesInvoiceSyncUtil();
-                case AbstractResourceKind.CustomerReceipt:
+                case AbstractResourceKind.Receipt:
                     return new ReceiptSyncUtil();
                 case AbstractResourceKind.Tax:
                     return new TaxSyncUtil();

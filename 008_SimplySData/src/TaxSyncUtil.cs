@@ -1,5 +1,4 @@
 using System;
-using Sage.Integration.Server.Model;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds.GCRM;
 using Simply.Domain;

@@ -1,8 +1,11 @@
 // Stand-in for the SData web service: starts the server from the settings (App.config) and arguments:
-//   SDataServer.exe [-port N] [-pagesize N] [-user email:password[:dataset]]...
+//   SDataServer.exe [-port N] [-pagesize N] [-user email:password[:dataset]]... [-data folder]
+// -data loads the service's records: each {kind}.xml of the folder, an Atom feed, into that kind.
 using System;
 using System.Configuration;
+using System.IO;
 using System.Threading;
+using System.Xml.Linq;
 
 namespace SDataServer
 {
@@ -31,11 +34,16 @@ namespace SDataServer
                         string[] parts = args[i + 1].Split(':');
                         server.AddUser(parts[0], parts.Length > 1 ? parts[1] : string.Empty, parts.Length > 2 ? parts[2] : null);
                     }
+                    else if (args[i] == "-data")
+                    {
+                        foreach (string file in Directory.GetFiles(args[i + 1], "*.xml"))
+                            server.Load(Path.GetFileNameWithoutExtension(file), XDocument.Load(file).Root);
+                    }
                 }
             }
             catch (FormatException)
             {
-                Console.Error.WriteLine("usage: SDataServer.exe [-port N] [-pagesize N] [-user email:password[:dataset]]...");
+                Console.Error.WriteLine("usage: SDataServer.exe [-port N] [-pagesize N] [-user email:password[:dataset]]... [-data folder]");
                 return 2;
             }
 

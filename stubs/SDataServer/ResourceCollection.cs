@@ -107,6 +107,12 @@ namespace SDataServer
             });
         }
 
+        /// <summary>The entries linked to a uuid, deleted ones too.</summary>
+        public List<StoredEntry> Linked()
+        {
+            return m_entries.FindAll(delegate(StoredEntry entry) { return entry.Uuid != Guid.Empty; });
+        }
+
         /// <summary>
         /// The entries a consumer lacks, from the digest it posted: all current entries when it names no
         /// tick of this endpoint, else those changed (deleted ones too) after that tick. The ticks it gives

@@ -9,11 +9,16 @@
 //   GET    {kind}/$syncSource('id')      the entries changed since the consumer's tick, with the digest
 //   DELETE {kind}/$syncSource('id')      ends the sync (RequestVerb.END)
 //   GET    {kind}/$syncDigest            the kind's digest
+//   GET    {kind}/$linked                the linked entries (those with a uuid), deleted ones too
+//   POST   {kind}/$linked                links the entry of the posted key to the posted uuid (201)
+//   PUT    {kind}/$linked/uuid           the same for a link that changes ({kind}/$linked('uuid') too)
 // Each request needs the Basic credentials of one of its users (401 otherwise); its users are the
-// entries of the users kind, given with AddUser.
+// entries of the users kind, given with AddUser. The service's own records are posted, or loaded from
+// Atom feed files with Load.
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Text;
 using System.Text.RegularExpressions;
@@ -150,7 +155,7 @@ namespace SDataServer
             for (int i = 0; i < segments.Length; i++)
                 segments[i] = Uri.UnescapeDataString(segments[i]);
 
-            if (segments.Length < 5 || segments.Length > 6 || string.Compare(segments[0], "sdata", true) != 0)
+            if (segments.Length < 5 || segments.Length > 7 || string.Compare(segments[0], "sdata", true) != 0)
             {
                 SendDiagnosis(response, HttpStatusCode.NotFound, "ResourceKindNotFound", "No resource kind at " + path);
                 return;
@@ -164,12 +169,12 @@ namespace SDataServer
             lock (m_lock)
             {
                 ResourceCollection collection = GetCollection(kind);
-                if (segments.Length == 6)
+                if (segments.Length >= 6)
                 {
                     string operation;
                     string id;
                     SplitPredicate(segments[5], out operation, out id);
-                    HandleOperation(request, response, collection, endpoint, operation, Unquote(id), query);
+                    HandleOperation(request, response, collection, endpoint, operation, segments.Length == 7 ? segments[6] : Unquote(id), query);
                 }
                 else if (predicate == null)
                 {
@@ -263,6 +268,14 @@ namespace SDataServer
                     new XElement(SData + "payload", DigestElement(collection, endpoint)));
                 Send(response, HttpStatusCode.OK, "application/atom+xml", entry);
             }
+            else if (operation == "$linked" && request.HttpMethod == "GET")
+            {
+                SendFeed(request, response, collection, endpoint, collection.Linked(), query);
+            }
+            else if (operation == "$linked" && (request.HttpMethod == "POST" || request.HttpMethod == "PUT"))
+            {
+                Link(request, response, collection, endpoint);
+            }
             else
             {
                 SendDiagnosis(response, HttpStatusCode.NotFound, "ResourceNotFound", operation + (id == null ? string.Empty : "('" + id + "')") + " is not known for " + collection.Kind + ".");
@@ -280,6 +293,44 @@ namespace SDataServer
             StoredEntry entry = collection.Add(key == null ? null : key.Value, uuid, title, resource);
             response.AddHeader("Location", endpoint + "('" + entry.Key + "')");
             Send(response, HttpStatusCode.Created, "application/atom+xml", EntryElement(entry, endpoint, true));
+        }
+
+        /// <summary>Gives the entry of the posted key the posted uuid; the entry itself is not changed.</summary>
+        private void Link(HttpListenerRequest request, HttpListenerResponse response, ResourceCollection collection, string endpoint)
+        {
+            XElement resource;
+            Guid uuid;
+            string title;
+            if (!ReadEntry(request, response, out resource, out uuid, out title))
+                return;
+            XAttribute key = resource.Attribute(SData + "key");
+            StoredEntry entry = key == null ? null : collection.Find(key.Value);
+            if (entry == null || uuid == Guid.Empty)
+            {
+                SendDiagnosis(response, HttpStatusCode.BadRequest, "BadContent", "A link needs the key of an entry of " + collection.Kind + " and a uuid.");
+                return;
+            }
+            entry.Uuid = uuid;
+            Send(response, request.HttpMethod == "POST" ? HttpStatusCode.Created : HttpStatusCode.OK, "application/atom+xml", EntryElement(entry, endpoint, true));
+        }
+
+        /// <summary>Adds the entries of an Atom feed (a file of the service's records) to the kind.</summary>
+        public void Load(string kind, XElement feed)
+        {
+            lock (m_lock)
+            {
+                ResourceCollection collection = GetCollection(kind);
+                foreach (XElement element in feed.Elements(Atom + "entry"))
+                {
+                    XElement payload = element.Element(SData + "payload");
+                    XElement resource = payload == null ? null : payload.Elements().FirstOrDefault();
+                    if (resource == null)
+                        continue;
+                    XAttribute key = resource.Attribute(SData + "key");
+                    XAttribute uuid = resource.Attribute(SData + "uuid");
+                    collection.Add(key == null ? null : key.Value, uuid == null ? Guid.Empty : new Guid(uuid.Value), (string)element.Element(Atom + "title"), new XElement(resource));
+                }
+            }
         }
 
         private bool ReadEntry(HttpListenerRequest request, HttpListenerResponse response, out XElement resource, out Guid uuid, out string title)

@@ -25,7 +25,6 @@ using LorriTo.Integration.SData.Feeds;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic.DataTypes;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic.Collections;
-using Sage.DALRONO.RALNONO.Framework.BusinessLogic.ComponentTypes;
 using CyveVo.DataAccess;
 using CyveVo.DataAccess.EntityFilters;
 using CyveVo.DataAccess.Custom.EntityFilters;

@@ -4,7 +4,7 @@ using Simply.Domain.Utility;
 
 namespace Simply.Domain
 {
-    public class VersionFactoryDomain
+    public partial class VersionFactoryDomain
     {
         private static readonly VersionFactoryDomain s_instance = new VersionFactoryDomain();
 

@@ -6,7 +6,7 @@ using Sage.DALRONO.RALNONO.Framework.DataAccess;
 
 namespace LorriTo.DataAccess.Custom
 {
-    public class SDataDataService
+    public partial class SDataDataService
     {
         /// <summary>The id of the invoicing-service tax of the name, rate and precedence; 0 when there is none.</summary>
         public int GetSDataTaxId(string name, double rate, short precedence)

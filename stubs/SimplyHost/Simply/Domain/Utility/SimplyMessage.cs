@@ -9,7 +9,7 @@ namespace Simply.Domain.Utility
         SDATA_INVOICE_TOTAL_DIFFERENCE
     }
 
-    public class SimplyMessage
+    public partial class SimplyMessage
     {
         public SimplyMessage(SimplyMessageId id, string message)
         {
