@@ -85,7 +85,7 @@ Public Class AEntityNodeObject
         ' A Nothing or empty connection string reaches ALEntity unchanged.
         If Not ConnectionString Is Nothing Then
             If ConnectionString.Length > 0 Then
-                If ConnectionString.Substring(1, 8) = "Provider" Then
+                If ConnectionString.Substring(0, 8) = "Provider" Then
                     ConnectionString = ConnectionString
                 Else
                     ConnectionString = SVDConn(ConnectionString)
@@ -100,12 +100,14 @@ Public Class AEntityNodeObject
     ''' <summary>
     ''' Turns an SVD file path into a Jet OLEDB connection string with the database password
     ''' appended. Example: " C:\r.svd " becomes "Provider=Microsoft.Jet.OLEDB.4.0;Data
-    ''' Source=C:\r.svd;" followed by the "Jet OLEDB:Database Password=" setting.
+    ''' Source=C:\r.svd;" followed by the "Jet OLEDB:Database Password=" setting. An SVD file that
+    ''' holds a connection string as text (no Jet here) gives that string.
     ''' </summary>
     Private Function SVDConn(Optional ByVal strSVDConn As String = "") As String
 
         SVDConn = strSVDConn
         SVDConn = Trim(SVDConn)
+        If IO.File.Exists(SVDConn) AndAlso IO.File.ReadAllText(SVDConn).IndexOf(ChrW(0)) < 0 Then Return IO.File.ReadAllText(SVDConn).Trim()
         ' Only the first 8 characters, "Provider", are compared, ignoring case. Any string
         ' that starts with it gets no provider or data source prefix.
         If UCase(Left(SVDConn, Len(Left("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=", 8)))) <> _

@@ -55,6 +55,7 @@ Public Class ucThreadManage
       Node = NodeThread.Nodes.Add(mstrError)
       NodeThread.Expand()
       Node.ImageKey = "Fail"
+      RaiseEvent ErrorOccurred(mstrError, NodeThread)
     End If
 
   End Sub
