@@ -161,7 +161,7 @@ Public Class cTenantConnCache
 
     Private Sub LoadConnType(ByVal CId As Integer)
 
-        Dim objConnType As New cConnectionType(Me.ConnectionString)
+        Dim objConnType As New CSAASConnectionType(Me.ConnectionString)
 
         If objConnType.GetByID(CId) Then
 

@@ -21,7 +21,9 @@ Public Class fmTenantViewer
   Private ReadOnly Property ConnectionString() As String
     Get
       ' Built from SVDPath on every read, so a later change to SVDPath changes which repository
-      ' file new entities open.
+      ' file new entities open. A repository given by its connection string, as where no Jet file
+      ' database can be had, is used as it is.
+      If Me.SVDPath.Contains("=") Then Return Me.SVDPath
       Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Me.SVDPath & ";Jet OLEDB:Database Password=" & "YOUR_REPOSITORY_DB_PASSWORD" & ";"
     End Get
   End Property

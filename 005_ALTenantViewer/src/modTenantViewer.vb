@@ -44,7 +44,8 @@ Module modTenantViewer
             Next
 
             'Se il parametro è stato passato deve esistere il file 
-            If gStrRepositoryPath <> "" Then
+            ' (a repository given by its connection string is no file).
+            If gStrRepositoryPath <> "" AndAlso Not gStrRepositoryPath.Contains("=") Then
                 If System.IO.File.Exists(gStrRepositoryPath) = False Then
                     Throw New Exception("File not found :" & gStrRepositoryPath)
                 End If

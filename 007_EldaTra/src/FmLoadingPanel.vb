@@ -12,7 +12,7 @@ Public Class FmLoadingPanel
     ''' </summary>
     Private Sub SetVisible(ByRef controlObject As Control, ByVal visible As Boolean)
         Try
-            If controlObject.InvokeRequired Then
+            If Me.InvokeRequired Then
                 Dim d As New SetCallback(AddressOf SetVisible)
                 Me.Invoke(d, New Object() {controlObject, visible})
             Else
@@ -25,7 +25,7 @@ Public Class FmLoadingPanel
 
     Private Sub SetText(ByRef controlObject As Control, ByVal text As String)
         Try
-            If controlObject.InvokeRequired Then
+            If Me.InvokeRequired Then
                 Dim d As New SetTextCallback(AddressOf SetText)
                 Me.Invoke(d, New Object() {controlObject, text})
             Else

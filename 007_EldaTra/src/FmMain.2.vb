@@ -352,7 +352,10 @@ Partial Public Class FmMain
         'If the calling thread is different than the GUI thread then use the invoke method on the control to marshal the call. It is similar to sending a message to the form.
         'If the calling thread is the GUI thread you can set the property directly.
         Try
-            If controlObject.InvokeRequired Then
+            ' The form that Invoke marshals to answers whether an invoke is needed: under Mono a
+            ' control whose window is not made yet needs none, and one made off the GUI thread
+            ' always would.
+            If Me.InvokeRequired Then
                 ' SetCallback must keep the same parameter list as this method, and the object
                 ' array below must list the arguments in the same order.
                 Dim d As New SetCallback(AddressOf SetProperty)

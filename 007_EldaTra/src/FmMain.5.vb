@@ -381,7 +381,7 @@ Partial Public Class FmMain
                             "WHERE  (((report_entity.report_entity_type_id)=9)) " &
                             "AND ((vw_tenant_report_acc.tenant_id = " & fintTenantID & ") " &
                             "OR (vw_tenant_report_acc.tenant_id IS NULL))" &
-                            "ORDER BY report." & gStrReportSortField & " " & IIf(gBlnReportSortDesc, "DESC", "ASC")
+                            "ORDER BY " & gStrReportSortField & " " & IIf(gBlnReportSortDesc, "DESC", "ASC")
         End If
 
         objDR = objSQL.GetDataReader(strSQL)
@@ -489,7 +489,7 @@ Partial Public Class FmMain
             "function_id, " & _
             "restrictive)" & _
             "SELECT " & _
-            "'Report - ' + '[' + new_entries.name +']'  + ' - Use'  AS name, " & _
+            "CONCAT('Report - [', new_entries.name, '] - Use') AS name, " & _
             "new_entries.id as object_id, " & _
             "new_entries.object_type_id, " & _
             "new_entries.function_id, " & _
@@ -666,7 +666,7 @@ Partial Public Class FmMain
 
         ' Same anti-join pattern as for reports, with containers as object type 3 and function
         ' 10301. The two name expressions differ only in how the numeric id is made into text in
-        ' SQL: & in one, Str() in the other.
+        ' SQL: & in one, CONCAT in the other.
         strSQL = "INSERT INTO acl ( " & _
             "name," & _
             "object_id, " & _
@@ -676,7 +676,7 @@ Partial Public Class FmMain
             "SELECT " & _
             IIf(IsSageAccBI(), _
              "'Container ID ' + '[' & new_entries.id & ']'  + ' - Use in Report'  AS name, ", _
-             "'Container ID ' + '[' + Str(new_entries.id) + ']'  + ' - Use in Report'  AS name, ") & _
+             "CONCAT('Container ID [', new_entries.id, '] - Use in Report') AS name, ") & _
             "new_entries.id as object_id, " & _
             "new_entries.object_type_id, " & _
             "new_entries.function_id, " & _

@@ -32,6 +32,17 @@ Partial Public Class FmMain
         InsertPriorityTreeNode
     End Enum
 
+    ' The values the report sort settings store (ReportSortField, ReportSortDesc): 0 is the first.
+    Public Enum eReportSortFields
+        eID
+        eName
+    End Enum
+
+    Public Enum eReportSortOrder
+        eAscending
+        eDescending
+    End Enum
+
     'setCallback() - sets properties of the form that can only be manipulated from the main thread
     Public Delegate Sub SetCallback(ByRef control As Control, ByVal propertyName As PropertyTypes, ByVal value As Object, ByVal value2 As Object)
 
@@ -131,8 +142,8 @@ Partial Public Class FmMain
         ' "C:\A\B\C\" becomes "C:\A\B\C", then "C:\A\B", then "C:\A", and the help file is looked
         ' for under "C:\A\Help".
         strHelpFilePath = strHelpFilePath.Substring(0, Len(strHelpFilePath) - 1)
-        strHelpFilePath = strHelpFilePath.Substring(0, strHelpFilePath.LastIndexOf("\"))
-        strHelpFilePath = strHelpFilePath.Substring(0, strHelpFilePath.LastIndexOf("\"))
+        strHelpFilePath = strHelpFilePath.Substring(0, strHelpFilePath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+        strHelpFilePath = strHelpFilePath.Substring(0, strHelpFilePath.LastIndexOf(IO.Path.DirectorySeparatorChar))
 
         Dim strHelpFile As String
 

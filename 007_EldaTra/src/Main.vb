@@ -60,7 +60,8 @@ Module Main
 
         ' Checked only after every argument is read; the path must name an existing file, not a
         ' folder.
-        If gStrRepositoryPath <> "" Then    'Si l'utilisateur precise un repository, on verifie qu'il existe
+        ' A repository given by its connection string, as where no Jet file database can be had, is no file.
+        If gStrRepositoryPath <> "" AndAlso Not gStrRepositoryPath.Contains("=") Then    'Si l'utilisateur precise un repository, on verifie qu'il existe
             If File.Exists(gStrRepositoryPath) = False Then
                 Throw New Exception(My.Resources.FILE_NOT_FOUND & " : " & gStrRepositoryPath)
             End If
@@ -83,7 +84,9 @@ Module Main
         Dim strPassword As String = ""
         ' A repository path selects a Jet file database; otherwise the credentials are appended to
         ' the end of the base string that CInformation returns.
-        If gStrRepositoryPath IsNot Nothing AndAlso gStrRepositoryPath <> "" Then
+        If gStrRepositoryPath IsNot Nothing AndAlso gStrRepositoryPath.Contains("=") Then
+            Ret = gStrRepositoryPath
+        ElseIf gStrRepositoryPath IsNot Nothing AndAlso gStrRepositoryPath <> "" Then
             Ret = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & gStrRepositoryPath & ";Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
         Else
             Ret = CInformation.GetUnSecuredConnectionString(bUnSecured, strUserName, strPassword)
@@ -120,7 +123,7 @@ Module Main
                     ' shutdown.
                     Do While (True)
                         bCancel = False
-                        strPass = BravoMex(My.Resources.Resources.ENTER_PASSWORD, "", True, False, True, bCancel)
+                        strPass = ALGUIFunctions.ALInputBox(My.Resources.Resources.ENTER_PASSWORD, "", True, False, True, bCancel)
                         If bCancel Then
                             End
                         ElseIf strPass = "" Then

@@ -43,7 +43,7 @@ Partial Public Class FmMain
                  "SELECT " & _
                  IIf(IsSageAccBI(), _
                         "'Folder Id ' + '[' & new_entries.id & '] - ['  + new_entries.name + ']  : Allow All'  AS name, ", _
-                        "'Folder Id ' + '[' + Str(new_entries.id) + '] - ['  + new_entries.name + ']  : Allow All'  AS name, ") & _
+                        "CONCAT('Folder Id [', new_entries.id, '] - [', new_entries.name, ']  : Allow All') AS name, ") & _
                  "new_entries.id as object_id, " & _
                  "new_entries.object_type_id, " & _
                  "new_entries.function_id, " & _

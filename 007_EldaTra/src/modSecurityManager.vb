@@ -16,7 +16,7 @@ Module modSecurityManager
         Return False
     End Function
 
-    Public Function IsRALNEZOStartMode() As Boolean
+    Public Function IsDCSStartMode() As Boolean
 
         ' Command() returns the whole argument string, so any extra argument makes this False.
         Dim strCommandLine As String = Command().ToUpper

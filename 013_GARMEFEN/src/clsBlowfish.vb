@@ -27,6 +27,8 @@ Public Class clsBlowfish
     End Function
 
     Public Function DecryptString(ByVal Text As String, ByVal Key As String, Optional ByVal IsTextInHex As Boolean = False) As String
+        ' No stored text (a password never set) decrypts to no text.
+        If String.IsNullOrEmpty(Text) Then Return ""
         Dim abytText() As Byte
         If IsTextInHex Then
             ReDim abytText(Text.Length \ 2 - 1)

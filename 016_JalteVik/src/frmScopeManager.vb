@@ -72,8 +72,8 @@ Public Class frmScopeManager
         ' dropped: C:\A\B\C\ gives C:\A, so the help file is looked for under C:\A\Help.
         strAppPath = AppDomain.CurrentDomain.BaseDirectory
         strAppPath = strAppPath.Substring(0, Len(strAppPath) - 1)
-        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf("\"))
-        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf("\"))
+        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Dim fileToTest As String = strAppPath + "\Help\BX56Aeng.chm"
         If System.IO.File.Exists(fileToTest) Then
             System.Diagnostics.Process.Start(fileToTest)
@@ -134,7 +134,7 @@ Public Class frmScopeManager
 
         strAppPath = AppDomain.CurrentDomain.BaseDirectory
         strAppPath = strAppPath.Substring(0, Len(strAppPath) - 1)
-        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf("\"))
+        strAppPath = strAppPath.Substring(0, strAppPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
         Return strAppPath
     End Function
 

@@ -22,6 +22,8 @@ Module modScopeManager
 
 
     Public Sub Main()
+        ParseCommandLine()
+        Application.Run(New frmScopeManager)
     End Sub
 
     Public Sub HandleError(ByVal ex As Exception)

@@ -74,8 +74,8 @@ Public Class ucJalteVik
 
     Private Sub LoadTenants()
         Dim lvix As ListViewItem
-        Dim csamt As ALTenant
-        Dim csamt2 As New ALTenant(gstrConn)
+        Dim csamt As cTenant
+        Dim csamt2 As New cTenant(gstrConn)
 
         'this is (all) nodes
         lvix = lstObjectScope.Items.Add(("ALL"), My.Resources.TENANT_LIST_HEADER, "")

@@ -169,10 +169,10 @@ Public Class ALDateDimGenerator
                     mstrSQL = mstrSQL & "(" & Environment.NewLine
                     mstrSQL = mstrSQL & "" & mlngTotalDate & ", " & Environment.NewLine
 
-                    ' SQL Server gets 'dd MMM yyyy', such as '05 Mar 2021'. Otherwise the form is
-                    ' '2021-03-05', with the month padded by hand.
+                    ' SQL Server mode gets the ISO date, such as '2021-03-05'. Otherwise the same
+                    ' form is built with the month padded by hand.
                     If mblnSQLServerMode = True Then
-                        mstrSQL = mstrSQL & "'" & mdtDate2.ToString("dd MMM yyyy") & "', " & Environment.NewLine
+                        mstrSQL = mstrSQL & "'" & mdtDate2.ToString("yyyy-MM-dd") & "', " & Environment.NewLine
                     Else
                         mstrSQL = mstrSQL & " '" & mdtDate2.ToString("yyyy") & "-" & IIf(mdtDate2.Month.ToString.Length = 1, "0", "") & mdtDate2.Month.ToString & "-" & mdtDate2.ToString("dd") & "', " & Environment.NewLine
                     End If
@@ -271,11 +271,11 @@ Public Class ALDateDimGenerator
     End Function
 
     ''' <summary>
-    ''' The long column names are used only when the target table name equals the public holiday
-    ''' table resource name.
+    ''' The long column names are used only when the target table name equals the date dimension
+    ''' table resource name, as ALDateDim reads them.
     ''' </summary>
     Private Function CalMonthOfYearFieldName() As String
-        If mstrTableName = My.Resources.PublicHolidayTableName Then
+        If mstrTableName = My.Resources.DateDimTableName Then
             Return "cal_month_of_the_year"
         Else
             Return "cal_mon_of_the_yr"
@@ -283,7 +283,7 @@ Public Class ALDateDimGenerator
     End Function
 
     Private Function CalMonthOfYearFieldNameText() As String
-        If mstrTableName = My.Resources.PublicHolidayTableName Then
+        If mstrTableName = My.Resources.DateDimTableName Then
             Return "cal_month_of_the_year_txt"
         Else
             Return "cal_mon_of_the_yr_ch"

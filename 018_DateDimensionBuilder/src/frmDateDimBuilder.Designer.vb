@@ -139,13 +139,13 @@ Partial Class frmDateDimBuilder
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.pnlHolidays.Location = New System.Drawing.Point(10, 9)
         Me.pnlHolidays.Name = "pnlHolidays"
-        Me.pnlHolidays.Size = New System.Drawing.Size(606, 366)
+        Me.pnlHolidays.Size = New System.Drawing.Size(606, 320)
         Me.pnlHolidays.TabIndex = 22
         '
         'btnAdd
         '
         Me.btnAdd.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnAdd.Location = New System.Drawing.Point(458, 388)
+        Me.btnAdd.Location = New System.Drawing.Point(458, 335)
         Me.btnAdd.Name = "btnAdd"
         Me.btnAdd.Size = New System.Drawing.Size(69, 21)
         Me.btnAdd.TabIndex = 19
@@ -155,7 +155,7 @@ Partial Class frmDateDimBuilder
         'btnSave
         '
         Me.btnSave.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnSave.Location = New System.Drawing.Point(383, 387)
+        Me.btnSave.Location = New System.Drawing.Point(383, 334)
         Me.btnSave.Name = "btnSave"
         Me.btnSave.Size = New System.Drawing.Size(69, 22)
         Me.btnSave.TabIndex = 21
@@ -166,7 +166,7 @@ Partial Class frmDateDimBuilder
         'btnDelete
         '
         Me.btnDelete.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnDelete.Location = New System.Drawing.Point(533, 388)
+        Me.btnDelete.Location = New System.Drawing.Point(533, 335)
         Me.btnDelete.Name = "btnDelete"
         Me.btnDelete.Size = New System.Drawing.Size(69, 22)
         Me.btnDelete.TabIndex = 20
@@ -191,7 +191,7 @@ Partial Class frmDateDimBuilder
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.pnlViewDateDim.Location = New System.Drawing.Point(10, 26)
         Me.pnlViewDateDim.Name = "pnlViewDateDim"
-        Me.pnlViewDateDim.Size = New System.Drawing.Size(606, 366)
+        Me.pnlViewDateDim.Size = New System.Drawing.Size(606, 330)
         Me.pnlViewDateDim.TabIndex = 23
         '
         'FileToolStripMenuItem

@@ -83,9 +83,11 @@ Public Class frmDateDimBuilder
     ''' <summary>
     ''' The holiday grid is disposed and rebuilt on every entry to this tab, so it always reflects
     ''' the current table contents. Disposing the old grid also takes it off pnlHolidays before the
-    ''' new one is added.
+    ''' new one is added. The tab is entered when it is shown: under Mono, Enter comes again as the
+    ''' focus moves into the tab, in the middle of the click on the grid it would dispose.
     ''' </summary>
-    Private Sub tabHolidays_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabHolidays.Enter
+    Private Sub tabHolidays_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabHolidays.VisibleChanged
+        If Not tabHolidays.Visible Then Exit Sub
         If Not UcGrid1 Is Nothing Then
             UcGrid1.Dispose()
             UcGrid1 = Nothing
@@ -112,7 +114,8 @@ Public Class frmDateDimBuilder
         End Try
     End Sub
 
-    Private Sub tabViewData_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabViewData.Enter
+    Private Sub tabViewData_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabViewData.VisibleChanged
+        If Not tabViewData.Visible Then Exit Sub
 
         ' The date grid is rebuilt on every tab entry, like the holiday grid.
         If Not ucDateDimView Is Nothing Then
@@ -265,8 +268,8 @@ Public Class frmDateDimBuilder
         ' and Substring throws.
         Dim strPath As String = System.AppDomain.CurrentDomain.BaseDirectory
         strPath = strPath.Substring(0, Len(strPath) - 1)                      ' Removes the final "\"
-        strPath = strPath.Substring(0, strPath.LastIndexOf("\"))              ' Removes bin from the end
-        strPath = strPath.Substring(0, strPath.LastIndexOf("\"))              ' Removes the application folder from the end
+        strPath = strPath.Substring(0, strPath.LastIndexOf(IO.Path.DirectorySeparatorChar))              ' Removes bin from the end
+        strPath = strPath.Substring(0, strPath.LastIndexOf(IO.Path.DirectorySeparatorChar))              ' Removes the application folder from the end
         Dim strHelpFile As String = strPath & "\Help\BX56Aeng.chm"
         If System.IO.File.Exists(strHelpFile) Then
             Process.Start(strHelpFile)
@@ -290,10 +293,11 @@ Public Class frmDateDimBuilder
     End Sub
 
     ''' <summary>
-    ''' ByRef lets the caller's variable be cleared as well.
+    ''' ByRef lets the caller's variable be cleared as well. An object that is no COM object (the
+    ''' stand-in of the About box here) has no wrapper to release.
     ''' </summary>
     Sub ReleaseCOMObject(ByRef objCOM As Object)
-        If Not objCOM Is Nothing Then
+        If Not objCOM Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(objCOM) Then
             System.Runtime.InteropServices.Marshal.ReleaseComObject(objCOM)
             System.Runtime.InteropServices.Marshal.FinalReleaseComObject(objCOM)
             objCOM = Nothing

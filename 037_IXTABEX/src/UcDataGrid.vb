@@ -713,7 +713,7 @@ Partial Public Class UcDataGrid
         AtCellEdit
         AtSaveMethodCall
         ' The names the callers in other parts use for the same modes.
-        Immediate = AtCellEdit : Overwrite = AtSaveMethodCall
+        Immediate = AtCellEdit : Overwrite = AtCellEdit
     End Enum
 
     Public Enum ColumnDataType

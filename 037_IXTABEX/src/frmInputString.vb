@@ -15,12 +15,14 @@ Public Class frmInputString
 #Region " User Controls"
 
 
+    ' A dialog result hides the modal form as Hide does, and under Mono also enables the other
+    ' forms again.
     Private Sub UcOKCancel1_CancelPressed() Handles UcOKCancel1.CancelPressed
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub UcOKCancel1_OKPressed() Handles UcOKCancel1.OKPressed
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
 

@@ -36,7 +36,7 @@ Public Class GridTests
     <Fact>
     Public Sub SaveGrid_WritesEditedCellsAndAddedRowsToTheirRecords()
         Dim t = NewTenant("GRID1", "Before")
-        Dim grid = NewGrid(UcDataGrid.SaveModeType.Overwrite)
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.AtSaveMethodCall)
         Dim rows As Integer = grid.RowCount
 
         grid.SetCellValue(RowOf(grid, "GRID1"), 1, "After")
