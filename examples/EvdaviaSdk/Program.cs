@@ -99,6 +99,12 @@ namespace EvdaviaSdkExample
                 string[] lines = File.ReadAllLines(log);
                 Console.WriteLine("  engine: {0}", lines[lines.Length - 1]);
             }
+
+            // The code generator (032) writes the SDK calls a host program would make to run this report.
+            Console.WriteLine("Generated code to run report {0}:", first.ID);
+            Console.WriteLine(Evdavia.NET.Integration.Code.Generator.CSharp.SDKInstantiate());
+            Console.WriteLine(Evdavia.NET.Integration.Code.Generator.CSharp.SDKRunReport(Convert.ToInt64(first.ID)));
+            Console.WriteLine(Evdavia.NET.Integration.Code.Generator.CSharp.SDKRelease());
         }
 
         /// <summary>
