@@ -10,7 +10,10 @@ Public Class CDEExprJoiner
         ejAND = 1
         ejOR = 2
         ' The names the callers in other parts use for the same joiners.
-        [And] = ejAND : AndJ = ejAND : eAND = ejAND : [OR] = ejOR
+        [And] = ejAND
+        AndJ = ejAND
+        eAND = ejAND
+        [OR] = ejOR
     End Enum
     ReadOnly Property Type() As CDEExprJoiner.Types
         Get

@@ -19,8 +19,17 @@ Public Class CDEExprOperator
         otIsNull = 8
         otIsNotNull = 9
         ' The names the callers in other parts use for the same operators.
-        EqualsTo = otEqualTo : Equal = otEqualTo : [Equals] = otEqualTo : eEq = otEqualTo : eIs = otEqualTo
-        eIn = otIN : isin = otIN : IN_LIST = otIN : SMALLER_EQUAL = otLTEqualTo : eGreaterThanOrEqualTo = otGTEqualTo : eLessThan = otLessThan
+        EqualsTo = otEqualTo
+        Equal = otEqualTo
+        [Equals] = otEqualTo
+        eEq = otEqualTo
+        eIs = otEqualTo
+        eIn = otIN
+        isin = otIN
+        IN_LIST = otIN
+        SMALLER_EQUAL = otLTEqualTo
+        eGreaterThanOrEqualTo = otGTEqualTo
+        eLessThan = otLessThan
     End Enum
 
     ReadOnly Property Type() As CDEExprOperator.Types

@@ -113,12 +113,38 @@ Public Class CData
         eDateTime = 4
         eDateOnly = 5
         ' The names the callers in other parts use for the same five formats.
-        SQLFormatString = eString : StringFormat = eString : eALString = eString : eStringFormat = eString : eText = eString
-        TextType = eString : SQL_TEXT = eString : SQLString = eString : eVarChar = eString : Text = eString : [String] = eString
-        SQLNumber = eNumber : NumberFormat = eNumber : eNumber_WithoutSingleQuotes = eNumber : eLong = eNumber : eALIntNotNull = eNumber
-        NumberType = eNumber : eNumeric = eNumber : SQL_INTEGER = eNumber : SQLFormatNumber = eNumber : sqlFormatLong = eNumber
-        sqlInteger = eNumber : sqlNumeric = eNumber : eNumericFormat = eNumber : eBoolean = eNumber : NUMBER = eNumber
-        eALDate = eDate : sqlDate = eDate : SQL_DATE = eDate : sqlFormatDate = eDate : DateFormat = eDate : sqlFormatDateTime = eDateTime
+        SQLFormatString = eString
+        StringFormat = eString
+        eALString = eString
+        eStringFormat = eString
+        eText = eString
+        TextType = eString
+        SQL_TEXT = eString
+        SQLString = eString
+        eVarChar = eString
+        Text = eString
+        [String] = eString
+        SQLNumber = eNumber
+        NumberFormat = eNumber
+        eNumber_WithoutSingleQuotes = eNumber
+        eLong = eNumber
+        eALIntNotNull = eNumber
+        NumberType = eNumber
+        eNumeric = eNumber
+        SQL_INTEGER = eNumber
+        SQLFormatNumber = eNumber
+        sqlFormatLong = eNumber
+        sqlInteger = eNumber
+        sqlNumeric = eNumber
+        eNumericFormat = eNumber
+        eBoolean = eNumber
+        NUMBER = eNumber
+        eALDate = eDate
+        sqlDate = eDate
+        SQL_DATE = eDate
+        sqlFormatDate = eDate
+        DateFormat = eDate
+        sqlFormatDateTime = eDateTime
     End Enum
     ''' <summary>
     ''' The connection is created but not opened; the query methods open it on demand.

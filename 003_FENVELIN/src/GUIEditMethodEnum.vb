@@ -66,11 +66,23 @@ Public Enum GUIEditMethodEnum
     eEditableChildBrowseListView = 104
 
     ' The names the callers in other parts use for the same edit methods and exposer kinds.
-    ALFileBrowse = eFileBrowseTo : ALTextFileBrowse = eFileBrowseToOrEdit : ALPathBrowse = ePathBrowseTo : ALSubReportBrowse = ePathBrowseToNoEdit
-    ALDate = eDate : ALDateTime = eDateTime : ALTime = eTime
-    ForeignClassList = eDropDown : eLookupDropdown = eDropDown : Pick_One_From_List = eDropDown : eButtonSelectOne = eBrowseListView
-    ForeignClassGrid = eEditableBrowseListView : eEditDialog = eEditableBrowseListView
-    ChildClassGrid = eEditableChildBrowseListView : eGrid = eEditableChildBrowseListView : eEditDialogEmbedded = eEditableChildBrowseListView
+    ALFileBrowse = eFileBrowseTo
+    ALTextFileBrowse = eFileBrowseToOrEdit
+    ALPathBrowse = ePathBrowseTo
+    ALSubReportBrowse = ePathBrowseToNoEdit
+    ALDate = eDate
+    ALDateTime = eDateTime
+    ALTime = eTime
+    ForeignClassList = eDropDown
+    eLookupDropdown = eDropDown
+    Pick_One_From_List = eDropDown
+    eButtonSelectOne = eBrowseListView
+    ForeignClassGrid = eEditableBrowseListView
+    eEditDialog = eEditableBrowseListView
+    ChildClassGrid = eEditableChildBrowseListView
+    eGrid = eEditableChildBrowseListView
+    eEditDialogEmbedded = eEditableChildBrowseListView
     ' Flags that callers add to an exposer kind with Or.
-    eNoInsert = &H10000 : eNoDisabledTracking = &H20000
+    eNoInsert = &H10000
+    eNoDisabledTracking = &H20000
 End Enum

@@ -26,10 +26,10 @@ Module modTenantViewer
             ' existence is not checked here.
             gStrRepositoryPath = Command()
         Else
-            ' Assumes the first argument is -REPOS=. If -APP= or -CULTURE= comes first, that whole
-            ' argument becomes the path, and the existence check below throws.
-            gStrRepositoryPath = My.Application.CommandLineArgs(0).Replace(CONST_RepositoryPathSearch, "")
             For Each strArg In My.Application.CommandLineArgs
+                If strArg.StartsWith(CONST_RepositoryPathSearch) Then
+                    gStrRepositoryPath = strArg.Replace(CONST_RepositoryPathSearch, "")
+                End If
                 If strArg.Contains(CONST_AppCore) Then
 
                     gStrAppCore = strArg.Replace(modTenantViewer.CONST_AppCore, "")

@@ -221,15 +221,17 @@ Partial Public Class FmMain
             rbSortId.Tag = "X"
             rbSortName.Tag = "X"
             ' A setting of 0 selects ID or ascending. Any other value selects name or descending.
-            If My.Settings.ReportSortField = 0 Then
+            ' Mono's settings provider saves a setting still at its coded default as empty, which counts as
+            ' 0; Mono's radio buttons are not checked by Select as .NET's are, so name and descending are checked.
+            If Val(My.Settings.ReportSortField) = 0 Then
                 rbSortId.Select()
             Else
-                rbSortName.Select()
+                rbSortName.Checked = True
             End If
-            If My.Settings.ReportSortDesc = 0 Then
+            If Val(My.Settings.ReportSortDesc) = 0 Then
                 rbSortAsc.Select()
             Else
-                rbSortDesc.Select()
+                rbSortDesc.Checked = True
             End If
             'show form
             MinimizeBox = False

@@ -190,8 +190,11 @@ Partial Public Class FmMain
         Dim Message As String
         Dim position As Integer
 
-        ' An empty bold part writes nothing.
-        If BoldPart = "" Then Exit Sub
+        ' An empty bold part writes the second part alone.
+        If BoldPart = "" Then
+            ToOutput(SecondPart & ".")
+            Exit Sub
+        End If
 
         'Bold part is in BOLD. Second Part is just second.
         Message = BoldPart & " " & SecondPart & "."

@@ -68,9 +68,13 @@ Friend Class CCon
         Dim strSQL As String
         strSQL = "SELECT ci.*, ct.format, ct.date_format, ct.datetime_format, ct.datetime_delimeter, ct.conn_suffix " & _
                  "FROM connection_info ci INNER JOIN connection_type ct ON ci.connection_type_id = ct.id"
-        If mlngThisConnection <> 0 Then strSQL = strSQL & " WHERE ci.id = " & mlngThisConnection
+        If mlngThisConnection <> 0 Then strSQL = strSQL & " WHERE ci.id = ?"
         strSQL = strSQL & " ORDER BY ci.name, ci.id"
-        dvData = New CData(GConfig.SVDConnectionString).GetDataTable(strSQL).DefaultView
+        Dim oCmd As New Odbc.OdbcCommand(strSQL, New Odbc.OdbcConnection(GConfig.SVDConnectionString))
+        If mlngThisConnection <> 0 Then oCmd.Parameters.AddWithValue("id", mlngThisConnection)
+        Dim dtData As New DataTable
+        Call New Odbc.OdbcDataAdapter(oCmd).Fill(dtData)
+        dvData = dtData.DefaultView
         miCurrRow = 0
     End Sub
 

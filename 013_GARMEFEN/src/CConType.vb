@@ -31,9 +31,13 @@ Friend Class CConType
 
     Private Sub IBrowsable_Refresh() Implements IBrowsable.Refresh
         Dim strSQL As String = "SELECT * FROM connection_type"
-        If mlngThisConnectionType <> 0 Then strSQL = strSQL & " WHERE id = " & mlngThisConnectionType
+        If mlngThisConnectionType <> 0 Then strSQL = strSQL & " WHERE id = ?"
         strSQL = strSQL & " ORDER BY name, id"
-        dvData = New CData(GConfig.SVDConnectionString).GetDataTable(strSQL).DefaultView
+        Dim oCmd As New Odbc.OdbcCommand(strSQL, New Odbc.OdbcConnection(GConfig.SVDConnectionString))
+        If mlngThisConnectionType <> 0 Then oCmd.Parameters.AddWithValue("id", mlngThisConnectionType)
+        Dim dtData As New DataTable
+        Call New Odbc.OdbcDataAdapter(oCmd).Fill(dtData)
+        dvData = dtData.DefaultView
         miCurrRow = 0
     End Sub
 

@@ -95,9 +95,13 @@ Friend Class CExpr
 
     Private Sub IBrowsable_Refresh() Implements IBrowsable.Refresh
         Dim strSQL As String = "SELECT e.*, c.source AS container_source FROM expression e LEFT JOIN container c ON e.container_id = c.id"
-        If mlngThisID <> 0 Then strSQL = strSQL & " WHERE e.id = " & mlngThisID
+        If mlngThisID <> 0 Then strSQL = strSQL & " WHERE e.id = ?"
         strSQL = strSQL & " ORDER BY e.name, e.id"
-        dvData = New CData(GConfig.SVDConnectionString).GetDataTable(strSQL).DefaultView
+        Dim oCmd As New Odbc.OdbcCommand(strSQL, New Odbc.OdbcConnection(GConfig.SVDConnectionString))
+        If mlngThisID <> 0 Then oCmd.Parameters.AddWithValue("id", mlngThisID)
+        Dim dtData As New DataTable
+        Call New Odbc.OdbcDataAdapter(oCmd).Fill(dtData)
+        dvData = dtData.DefaultView
         miCurrRow = 0
     End Sub
 

@@ -16,17 +16,17 @@ Friend Class ALTenanAssignment
         Return objData.GetDataArrayList("SELECT tenant_id FROM tenant_access WHERE object_id = " & ObjectID & " AND object_type_id = " & ObjectType)
 
     End Function
-    Public Function CountTenantsForObject() As Long
-        Dim iData As New FENVELIN.CData(Me.ConnectionString)
-        ' Uses the inherited ObjectId and ObjectTypeId, not the arguments passed to
-        ' AssignObjectToTenant.
-        Return iData.ExecuteScalar("SELECT COUNT(*) FROM tenant_access WHERE object_id = " & ObjectId & " AND object_type_id = " & ObjectTypeId)
+    Public Function CountTenantsForObject(ByVal TenantId As Long, ByVal ObjectId As Long, ByVal ObjectTypeId As eMetaDataObjectType) As Long
+        ' Counts the rows that already give this tenant this object.
+        For Each row As Object() In GetTenantsForObject(ObjectId, ObjectTypeId)
+            If CLng(row(0)) = TenantId Then CountTenantsForObject += 1
+        Next
     End Function
     Public Sub AssignObjectToTenant(ByVal TenantId As Long, ByVal ObjectId As Long, ByVal ObjectTypeId As eMetaDataObjectType)
         Dim lngAssignedComponents As Long
         Dim csamt As GARMEFEN.ALTenantAccess
 
-        lngAssignedComponents = CountTenantsForObject()
+        lngAssignedComponents = CountTenantsForObject(TenantId, ObjectId, ObjectTypeId)
         ' A new row is saved only when CountTenantsForObject returns zero.
         If lngAssignedComponents = 0 Then
             csamt = GetNewInstance()

@@ -899,7 +899,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                                     Text = str;
                                     m_bPerformAutoComplete = true;
                                     m_textBox.SelectionStart = nIndex;
-                                    m_textBox.SelectionLength = int.MaxValue;
+                                    m_textBox.SelectionLength = m_textBox.Text.Length - nIndex;
                                 }
 
                                 if (m_bSelectedIndexChanged)

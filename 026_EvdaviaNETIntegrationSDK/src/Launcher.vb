@@ -360,7 +360,7 @@ Public Class Launcher
             End If
 
             Dim strDSXEXE As String
-            strDSXEXE = GetEngineEXEPath & "SM\EldaTra.exe"
+            strDSXEXE = IO.Path.Combine(Parent.CorePath.TrimEnd("\"c), "SM", "EldaTra.exe")
             If IO.File.Exists(strDSXEXE) Then
                 Dim oProcess As System.Diagnostics.Process
                 Dim lngProc As Integer
@@ -396,7 +396,7 @@ Public Class Launcher
             End If
 
             Dim strDSXEXE As String
-            strDSXEXE = GetEngineEXEPath & "\TV\ALTenantViewer.exe"
+            strDSXEXE = IO.Path.Combine(Parent.CorePath.TrimEnd("\"c), "TV", "ALTenantViewer.exe")
             If IO.File.Exists(strDSXEXE) Then
                 Dim oProcess As System.Diagnostics.Process
                 Dim lngProc As Integer

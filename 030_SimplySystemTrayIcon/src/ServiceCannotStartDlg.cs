@@ -38,7 +38,7 @@ namespace Simply.SystemTrayIcon
 		#region Windows Form Designer generated code
 		private void InitializeComponent()
 		{
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ServiceCannotStartDlg));
+			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(GetType());
 			this.txtMessage = new System.Windows.Forms.Label();
 			this.buttonOk = new System.Windows.Forms.Button();
 			this.SuspendLayout();
@@ -65,7 +65,7 @@ namespace Simply.SystemTrayIcon
 			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
 			this.MaximizeBox = false;
 			this.MinimizeBox = false;
-			this.Name = "ServiceCannotStartDlg";
+			this.Name = GetType().Name;
 			this.ResumeLayout(false);
 		}
 		#endregion Windows Form Designer generated code

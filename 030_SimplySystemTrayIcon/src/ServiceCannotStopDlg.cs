@@ -1,73 +1,10 @@
-using System;
-using System.Windows.Forms;
-using LorriTo.Globals;
-
 namespace Simply.SystemTrayIcon
 {
 	/// <summary>
-	/// Tells the user that the Connection Manager service could not be stoped.
+	/// Tells the user that the Connection Manager service could not be stoped
+	/// (the same dialog, with the message of its own resources).
 	/// </summary>
-	public class ServiceCannotStopDlg : System.Windows.Forms.Form
+	public class ServiceCannotStopDlg : ServiceCannotStartDlg
 	{
-		private System.Windows.Forms.Label txtMessage;
-		private System.Windows.Forms.Button buttonOk;
-
-		/// <summary>
-		/// ServiceCannotStopDlg - default constructor
-		/// </summary>
-		public ServiceCannotStopDlg()
-		{
-			InitializeComponent();
-		}
-
-		/// <summary>
-		/// Shows the dialog modally, above the other windows (the tray icon has no window of its own)
-		/// </summary>
-		public void ShowAsModalDialog()
-		{
-			TopMost = true;
-			ShowDialog();
-		}
-
-		protected override void OnLoad(EventArgs e)
-		{
-			base.OnLoad(e);
-			SimplyConstants.ReplaceAllSimplyTags(this);
-		}
-
-		#region Windows Form Designer generated code
-		private void InitializeComponent()
-		{
-			System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(ServiceCannotStopDlg));
-			this.txtMessage = new System.Windows.Forms.Label();
-			this.buttonOk = new System.Windows.Forms.Button();
-			this.SuspendLayout();
-			// 
-			// txtMessage
-			// 
-			resources.ApplyResources(this.txtMessage, "txtMessage");
-			this.txtMessage.Name = "txtMessage";
-			// 
-			// buttonOk
-			// 
-			resources.ApplyResources(this.buttonOk, "buttonOk");
-			this.buttonOk.DialogResult = System.Windows.Forms.DialogResult.OK;
-			this.buttonOk.Name = "buttonOk";
-			this.buttonOk.UseVisualStyleBackColor = true;
-			// 
-			// ServiceCannotStopDlg
-			// 
-			this.AcceptButton = this.buttonOk;
-			resources.ApplyResources(this, "$this");
-			this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
-			this.Controls.Add(this.buttonOk);
-			this.Controls.Add(this.txtMessage);
-			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
-			this.MaximizeBox = false;
-			this.MinimizeBox = false;
-			this.Name = "ServiceCannotStopDlg";
-			this.ResumeLayout(false);
-		}
-		#endregion Windows Form Designer generated code
 	}
 }

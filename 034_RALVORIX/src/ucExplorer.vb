@@ -177,7 +177,8 @@ Public Class ucExplorer
     End Sub
 
     Public Sub tvwExploreRefresh()
-        ShowAIEntityTreeNode(tvwExplore, New CTreeObjIdentifier(tvwExplore.SelectedNode.Tag), True, tvwExplore.SelectedNode, "")
+        tvwExplore.SelectedNode.Nodes.Clear()
+        ShowAIEntityTreeNode(tvwExplore, New CTreeObjIdentifier(tvwExplore.SelectedNode.Tag), True, tvwExplore.SelectedNode, ConnectionString)
     End Sub
 
     '---------------------------------------------------------------------------------------------

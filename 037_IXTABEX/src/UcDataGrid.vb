@@ -197,6 +197,9 @@ Partial Public Class UcDataGrid
     Private Sub PopulateDataGridView()
         Dim lngRows As Long = garrRows.Count
         thisDataGridView.Rows.Clear()
+        ' Under Mono Rows.Add raises CellValueChanged for each value; like the formatting pass, the
+        ' fill writes nothing back.
+        gBlnFormattingCell = True
         Dim i As Integer
         For i = 0 To garrRows.Count - 1
             Dim rowCurr As CDataEntity = garrRows(i)
@@ -211,6 +214,10 @@ Partial Public Class UcDataGrid
             ' rows the loop never runs, so there is no division by zero.
             RaiseEvent DataRenderProgress(100 * ((i + 1) / lngRows))
         Next
+        gBlnFormattingCell = False
+        ' The current cell enters edit mode (EditOnEnter) while its row is still empty; its editing
+        ' control takes the loaded value, so no empty text is committed over it later.
+        thisDataGridView.RefreshEdit()
         thisDataGridView.Refresh()
         RaiseEvent DataRenderComplete()
     End Sub
@@ -303,7 +310,7 @@ Partial Public Class UcDataGrid
                 End If
         End Select
         gBlnFormattingCell = False
-        If SaveMode = SaveModeType.AtCellEdit Then
+        If SaveMode <> SaveModeType.AtSaveMethodCall Then
             Dim objCurrRow As CDataEntity = garrRows(e.RowIndex)
             ' A cell with no value is stored on the record as an empty string.
             CallByName(objCurrRow, glstColumns(e.ColumnIndex)(0), CallType.Set, IIf(thisDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing, "", thisDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex).Value))
@@ -444,7 +451,7 @@ Partial Public Class UcDataGrid
         AssignDefaults(DataObject)
         ' In AtCellEdit mode a new row is saved at once with its defaults. In AtSaveMethodCall
         ' mode it waits for SaveGrid.
-        If SaveMode = SaveModeType.AtCellEdit Then
+        If SaveMode <> SaveModeType.AtSaveMethodCall Then
             DataObject.Save()
         End If
     End Sub
@@ -665,7 +672,7 @@ Partial Public Class UcDataGrid
                 Next
                 cbrCurrent.Save()
             Next
-        Else
+        ElseIf SaveMode = SaveModeType.AtCellEdit Then
             Throw New Exception("The SaveGrid Method should Not be called in AtCellEdit Save Mode.")
         End If
     End Sub
@@ -699,7 +706,7 @@ Partial Public Class UcDataGrid
     Public Sub SetCellValue(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer, ByVal NewValue As String)
         thisDataGridView.Rows(RowIndex).Cells(ColumnIndex).Value = NewValue
         ' In AtCellEdit mode the record receives NewValue as passed and is saved straight away.
-        If SaveMode = SaveModeType.AtCellEdit Then
+        If SaveMode <> SaveModeType.AtSaveMethodCall Then
             Dim objCurrRow As CDataEntity = garrRows(RowIndex)
             CallByName(objCurrRow, glstColumns(ColumnIndex)(0), CallType.Set, NewValue)
             objCurrRow.Save()
@@ -712,8 +719,10 @@ Partial Public Class UcDataGrid
     Public Enum SaveModeType
         AtCellEdit
         AtSaveMethodCall
-        ' The names the callers in other parts use for the same modes.
-        Immediate = AtCellEdit : Overwrite = AtCellEdit
+        ' The names the callers in other parts use: each edit is saved at once, as in AtCellEdit, and
+        ' SaveGrid, which their Save buttons call, has nothing left to save.
+        Immediate = 2
+        Overwrite = Immediate
     End Enum
 
     Public Enum ColumnDataType
@@ -725,7 +734,10 @@ Partial Public Class UcDataGrid
         TimeOnly
         CheckBox
         ' The names the callers in other parts use for the same data types.
-        [STRING] = Text : RString = Text : RInt = NumInt : RDate = DateTime
+        [STRING] = Text
+        RString = Text
+        RInt = NumInt
+        RDate = DateTime
     End Enum
 
     Public Enum ColumnExtenderType

@@ -20,9 +20,9 @@ namespace Evdavia.NET.Metadata
             this._GData = new GData(svdConnectionString);
         }
 
-        protected void SetData(string SQL)
+        protected void SetData(string SQL, params object[] values)
         {
-            this._dt = this._GData.GetDataTable(SQL);
+            this._dt = this._GData.GetDataTable(SQL, values);
 
             this.SetFieldValues();
         }

@@ -27,7 +27,7 @@ namespace Evdavia.NET.Metadata
         {
             this._tenantCode = tenantCode;
             this.ID = id;
-            this.SetData("select * from report where id = " + id.ToString());
+            this.SetData("select * from report where id = ?", id);
         }
 
         [MetaDataField("id", typeof(int))]
@@ -148,8 +148,8 @@ namespace Evdavia.NET.Metadata
         List<int> GetEntityIDs(int entityTypeID, string fieldName)
         {
             List<int> ids = new List<int>();
-            DataTable dt = this._GData.GetDataTable("select " + fieldName + " from report_entity where report_entity_type_id = " + entityTypeID.ToString() +
-                                                    " and report_id = " + this.ID.ToString() + " order by sequence_id, id");
+            DataTable dt = this._GData.GetDataTable("select " + fieldName + " from report_entity where report_entity_type_id = ?" +
+                                                    " and report_id = ? order by sequence_id, id", entityTypeID, this.ID);
             foreach (DataRow dr in dt.Rows)
             {
                 ids.Add(Convert.ToInt32(dr[0]));

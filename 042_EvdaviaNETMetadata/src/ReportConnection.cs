@@ -16,7 +16,7 @@ namespace Evdavia.NET.Metadata
                          "inner join [container] on [container].id = report_entity.entity_id) " +
                          "inner join connection_info on connection_info.id = [container].connection_info_id) " +
                          "inner join connection_type on connection_type.id = connection_info.connection_type_id " +
-                         "where report_entity_type_id = 1 and report_id = " + report.ID.ToString());
+                         "where report_entity_type_id = 1 and report_id = ?", report.ID);
         }
 
         [MetaDataField("format", typeof(string))]

@@ -5,7 +5,7 @@
 ''' </summary>
 Module Program
 
-    Private Const DEFAULT_CONNECTION As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Database=evdavia;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'"
+    Private Const DEFAULT_CONNECTION As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Database=evdavia;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE,NO_BACKSLASH_ESCAPES'"
 
     Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()

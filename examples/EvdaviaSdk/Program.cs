@@ -15,7 +15,7 @@ namespace EvdaviaSdkExample
     /// </summary>
     static class Program
     {
-        static void Main()
+        static void Main(string[] args)
         {
             string repositoryDb = ConfigurationManager.AppSettings["Repository"];
             AddSampleReports(repositoryDb, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample-reports.sql"));
@@ -50,6 +50,15 @@ namespace EvdaviaSdkExample
             Directory.CreateDirectory(integrator.Specifics.Repository.Path);
             File.WriteAllText(repositoryFile, repositoryDb);
             Console.WriteLine("Repository file {0}", repositoryFile);
+
+            // "sm" or "tv": the host opens the Security Manager or the Tenant Viewer on this repository.
+            if (args.Length > 0)
+            {
+                int tool = args[0] == "sm" ? integrator.Launcher.LaunchSecurityManager() : integrator.Launcher.LaunchTenantViewer();
+                Console.WriteLine("Started {0}, process {1}; waiting until it is closed", args[0], tool);
+                System.Diagnostics.Process.GetProcessById(tool).WaitForExit();
+                return;
+            }
 
             Evdavia.NET.Application application = new Evdavia.NET.Application();
             foreach (var variable in integrator.SessionVariables.Values)
@@ -108,7 +117,7 @@ namespace EvdaviaSdkExample
         }
 
         /// <summary>
-        /// Adds the sample folders and reports to a repository that has no reports yet.
+        /// Adds the sample folders and reports to a repository that doesn't hold them yet.
         /// </summary>
         static void AddSampleReports(string repositoryDb, string sqlFile)
         {
@@ -116,9 +125,11 @@ namespace EvdaviaSdkExample
             {
                 conn.Open();
                 OdbcCommand cmd = conn.CreateCommand();
-                cmd.CommandText = "SELECT COUNT(*) FROM report";
+                cmd.CommandText = "SELECT COUNT(*) FROM report WHERE name = ?";
+                cmd.Parameters.Add(new OdbcParameter("name", "Requests by user"));
                 if (Convert.ToInt32(cmd.ExecuteScalar()) > 0)
                     return;
+                cmd.Parameters.Clear();
                 string script = string.Join("\n", Array.FindAll(File.ReadAllLines(sqlFile), line => !line.StartsWith("--")));
                 foreach (string statement in script.Split(new[] { ";\n" }, StringSplitOptions.RemoveEmptyEntries))
                 {

@@ -1,7 +1,7 @@
--- Two folders and two reports over the repository's own request queue, added to a repository that has
--- no reports yet. The reports read their data through a MariaDB connection type whose format names the
+-- Two folders and two reports over the repository's own request queue, added to a repository that doesn't
+-- hold them yet. The reports read their data through a MariaDB connection type whose format names the
 -- connection's server, catalog, user and password.
-INSERT INTO connection_type (name, format, distinct_support, datetime_delimeter) VALUES ('MariaDB', 'Driver={MariaDB Unicode};Server=%SERVER%;Port=3306;Database=%CAT%;Uid=%UID%;Pwd=%PWD%;InitStmt=SET sql_mode=''MSSQL,IGNORE_SPACE''', 1, '''');
+INSERT INTO connection_type (name, format, distinct_support, datetime_delimeter) VALUES ('MariaDB', 'Driver={MariaDB Unicode};Server=%SERVER%;Port=3306;Database=%CAT%;Uid=%UID%;Pwd=%PWD%;InitStmt=SET sql_mode=''MSSQL,IGNORE_SPACE,NO_BACKSLASH_ESCAPES''', 1, '''');
 SET @ct = LAST_INSERT_ID();
 INSERT INTO connection_info (name, connection_type_id, server, catalog, uid, pwd) VALUES ('Repository', @ct, '127.0.0.1', 'evdavia', 'enterprise', 'enterprise');
 SET @ci = LAST_INSERT_ID();

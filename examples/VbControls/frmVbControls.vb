@@ -28,7 +28,7 @@ Public Class frmVbControls
 
     Private Sub ShowGrid()
         grid.Columns.Clear()
-        grid.Datasource = New TenantEntity(mstrConn)
+        grid.Datasource = New cTenant(mstrConn)
         grid.SaveMode = UcDataGrid.SaveModeType.AtSaveMethodCall
         grid.HighlightSelectedRow = True
         grid.AddColumn("Code", "Code", 100)
@@ -74,7 +74,7 @@ Public Class frmVbControls
         Dim tenants As New DataTable()
         tenants.Columns.Add("Code")
         tenants.Columns.Add("Name")
-        For Each t As TenantEntity In New TenantEntity(mstrConn).GetListOf()
+        For Each t As cTenant In New cTenant(mstrConn).GetListOf()
             tenants.Rows.Add(t.Code, t.Name)
         Next
         Dim excel As New MIMEBEX.ExcelOpenXML()

@@ -46,20 +46,49 @@ Public Class TenantViewerTests
         Dim row = RowOf(g, "Acme Ltd")
         Assert.Equal("SQL Server", g.GetCellValue(row, 1))
 
-        g.SetCellValue(row, 2, "sql02")
-        g.SetCellValue(row, 5, "s3cret")
-        Using New Ui.Prompts(DialogResult.OK)
+        ' The server and the password hold a backslash, and so does the password's encrypted text.
+        g.SetCellValue(row, 2, "srv\inst")
+        g.SetCellValue(row, 5, "s3\rev")
+        Assert.Equal("srv\inst", RepositoryFixture.Scalar("SELECT db_server FROM tenant_conn_cache WHERE id = 1"))
+        Using prompts As New Ui.Prompts()
             Ui.Find(Of Button)(mForm, "btnSave").PerformClick()
+            Assert.Empty(prompts.Seen)
         End Using
 
-        Assert.Equal("sql02", RepositoryFixture.Scalar("SELECT db_server FROM tenant_conn_cache WHERE id = 1"))
         Dim stored = CStr(RepositoryFixture.Scalar("SELECT db_pswd FROM tenant_conn_cache WHERE id = 1"))
-        Assert.NotEqual("s3cret", stored)
-        Assert.Equal("s3cret", Ui.CallShared(PasswordModule, "Decrypt", stored))
+        Assert.NotEqual("s3\rev", stored)
+        Assert.Equal("s3\rev", Ui.CallShared(PasswordModule, "Decrypt", stored))
         mForm.Dispose()
         g = Grid()
-        Assert.Equal("sql02", g.GetCellValue(RowOf(g, "Acme Ltd"), 2))
+        Assert.Equal("srv\inst", g.GetCellValue(RowOf(g, "Acme Ltd"), 2))
         Assert.Equal("******", g.GetCellValue(RowOf(g, "Acme Ltd"), 5))
+    End Sub
+
+    <Fact>
+    Public Sub OpeningTheViewer_ChangesNothingStored()
+        Dim cached As New cTenantConnCache(RepositoryFixture.ConnectionString)
+        cached.GetByID(1)
+        cached.DBPswdNoAccess = "s3cret"
+        cached.Save()
+
+        Grid()
+
+        Assert.Equal("s3cret", Ui.CallShared(PasswordModule, "Decrypt", CStr(RepositoryFixture.Scalar("SELECT db_pswd FROM tenant_conn_cache WHERE id = 1"))))
+        Assert.Equal(1, CInt(RepositoryFixture.Scalar("SELECT COUNT(*) FROM tenant_conn_cache WHERE id = 2 AND db_pswd IS NULL")))
+    End Sub
+
+    <Fact>
+    Public Sub StartedWithTheSwitchesInAnyOrder_OpensTheRepositoryOfREPOS()
+        RepositoryFixture.Exec("DELETE FROM tenant_conn_cache")
+        Dim exe = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ALTenantViewer.exe")
+        Using viewer = Diagnostics.Process.Start("mono", """" & exe & """ -APP=BICORE ""-REPOS=" & RepositoryFixture.ConnectionString & """")
+            Try
+                ' On an empty cache the viewer opens with a new row, which it saves at once.
+                Ui.WaitFor(Function() CInt(RepositoryFixture.Scalar("SELECT COUNT(*) FROM tenant_conn_cache")) > 0, 30)
+            Finally
+                viewer.Kill()
+            End Try
+        End Using
     End Sub
 
     <Fact>

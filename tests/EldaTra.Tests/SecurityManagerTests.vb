@@ -47,12 +47,19 @@ Public Class SecurityManagerTests
         Return Ui.Find(Of CheckedListBox)(mForm, "lstReports")
     End Function
 
+    ''' <summary>
+    ''' The output pane, which is saved as the log on close.
+    ''' </summary>
+    Private Function Output() As RichTextBox
+        Return Ui.Find(Of RichTextBox)(mForm, "rtfOutput")
+    End Function
+
     Private Shared Function Id(ByVal sql As String) As Integer
         Return CInt(RepositoryFixture.Scalar(sql))
     End Function
 
-    Private Shared Function Count(ByVal sql As String) As Integer
-        Return CInt(RepositoryFixture.Scalar(sql))
+    Private Shared Function Count(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Return CInt(RepositoryFixture.Scalar(sql, values))
     End Function
 
     <Fact>
@@ -65,7 +72,7 @@ Public Class SecurityManagerTests
         Assert.True(mForm.Enabled)
 
         Dim roleId = Id("SELECT id FROM role WHERE name = 'Auditors'")
-        Assert.Equal(1, Count("SELECT object_access_mode FROM role WHERE id = " & roleId))
+        Assert.Equal(1, Count("SELECT object_access_mode FROM role WHERE id = ?", roleId))
         Assert.Equal(CStr(roleId), Roles().SelectedNode.Name)
         Assert.True(Roles().SelectedNode.Index < Roles().Nodes.IndexOfKey(CStr(Id("SELECT id FROM role WHERE name = 'Sales Team'"))))
     End Sub
@@ -94,23 +101,23 @@ Public Class SecurityManagerTests
             Ui.Call(mForm, "treeRoles_AfterLabelEdit", Roles(), New NodeLabelEditEventArgs(node, New String("y"c, 51)))
         End Using
 
-        Assert.Equal("Purchasing", RepositoryFixture.Scalar("SELECT name FROM role WHERE id = " & roleId))
+        Assert.Equal("Purchasing", RepositoryFixture.Scalar("SELECT name FROM role WHERE id = ?", roleId))
     End Sub
 
     <Fact>
     Public Sub DeleteRole_RemovesTheRoleItsUserAssignmentsAndItsAccessEntries()
         RepositoryFixture.Exec("INSERT INTO role (name, access_mode, object_access_mode, admint_access_mode, admint_object_access_mode) VALUES ('Temps', 2, 1, 2, 2)")
         Dim roleId = Id("SELECT MAX(id) FROM role")
-        RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Temps - alice', " & roleId & ", 1)")
+        RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Temps - alice', ?, 1)", roleId)
         Start()
-        Assert.True(Count("SELECT COUNT(*) FROM ace WHERE role_id = " & roleId) > 0)
+        Assert.True(Count("SELECT COUNT(*) FROM ace WHERE role_id = ?", roleId) > 0)
         SelectRole("Temps")
 
         Assert.Equal("Temps", Ui.Call(mForm, "DeleteRole"))
 
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM role WHERE id = " & roleId))
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = " & roleId))
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM ace WHERE role_id = " & roleId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM role WHERE id = ?", roleId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = ?", roleId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM ace WHERE role_id = ?", roleId))
         Assert.False(Roles().Nodes.ContainsKey(CStr(roleId)))
     End Sub
 
@@ -135,7 +142,7 @@ Public Class SecurityManagerTests
             Assert.Equal("david", Ui.Call(mForm, "RenameUser"))
         End Using
 
-        Assert.Equal("david", RepositoryFixture.Scalar("SELECT name FROM accesor WHERE id = " & userId))
+        Assert.Equal("david", RepositoryFixture.Scalar("SELECT name FROM accesor WHERE id = ?", userId))
         Assert.Contains("david", Users().Items.Cast(Of String)())
     End Sub
 
@@ -143,15 +150,15 @@ Public Class SecurityManagerTests
     Public Sub DeleteUser_RemovesTheUserAndItsRoleAssignments()
         RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('erin', 'e', 1, 0)")
         Dim userId = Id("SELECT MAX(id) FROM accesor")
-        RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Sales Team - erin', 1, " & userId & ")")
+        RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Sales Team - erin', 1, ?)", userId)
         Start()
         SelectRole("Sales Team")
         Users().SelectedItem = "erin"
 
         Assert.Equal("erin", Ui.Call(mForm, "DeleteUser"))
 
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM accesor WHERE id = " & userId))
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE accesor_id = " & userId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM accesor WHERE id = ?", userId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE accesor_id = ?", userId))
         Assert.DoesNotContain("erin", Users().Items.Cast(Of String)())
     End Sub
 
@@ -164,10 +171,10 @@ Public Class SecurityManagerTests
         Dim index = Users().Items.IndexOf("frank")
 
         Users().SetItemChecked(index, True)
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = 1 AND accesor_id = " & userId))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = 1 AND accesor_id = ?", userId))
 
         Users().SetItemChecked(index, False)
-        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = 1 AND accesor_id = " & userId))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM role_assign WHERE role_id = 1 AND accesor_id = ?", userId))
     End Sub
 
     <Fact>
@@ -203,12 +210,14 @@ Public Class SecurityManagerTests
             ' As a click does.
             Ui.Find(Of CheckBox)(mForm, "chkSecurityOn").CheckState = CheckState.Checked
             Assert.Equal(1, Count("SELECT security_on FROM master WHERE id = 1"))
+            Assert.Contains("Security enabled.", Output().Lines)
 
             Ui.Find(Of TextBox)(mForm, "txtPassword").Text = "secret"
             Using New Ui.Prompts("secret", DialogResult.OK)
                 Ui.Call(mForm, "btnSetPassword_Click", Nothing, EventArgs.Empty)
             End Using
             Assert.Equal("secret", RepositoryFixture.Scalar("SELECT pswd FROM master WHERE id = 1"))
+            Assert.Contains("Password changed.", Output().Lines)
 
             ' A wrong password is answered "try again", then the right one lets the program start.
             Using prompts As New Ui.Prompts("wrong", DialogResult.Yes, "secret")
@@ -217,6 +226,35 @@ Public Class SecurityManagerTests
             End Using
         Finally
             RepositoryFixture.Exec("UPDATE master SET security_on = 0, pswd = NULL WHERE id = 1")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheSortPicked_IsSelectedAgainAtTheNextStart()
+        Dim settings = Ui.CallShared(Ui.TypeOf_(GetType(FmMain), "EldaTra.My.MySettings"), "get_Default")
+        Try
+            Start()
+            Ui.Find(Of RadioButton)(mForm, "rbSortName").PerformClick()
+            mForm.Dispose()
+            ' The next start reads what the click saved, and shows no error.
+            Ui.Call(settings, "Reload")
+            Using prompts As New Ui.Prompts()
+                Start()
+                Assert.Empty(prompts.Seen)
+            End Using
+
+            Assert.NotEmpty(Roles().Nodes)
+            Assert.True(Ui.Find(Of RadioButton)(mForm, "rbSortName").Checked)
+        Finally
+            ' The folder the click saved to goes, with its parent when that is left empty; Mono's
+            ' settings provider keeps the folder's name to itself.
+            Dim provider = GetType(Configuration.LocalFileSettingsProvider).Assembly.GetType("System.Configuration.CustomizableFileSettingsProvider", True)
+            Dim folder = CStr(provider.GetField("userLocalPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+            If IO.Directory.Exists(folder) Then
+                IO.Directory.Delete(folder, True)
+                If Not IO.Directory.EnumerateFileSystemEntries(IO.Path.GetDirectoryName(folder)).Any() Then IO.Directory.Delete(IO.Path.GetDirectoryName(folder))
+            End If
+            Ui.Call(settings, "Reload")
         End Try
     End Sub
 
@@ -237,14 +275,14 @@ Public Class SecurityManagerTests
         Start()
 
         Dim tenantId = Id("SELECT id FROM tenant WHERE code = 'NEWCO'")
-        Assert.Equal(2, Count("SELECT COUNT(*) FROM tenant_roles WHERE tenant_id = " & tenantId))
+        Assert.Equal(2, Count("SELECT COUNT(*) FROM tenant_roles WHERE tenant_id = ?", tenantId))
         Assert.Equal({"Users"}, Roles().Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
         Assert.Equal({"[1] Sales by Region", "[2] Trial Balance"}, Reports().Items.Cast(Of String)())
 
         Using New Ui.Prompts("Tenant Auditors")
             Ui.Call(mForm, "AddRole")
         End Using
-        Assert.Equal(1, Count("SELECT COUNT(*) FROM tenant_roles INNER JOIN role ON role.id = tenant_roles.role_id WHERE role.name = 'Tenant Auditors' AND tenant_id = " & tenantId))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM tenant_roles INNER JOIN role ON role.id = tenant_roles.role_id WHERE role.name = 'Tenant Auditors' AND tenant_id = ?", tenantId))
     End Sub
 
     <Fact>

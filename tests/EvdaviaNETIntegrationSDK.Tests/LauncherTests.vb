@@ -74,6 +74,24 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
+    Public Sub SecurityManagerAndTenantViewerOpenOnTheRepository()
+        Dim integrator As Integrator = RepositoryFixture.NewIntegrator()
+        Dim manager = Diagnostics.Process.GetProcessById(integrator.Launcher.LaunchSecurityManager(True))
+        Dim viewer = Diagnostics.Process.GetProcessById(integrator.Launcher.LaunchTenantViewer())
+        Try
+            ' Each runs from its folder beside the engine (SM/, TV/), loads its own DLLs there and stays open.
+            Assert.False(manager.WaitForExit(10000))
+            Assert.False(viewer.WaitForExit(1000))
+            ' The Security Manager opened the repository the launcher passed: it made the default roles there.
+            Dim db As New FENVELIN.CData(RepositoryFixture.ConnectionString)
+            Assert.Equal(1, CInt(db.ExecuteScalar("SELECT COUNT(*) FROM role WHERE name = 'Administrators'")))
+        Finally
+            If Not manager.HasExited Then manager.Kill()
+            If Not viewer.HasExited Then viewer.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MetadataMustExistInTheRepository()
         Dim integrator As Integrator = RepositoryFixture.NewIntegrator()
         integrator.Launcher.EnsureMetaDataExists()

@@ -5,20 +5,11 @@
 ''' </summary>
 Public Class RepositoryFixture
     Public Const DatabaseName As String = "evdavia_sdk_vbtests"
-    Public Const ServerConnectionString As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'"
-    Public Shared ReadOnly ConnectionString As String = ServerConnectionString & ";Database=" & DatabaseName
+    Public Shared ReadOnly ConnectionString As String = RepositoryDatabase.Server & ";Database=" & DatabaseName
     Public Shared ReadOnly RepositoryFile As String = Path.Combine(Simply.Domain.Utility.SAIInfo.RepositoryPath_EN, "evdavia.svd")
 
     Public Sub New()
-        Dim server As New FENVELIN.CData(ServerConnectionString)
-        server.ExecTransaction("DROP DATABASE IF EXISTS " & DatabaseName)
-        server.ExecTransaction("CREATE DATABASE " & DatabaseName)
-        Dim db As New FENVELIN.CData(ConnectionString)
-        Dim lines = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "repository.sql"))
-        Dim script As String = String.Join(vbLf, lines.Where(Function(l) Not l.StartsWith("--")))
-        For Each statement As String In script.Split({";" & vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If statement.Trim() <> "" Then db.ExecTransaction(statement)
-        Next
+        RepositoryDatabase.Create(RepositoryDatabase.Server, DatabaseName)
         Directory.CreateDirectory(Path.GetDirectoryName(RepositoryFile))
         File.WriteAllText(RepositoryFile, ConnectionString)
     End Sub

@@ -1,4 +1,5 @@
 using System;
+using System.Data.Odbc;
 using System.IO;
 using System.Linq;
 using System.Threading;
@@ -15,15 +16,15 @@ namespace EvdaviaSdk.Tests
     public class RepositoryFixture
     {
         public const string DatabaseName = "evdavia_sdk_tests";
-        public const string Server = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'";
+        public const string Server = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE,NO_BACKSLASH_ESCAPES'";
         public const string ConnectionString = Server + ";Database=" + DatabaseName;
 
         // Report 1 and 4 read the request queue; 3 is the union of both; 6 joins requests to reports and
-        // has a filter and an aggregate filter; 2 is not published, 5 is a cube, 7 belongs to tenant T2.
+        // has a filter and an aggregate filter; 2 is not published and has no description, 5 is a cube, 7
+        // belongs to tenant T2.
         static readonly string[] Reports =
         {
-            "INSERT INTO connection_type (id, name, format, distinct_support, datetime_delimeter) VALUES (1, 'MariaDB', 'Driver={MariaDB Unicode};Server=%SERVER%;Port=3306;Database=%CAT%;Uid=%UID%;Pwd=%PWD%;InitStmt=SET sql_mode=''MSSQL,IGNORE_SPACE''', 1, '''')",
-            "INSERT INTO connection_info (id, name, connection_type_id, server, catalog, uid, pwd) VALUES (1, 'Repository', 1, '127.0.0.1', '" + DatabaseName + "', 'enterprise', 'enterprise')",
+            "INSERT INTO connection_type (id, name, format, distinct_support, datetime_delimeter) VALUES (1, 'MariaDB', 'Driver={MariaDB Unicode};Server=%SERVER%;Port=3306;Database=%CAT%;Uid=%UID%;Pwd=%PWD%;InitStmt=SET sql_mode=''MSSQL,IGNORE_SPACE,NO_BACKSLASH_ESCAPES''', 1, '''')",
             "INSERT INTO container (id, name, connection_info_id, source, is_join) VALUES (1, 'Requests', 1, 'request', 0), " +
                 "(2, 'Requests and reports', 1, 'j:<:>:request:<:>:ReportID:<:>:report:<:>:id:<:>:x:<:>:y:<:>:1', 3)",
             "INSERT INTO expression (id, container_id, name, source, is_raw_field, adType, lookup_type, lookup) VALUES " +
@@ -32,7 +33,7 @@ namespace EvdaviaSdk.Tests
                 "(5, 2, 'Status', 'request.status', 0, 3, 0, NULL)",
             "INSERT INTO groups (id, name) VALUES (1, 'Queue'), (2, 'Housekeeping')",
             "INSERT INTO report (id, name, description, published, show_in_pastel, consolidator, report_code) VALUES " +
-                "(1, 'By user', 'Requests of one user', 0, 1, 0, 'R1'), (2, 'Draft', 'Not published', 1, 0, 0, NULL), " +
+                "(1, 'By user', 'Requests of one user', 0, 1, 0, 'R1'), (2, 'Draft', DEFAULT, 1, 0, 0, NULL), " +
                 "(3, 'Union', 'Both request reports', 0, 1, 3, NULL), (4, 'Since', 'Requests since a date', 0, 1, 0, NULL), " +
                 "(5, 'Cube', 'A cube', 0, 1, 4, NULL), (6, 'Joined', 'Requests with their reports', 0, 1, 0, NULL), " +
                 "(7, 'Tenant two', 'For T2 only', 0, 1, 0, NULL)",
@@ -60,6 +61,14 @@ namespace EvdaviaSdk.Tests
             foreach (string statement in script.Split(new[] { ";\n" }, StringSplitOptions.RemoveEmptyEntries).Concat(Reports))
             {
                 if (statement.Trim() != "") db.ExecTransaction(statement);
+            }
+            // The reports' connection reads this database.
+            using (OdbcConnection conn = new OdbcConnection(ConnectionString))
+            {
+                OdbcCommand cmd = new OdbcCommand("INSERT INTO connection_info (id, name, connection_type_id, server, catalog, uid, pwd) VALUES (1, 'Repository', 1, '127.0.0.1', ?, 'enterprise', 'enterprise')", conn);
+                cmd.Parameters.AddWithValue("catalog", DatabaseName);
+                conn.Open();
+                cmd.ExecuteNonQuery();
             }
             string repositoryFile = Path.Combine(Simply.Domain.Utility.SAIInfo.RepositoryPath_EN, "evdavia.svd");
             Directory.CreateDirectory(Path.GetDirectoryName(repositoryFile));

@@ -30,6 +30,7 @@ namespace EvdaviaSdk.Tests
             Assert.Equal(new[] { "By user", "Draft", "Union" }, Names(queue.Reports));
             Report byUser = (Report)queue.Reports["1"];
             Assert.Equal("Requests of one user", byUser.Description);
+            Assert.Equal("", ((Report)queue.Reports["2"]).Description);
             Assert.Equal("R1", byUser.Code);
             Assert.Same(queue, byUser.Folder);
             Assert.Same(repository, byUser.Repository);

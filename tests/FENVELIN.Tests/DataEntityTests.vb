@@ -16,7 +16,7 @@ Public Class DataEntityTests
 
         Assert.True(t.ID > 0)
         Assert.Equal(CDataEntity.RecordState.eUpdateable, t.EditState)
-        Assert.Equal("Inserted", New CData(conn).ExecuteScalar("SELECT name FROM tenant WHERE id = " & t.ID))
+        Assert.Equal("Inserted", RepositoryFixture.Scalar("SELECT name FROM tenant WHERE id = ?", t.ID))
         Assert.True(NewTenant("INS2", "Second").ID > t.ID)
     End Sub
 
@@ -101,7 +101,7 @@ Public Class DataEntityTests
 
         t.Save()
 
-        Assert.Equal(2L, CLng(New CData(conn).ExecuteScalar("SELECT COUNT(*) FROM tenant_roles WHERE tenant_id = " & t.ID)))
+        Assert.Equal(2L, CLng(RepositoryFixture.Scalar("SELECT COUNT(*) FROM tenant_roles WHERE tenant_id = ?", t.ID)))
         Dim loaded As New TenantEntity(conn)
         loaded.GetByID(t.ID)
         Assert.Equal(2, loaded.Roles.Count)
@@ -123,9 +123,8 @@ Public Class DataEntityTests
 
     <Fact>
     Public Sub AuditedEntity_WritesEveryFieldOnInsert_AndOnlyChangedFieldsOnUpdate()
-        Dim db As New CData(conn)
         Dim t = NewTenant("AUD", "Audited")
-        Dim rowsFor = Function(action As String) db.GetDataTable("SELECT fld, data_type, val_str FROM dataentityaudit WHERE tbl = 'tenant' AND entity_id = " & t.ID & " AND audit_action = '" & action & "' ORDER BY fld")
+        Dim rowsFor = Function(action As String) RepositoryFixture.Table("SELECT fld, data_type, val_str FROM dataentityaudit WHERE tbl = 'tenant' AND entity_id = ? AND audit_action = ? ORDER BY fld", t.ID, action)
 
         Assert.Equal({"code", "name"}, rowsFor("I").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("fld"))).ToArray())
 

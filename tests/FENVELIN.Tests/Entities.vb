@@ -1,35 +1,15 @@
 ''' <summary>
-''' Data entities over repository tables, written as the parts write theirs: a tenant (audited) with
-''' its tenant roles as children, each tenant role exposing its role as a foreign object.
+''' Data entities over repository tables, written as the parts write theirs: 031's tenant, audited and
+''' with its tenant roles as children, each tenant role exposing its role as a foreign object.
 ''' </summary>
 <ElneLia()>
 Public Class TenantEntity
-    Inherits CDataEntity
-    Private mstrCode As String
-    Private mstrName As String
+    Inherits cTenant
     Private ReadOnly mlstRoles As New ArrayList
 
     Public Sub New(ByVal connectionString As String)
-        MyBase.New("tenant", "id", "ID", connectionString, True)
+        MyBase.New(connectionString)
     End Sub
-
-    Public Property Code() As String
-        Get
-            Return mstrCode
-        End Get
-        Set(ByVal value As String)
-            mstrCode = value
-        End Set
-    End Property
-
-    Public Shadows Property Name() As String
-        Get
-            Return mstrName
-        End Get
-        Set(ByVal value As String)
-            mstrName = value
-        End Set
-    End Property
 
     Public ReadOnly Property Roles() As ArrayList
         Get
@@ -37,25 +17,12 @@ Public Class TenantEntity
         End Get
     End Property
 
-    Protected Overrides Sub SetFieldPropertyMappings()
-        AddFieldPropertyMap("code", "Code", CData.SQLFormatEnum.eVarChar)
-        AddFieldPropertyMap("name", "Name")
-    End Sub
-
-    Protected Overrides Sub SetForeignObjectExposers()
-    End Sub
-
     Protected Overrides Sub SetChildObjectExposers()
         AddChildObjectExposer("Roles", GUIEditMethodEnum.ChildClassGrid, New TenantRoleEntity(ConnectionString))
     End Sub
 
     Public Overrides Function GetNewInstance() As Object
         Return New TenantEntity(ConnectionString)
-    End Function
-
-    Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
-        Me.MasterRelation = masterRelation
-        Return Me
     End Function
 
     Public Overrides Sub AddChild(ByVal obj As Object)

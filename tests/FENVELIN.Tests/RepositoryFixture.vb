@@ -3,19 +3,10 @@
 ''' </summary>
 Public Class RepositoryFixture
     Public Const DatabaseName As String = "evdavia_fenvelin_tests"
-    Public Const ServerConnectionString As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'"
-    Public Shared ReadOnly ConnectionString As String = ServerConnectionString & ";Database=" & DatabaseName
+    Public Shared ReadOnly ConnectionString As String = RepositoryDatabase.Server & ";Database=" & DatabaseName
 
     Public Sub New()
-        Dim server As New CData(ServerConnectionString)
-        server.ExecTransaction("DROP DATABASE IF EXISTS " & DatabaseName)
-        server.ExecTransaction("CREATE DATABASE " & DatabaseName)
-        Dim db As New CData(ConnectionString)
-        Dim lines = IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "repository.sql"))
-        Dim script As String = String.Join(vbLf, lines.Where(Function(l) Not l.StartsWith("--")))
-        For Each statement As String In script.Split({";" & vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If statement.Trim() <> "" Then db.ExecTransaction(statement)
-        Next
+        RepositoryDatabase.Create(RepositoryDatabase.Server, DatabaseName)
     End Sub
 End Class
 

@@ -8,6 +8,7 @@ namespace FrameworkUI.Tests
     {
         private decimal? m_balance;
         private bool m_closed;
+        private string m_category;
 
         [ValidateDecimalRange(0, 1000)]
         public decimal? Balance
@@ -20,6 +21,12 @@ namespace FrameworkUI.Tests
         {
             get { return m_closed; }
             set { PrePropertySet("Closed", m_closed, value); m_closed = value; PostPropertySet("Closed", value); }
+        }
+
+        public string Category
+        {
+            get { return m_category; }
+            set { PrePropertySet("Category", m_category, value); m_category = value; PostPropertySet("Category", value); }
         }
 
         public override object Clone()

@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Linq;
 using Sage.DALRONO.RALNONO.Framework.DataTypes;
 using Sage.DALRONO.RALNONO.Framework.UI;
 using Sage.DALRONO.RALNONO.Framework.UI.Binding;
@@ -97,6 +98,22 @@ namespace FrameworkUI.Tests
             m_form.MyBindingAgent.AddControlMapping(box, "Checked", m_account, "Closed");
             box.Checked = true;
             Assert.True(m_account.Closed);
+        }
+
+        [Fact]
+        public void ComboBoxCompletesATypedLetterAndPushesTheItem()
+        {
+            SageComboBoxEx box = new SageComboBoxEx();
+            box.Items.AddRange(new object[] { "Retail", "Wholesale", "Government" });
+            m_form.Controls.Add(box);
+            m_form.MyBindingAgent.AddControlMapping(box, "Text", m_account, "Category");
+            m_form.Show();
+            SageTextBox text = box.Controls.OfType<SageTextBox>().Single();
+            EditControlTests.Type(text, "G");
+            Assert.Equal("Government", box.Text);
+            Assert.Equal("overnment", text.SelectedText);
+            box.OnValidatingExternal(new CancelEventArgs());
+            Assert.Equal("Government", m_account.Category);
         }
     }
 }

@@ -24,7 +24,7 @@ Public Class CompanyAndFolderTests
         Dim report As New CSAASReport(RepositoryFixture.ConnectionString)
         report.Name = "Sales by month"
         report.Save()
-        RepositoryFixture.Insert("INSERT INTO group_detail (group_id, member_id, member_type) VALUES (" & folder.ID & ", " & report.ID & ", 1)")
+        RepositoryFixture.Insert("INSERT INTO group_detail (group_id, member_id, member_type) VALUES (?, ?, 1)", folder.ID, report.ID)
 
         Dim manager As New CReportManager(RepositoryFixture.ConnectionString)
         manager.Groups_Refresh()

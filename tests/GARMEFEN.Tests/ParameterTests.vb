@@ -10,22 +10,21 @@ Public Class ParameterTests
         Dim typeID = RepositoryFixture.Insert("INSERT INTO connection_type (name, format, distinct_support, literals_support) VALUES ('MariaDB', " &
             "'Driver={MariaDB Unicode};Server=%SERVER%;Database=%CAT%;Uid=%UID%;Pwd=%PWD%', 1, 1)")
         Dim connectionID = RepositoryFixture.Insert("INSERT INTO connection_info (name, connection_type_id, server, catalog, uid, pwd) VALUES " &
-            "('Shop', " & typeID & ", '127.0.0.1', '" & RepositoryFixture.DatabaseName & "', 'enterprise', 'enterprise')")
-        Dim containerID = RepositoryFixture.Insert("INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('Countries', " & connectionID & ", 'saas_country', 0)")
-        Dim nameID = RepositoryFixture.Insert("INSERT INTO expression (container_id, name, source, is_raw_field, adType) VALUES (" & containerID & ", 'Name', 'name', 1, 202)")
+            "('Shop', ?, '127.0.0.1', ?, 'enterprise', 'enterprise')", typeID, RepositoryFixture.DatabaseName)
+        Dim containerID = RepositoryFixture.Insert("INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('Countries', ?, 'saas_country', 0)", connectionID)
+        Dim nameID = RepositoryFixture.Insert("INSERT INTO expression (container_id, name, source, is_raw_field, adType) VALUES (?, 'Name', 'name', 1, 202)", containerID)
         Dim countryID = RepositoryFixture.Insert("INSERT INTO expression (container_id, name, source, is_raw_field, adType, use_dropdown, lookup, lookup_type) VALUES (" &
-            containerID & ", 'Country', 'name', 1, 202, 1, 'SELECT name FROM saas_country ORDER BY name', 2)")
+            "?, 'Country', 'name', 1, 202, 1, 'SELECT name FROM saas_country ORDER BY name', 2)", containerID)
         Dim report As New CSAASReport(RepositoryFixture.ConnectionString)
         report.Name = "Countries"
         report.Save()
-        Dim db As New CData(RepositoryFixture.ConnectionString)
-        db.ExecTransaction("UPDATE report SET distinct_rows = 0 WHERE id = " & report.ID)
-        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id) VALUES (" & report.ID & ", 1, " & containerID & ", 'Countries', 1)")
-        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id, Aggregator) VALUES (" & report.ID & ", 2, " & nameID & ", 'Name', 2, 0)")
+        RepositoryFixture.Exec("UPDATE report SET distinct_rows = 0 WHERE id = ?", report.ID)
+        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id) VALUES (?, 1, ?, 'Countries', 1)", report.ID, containerID)
+        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id, Aggregator) VALUES (?, 2, ?, 'Name', 2, 0)", report.ID, nameID)
         RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id, operator_id, Comparator, Aggregator, boolean_or_filter) VALUES (" &
-            report.ID & ", 3, " & nameID & ", 'Name', 3, 1, '@YEAR@', 0, 0)")
+            "?, 3, ?, 'Name', 3, 1, '@YEAR@', 0, 0)", report.ID, nameID)
         parameterID = RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id, operator_id, Comparator, Aggregator) VALUES (" &
-            report.ID & ", 4, " & countryID & ", 'Country', 3, 1, '@YEAR@', 0)")
+            "?, 4, ?, 'Country', 3, 1, '@YEAR@', 0)", report.ID, countryID)
         Return CInt(report.ID)
     End Function
 

@@ -4,30 +4,21 @@
 ''' </summary>
 Public Class RepositoryFixture
     Public Const DatabaseName As String = "evdavia_garmefen_tests"
-    Public Const ServerConnectionString As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'"
-    Public Shared ReadOnly ConnectionString As String = ServerConnectionString & ";Database=" & DatabaseName
+    Public Shared ReadOnly ConnectionString As String = RepositoryDatabase.Server & ";Database=" & DatabaseName
 
     Public Sub New()
-        Dim server As New CData(ServerConnectionString)
-        server.ExecTransaction("DROP DATABASE IF EXISTS " & DatabaseName)
-        server.ExecTransaction("CREATE DATABASE " & DatabaseName)
-        Dim db As New CData(ConnectionString)
-        Dim lines = IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "repository.sql"))
-        Dim script As String = String.Join(vbLf, lines.Where(Function(l) Not l.StartsWith("--")))
-        For Each statement As String In script.Split({";" & vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If statement.Trim() <> "" Then db.ExecTransaction(statement)
-        Next
+        RepositoryDatabase.Create(RepositoryDatabase.Server, DatabaseName)
         IO.File.WriteAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "garmefen.ini"),
                              "[Publisher]" & vbLf & "SVDConnectionString=" & ConnectionString & vbLf & "SQLSVD=1" & vbLf)
     End Sub
 
     ''' <summary>
-    ''' Runs one statement of the test's own data and returns the new row's id.
+    ''' Runs one statement of the test's own data, each ? taking the next of the values as a parameter,
+    ''' and returns the new row's id.
     ''' </summary>
-    Public Shared Function Insert(ByVal sql As String) As Integer
-        Dim db As New CData(ConnectionString)
-        db.ExecTransaction(sql)
-        Return CInt(db.ExecuteScalar("SELECT MAX(id) FROM " & sql.Split(" "c)(2)))
+    Public Shared Function Insert(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        Exec(sql, values)
+        Return CInt(Scalar("SELECT MAX(id) FROM " & sql.Split(" "c)(2)))
     End Function
 End Class
 

@@ -24,7 +24,7 @@ Public Class SaasTests
             Dim report As New CSAASReport
             report.Name = "Cash flow"
             report.Save()
-            ProductID = RepositoryFixture.Insert("INSERT INTO saas_product (name, fk_report_id) VALUES ('Cash flow', " & report.ID & ")")
+            ProductID = RepositoryFixture.Insert("INSERT INTO saas_product (name, fk_report_id) VALUES ('Cash flow', ?)", report.ID)
 
             Sale = New CSAASSalesManager().MakeSale(Customer.ID)
             Sale.SubscriptionType = CSAASSubscriptionType.SubscriptionTypeEnum.eOnceOff

@@ -4,8 +4,7 @@ Imports Evdavia.NET.Security
 Public Class SecurityManagerTests
 
     Private Shared Function RolesOf(ByVal tenantCode As String) As List(Of String)
-        Dim db As New CData(RepositoryFixture.ConnectionString)
-        Return db.GetDataTable("SELECT r.name FROM role r INNER JOIN tenant_roles tr ON tr.role_id = r.id INNER JOIN tenant t ON t.id = tr.tenant_id WHERE t.code = '" & tenantCode & "' ORDER BY r.name") _
+        Return RepositoryFixture.Table("SELECT r.name FROM role r INNER JOIN tenant_roles tr ON tr.role_id = r.id INNER JOIN tenant t ON t.id = tr.tenant_id WHERE t.code = ? ORDER BY r.name", tenantCode) _
                  .Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToList()
     End Function
 

@@ -2,23 +2,27 @@
 Public Class GridTests
     Private ReadOnly conn As String = RepositoryFixture.ConnectionString
 
-    Private Function NewTenant(ByVal code As String, ByVal name As String) As TenantEntity
-        Dim t As New TenantEntity(conn)
+    Private Function NewTenant(ByVal code As String, ByVal name As String) As cTenant
+        Dim t As New cTenant(conn)
         t.Code = code
         t.Name = name
         t.Save()
         Return t
     End Function
 
-    Private Function Loaded(ByVal id As Long) As TenantEntity
-        Dim t As New TenantEntity(conn)
+    Private Function Loaded(ByVal id As Long) As cTenant
+        Dim t As New cTenant(conn)
         Assert.True(t.GetByID(id))
         Return t
     End Function
 
+    Private Function Codes() As String
+        Return String.Join(",", New cTenant(conn).GetListOf().Cast(Of cTenant)().Select(Function(x) x.Code))
+    End Function
+
     Private Function NewGrid(ByVal mode As UcDataGrid.SaveModeType) As UcDataGrid
         Dim grid As New UcDataGrid()
-        grid.Datasource = New TenantEntity(conn)
+        grid.Datasource = New cTenant(conn)
         grid.SaveMode = mode
         grid.AddColumn("Code", "Code", 80, "NEW")
         grid.AddColumn("Name", "Name", 200, "", UcDataGrid.ColumnDataType.STRING)
@@ -55,7 +59,7 @@ Public Class GridTests
     <Fact>
     Public Sub AtCellEdit_SavesEachEditAtOnce_AndRefusesSaveGrid()
         Dim t = NewTenant("CELL1", "Before")
-        Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.AtCellEdit)
 
         grid.SetCellValue(RowOf(grid, "CELL1"), 1, "Edited")
 
@@ -64,9 +68,48 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub Immediate_SavesEachEditAtOnce_AndSaveGridHasNothingLeftToSave()
+        Dim t = NewTenant("IMM1", "Before")
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
+
+        grid.SetCellValue(RowOf(grid, "IMM1"), 1, "Edited")
+        Assert.Equal("Edited", Loaded(t.ID).Name)
+        grid.SaveGrid()
+        Assert.Equal("Edited", Loaded(t.ID).Name)
+    End Sub
+
+    <Fact>
+    Public Sub FillingTheGrid_WritesNothingBack()
+        Dim t = NewTenant("FILL1", "1.5")
+        Dim grid As New UcDataGrid()
+        grid.Datasource = New cTenant(conn)
+        grid.AddColumn("Name", "Amount", 80, "", UcDataGrid.ColumnDataType.NumDbl)
+
+        grid.RenderGrid()
+
+        Assert.Equal("1.5", Loaded(t.ID).Name)
+    End Sub
+
+    <Fact>
+    Public Sub SavingAgainAfterARefill_KeepsEveryValue()
+        NewTenant("KEEP1", "Kept")
+        Dim before = Codes()
+        Using f As New Form()
+            Dim grid = NewGrid(UcDataGrid.SaveModeType.AtSaveMethodCall)
+            f.Controls.Add(grid)
+            f.Show()
+            grid.RenderGrid()
+            ' Leaving the grid (as for the Save button) commits the current cell's editing text.
+            CType(grid.GetType().GetProperty("thisDataGridView", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid, Nothing), DataGridView).EndEdit()
+            grid.SaveGrid()
+        End Using
+        Assert.Equal(before, Codes())
+    End Sub
+
+    <Fact>
     Public Sub NumberColumns_KeepWholeNumbers()
         Dim grid As New UcDataGrid()
-        grid.Datasource = New TenantEntity(conn)
+        grid.Datasource = New cTenant(conn)
         grid.SaveMode = UcDataGrid.SaveModeType.AtSaveMethodCall
         grid.AddColumn("Code", "Code", 80, "", UcDataGrid.ColumnDataType.RInt)
         grid.AddColumn("Name")

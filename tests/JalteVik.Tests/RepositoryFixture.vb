@@ -4,32 +4,15 @@
 ''' </summary>
 Public Class RepositoryFixture
     Public Const DatabaseName As String = "evdavia_jaltevik_tests"
-    Public Const ServerConnectionString As String = "Driver={MariaDB Unicode};Server=127.0.0.1;Port=3306;Uid=enterprise;Pwd=enterprise;InitStmt=SET sql_mode='MSSQL,IGNORE_SPACE'"
-    Public Shared ReadOnly ConnectionString As String = ServerConnectionString & ";Database=" & DatabaseName
+    Public Shared ReadOnly ConnectionString As String = RepositoryDatabase.Server & ";Database=" & DatabaseName
 
     Public Sub New()
-        Dim server As New CData(ServerConnectionString)
-        server.ExecTransaction("DROP DATABASE IF EXISTS " & DatabaseName)
-        server.ExecTransaction("CREATE DATABASE " & DatabaseName)
-        Dim lines = IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", "repository.sql"))
-        Dim script As String = String.Join(vbLf, lines.Where(Function(l) Not l.StartsWith("--")))
-        For Each statement As String In script.Split({";" & vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            If statement.Trim() <> "" Then Exec(statement)
-        Next
+        RepositoryDatabase.Create(RepositoryDatabase.Server, DatabaseName)
         Exec("INSERT INTO tenant (id, code, name) VALUES (1, 'ACME', 'Acme Ltd'), (2, 'GLOBEX', 'Globex')")
         Exec("INSERT INTO groups (id, name, type) VALUES (1, 'Sales', 'GROUP'), (2, 'Finance', 'GROUP')")
         Exec("INSERT INTO report (id, name, consolidator, published) VALUES (1, 'Sales by Region', 0, 0), (2, 'Trial Balance', 0, 0)")
         Exec("INSERT INTO group_detail (group_id, member_id, member_type) VALUES (1, 1, 1), (2, 2, 1)")
     End Sub
-
-    Public Shared Sub Exec(ByVal sql As String)
-        Dim db As New CData(ConnectionString)
-        db.ExecTransaction(sql)
-    End Sub
-
-    Public Shared Function Scalar(ByVal sql As String) As Object
-        Return New CData(ConnectionString).ExecuteScalar(sql)
-    End Function
 End Class
 
 <CollectionDefinition("Repository")>

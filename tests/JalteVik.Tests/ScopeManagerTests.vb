@@ -60,6 +60,23 @@ Public Class ScopeManagerTests
     End Sub
 
     <Fact>
+    Public Sub TickingASecondTenant_StoresItsRow_AndTickingAStoredTenantAgainStoresNone()
+        SelectObject("R2")
+        Tenants().Items("T1").Checked = True
+        Tenants().Items("T2").Checked = True
+        Assert.Equal(2, Rows("object_id = 2 AND object_type_id = 6"))
+
+        ' A refused untick of the last tick leaves the box unticked and the row stored.
+        Tenants().Items("T2").Checked = False
+        Using New Ui.Prompts(DialogResult.OK)
+            Tenants().Items("T1").Checked = False
+        End Using
+        Tenants().Items("T1").Checked = True
+
+        Assert.Equal(1, Rows("object_id = 2 AND object_type_id = 6"))
+    End Sub
+
+    <Fact>
     Public Sub TickingAll_MakesTheFolderVisibleToEveryTenantAgain()
         RepositoryFixture.Exec("INSERT INTO tenant_access (object_id, object_type_id, tenant_id) VALUES (2, 5, 1), (2, 5, 2)")
         SelectObject("F2")

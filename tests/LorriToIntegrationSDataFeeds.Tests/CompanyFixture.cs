@@ -67,11 +67,18 @@ namespace LorriToIntegrationSDataFeeds.Tests
             }
         }
 
-        protected static object Scalar(string sql)
+        /// <summary>Each ? of the query takes the next of the values as a parameter.</summary>
+        protected static object Scalar(string sql, params object[] values)
         {
             using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
             using (System.Data.IDbCommand command = operation.CreateCommand(sql))
             {
+                foreach (object value in values)
+                {
+                    System.Data.IDbDataParameter parameter = command.CreateParameter();
+                    parameter.Value = value;
+                    command.Parameters.Add(parameter);
+                }
                 return command.ExecuteScalar();
             }
         }

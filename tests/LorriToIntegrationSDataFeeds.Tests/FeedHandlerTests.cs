@@ -73,12 +73,12 @@ namespace LorriToIntegrationSDataFeeds.Tests
             Assert.True(record.Load());
             Assert.Equal("INV-1", record.InvoiceNum);
             Assert.Equal(105.0, record.Total);
-            Assert.Equal(1060, Convert.ToInt32(Scalar("SELECT lAcct FROM tSalInv WHERE lId = " + model.Id)));
-            Assert.Equal(30, Convert.ToInt32(Scalar("SELECT nNetDays FROM tSalInv WHERE lId = " + model.Id)));
-            Assert.Equal("PO 77", Scalar("SELECT sAddInfo FROM tSalInv WHERE lId = " + model.Id));
+            Assert.Equal(1060, Convert.ToInt32(Scalar("SELECT lAcct FROM tSalInv WHERE lId = ?", model.Id)));
+            Assert.Equal(30, Convert.ToInt32(Scalar("SELECT nNetDays FROM tSalInv WHERE lId = ?", model.Id)));
+            Assert.Equal("PO 77", Scalar("SELECT sAddInfo FROM tSalInv WHERE lId = ?", model.Id));
             Assert.Equal(remote.TaxCode.ID, Convert.ToInt32(Scalar("SELECT lTaxCode FROM tSalLine WHERE sDesc = 'Hammers'")));
             Assert.Equal(4020, Convert.ToInt32(Scalar("SELECT lAcct FROM tSalLine WHERE sDesc = 'Hammers'")));
-            Assert.Equal(5.0, Convert.ToDouble(Scalar("SELECT dAmount FROM tSalTax WHERE lTaxAuth = " + remote.TaxAuth.Id)));
+            Assert.Equal(5.0, Convert.ToDouble(Scalar("SELECT dAmount FROM tSalTax WHERE lTaxAuth = ?", remote.TaxAuth.Id)));
             Assert.Equal(1, SDataLogger.Instance.GetCount(SDataSyncInfo.SDataType.Invoice));
         }
 
@@ -95,8 +95,8 @@ namespace LorriToIntegrationSDataFeeds.Tests
             Assert.True(record.Load());
             Assert.Equal("R-1", record.ReceiptNumber);
             Assert.Equal(105.0, record.Total);
-            Assert.Equal("INV-2", Scalar("SELECT sInvNum FROM tRcptLine WHERE lHdrId = " + model.Id));
-            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dAmount FROM tRcptLine WHERE lHdrId = " + model.Id)));
+            Assert.Equal("INV-2", Scalar("SELECT sInvNum FROM tRcptLine WHERE lHdrId = ?", model.Id));
+            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dAmount FROM tRcptLine WHERE lHdrId = ?", model.Id)));
             Assert.Equal(1, SDataLogger.Instance.GetCount(SDataSyncInfo.SDataType.Receipt));
         }
 

@@ -145,7 +145,7 @@ namespace LorriToIntegrationSDataFeeds.Tests
             Assert.True(Update(handler, invoice));
 
             Assert.Equal(1, Convert.ToInt32(Scalar("SELECT COUNT(*) FROM tSalInv")));
-            Assert.Equal(157.5, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE lId = " + posted.Id)));
+            Assert.Equal(157.5, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE lId = ?", posted.Id)));
             Assert.Equal(SDataSyncInfo.SDataAction.Updated, SDataLogger.Instance.Loggings.Last().ActionType);
 
             Execute("UPDATE tCompany SET sMerchantId = 'M1', sMerchantKey = 'K1'");
@@ -155,7 +155,7 @@ namespace LorriToIntegrationSDataFeeds.Tests
             invoice.taxAmounts[0].amount = 5m;
             Assert.False(Update(handler, invoice));
             Assert.True(Logged(Simply.Domain.Utility.SimplyLanguage.Instance.GetString("NET_BBIntegration", "TRANS_HAS_SPS_AUTH")));
-            Assert.Equal(157.5, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE lId = " + posted.Id)));
+            Assert.Equal(157.5, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE lId = ?", posted.Id)));
         }
 
         /// <summary>Updates the local record from the entry as the sync engine does.</summary>
@@ -181,7 +181,7 @@ namespace LorriToIntegrationSDataFeeds.Tests
             Assert.False(handler.SkipSync(receipt));
             SimplyCompositeModel model = Sync(handler, receipt, 223);
 
-            Assert.Equal(25.0, Convert.ToDouble(Scalar("SELECT dDeposit FROM tRcptHdr WHERE lId = " + model.Id)));
+            Assert.Equal(25.0, Convert.ToDouble(Scalar("SELECT dDeposit FROM tRcptHdr WHERE lId = ?", model.Id)));
             Assert.True(Logged("25.0000 CAD"));
             receipt.originatorDocument = new salesInvoiceTypeFeedEntrySchema[0];
             Assert.True(handler.SkipSync(receipt));

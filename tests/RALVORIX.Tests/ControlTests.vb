@@ -4,12 +4,12 @@ Public Class ControlTests
 
     <Fact>
     Public Sub EntityCombo_ListsTheEntities_AndSelectsByID()
-        Dim first As New TenantEntity(conn) With {.Code = "C1", .Name = "First"}
+        Dim first As New cTenant(conn) With {.Code = "C1", .Name = "First"}
         first.Save()
-        Dim second As New TenantEntity(conn) With {.Code = "C2", .Name = "Second"}
+        Dim second As New cTenant(conn) With {.Code = "C2", .Name = "Second"}
         second.Save()
 
-        Dim combo As New ucFenveLinEntityCombo("Tenant", New TenantEntity(conn))
+        Dim combo As New ucFenveLinEntityCombo("Tenant", New cTenant(conn))
         Assert.Equal(-1, combo.Value)
         combo.Value = second.ID
 

@@ -12,7 +12,7 @@ Public Class ExplorerTests
     End Sub
 
     Private Function NewTenant(ByVal code As String, ByVal name As String) As Integer
-        Dim t As New TenantEntity(conn) With {.Code = code, .Name = name}
+        Dim t As New cTenant(conn) With {.Code = code, .Name = name}
         t.Save()
         Return CInt(t.ID)
     End Function
@@ -47,6 +47,18 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub Explorer_Refresh_ListsTheSelectedNodesCurrentChildren()
+        Dim tree As TreeView = Nothing
+        Dim explorer = ExplorerOnTenants(tree)
+        NewTenant("EX-3", "Added later")
+
+        explorer.tvwExploreRefresh()
+
+        Dim names = New cTenant(conn).GetListOf(Nothing, "Name").Cast(Of cTenant)().Select(Function(t) t.Name)
+        Assert.Equal(names, tree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+    End Sub
+
+    <Fact>
     Public Sub Explorer_RunsAMethodOnAThread_AndReportsItsError()
         Dim id = NewTenant("EX-2", "Threaded")
         Dim tree As TreeView = Nothing
@@ -67,7 +79,7 @@ Public Class ExplorerTests
         WaitFor(Function() archived.Nodes.Count > 0)
 
         Assert.Equal("Completed", renamed.Nodes(0).Text)
-        Dim t As New TenantEntity(conn)
+        Dim t As New cTenant(conn)
         t.GetByID(id)
         Assert.Equal("Threaded (renamed)", t.Name)
         Assert.Equal("Archive", archived.Text)
@@ -116,9 +128,9 @@ Public Class TenantNode
         Name = "Tenants"
     End Sub
 
-    Public ReadOnly Property Tenant() As TenantEntity
+    Public ReadOnly Property Tenant() As cTenant
         Get
-            Dim t As New TenantEntity(ConnectionString)
+            Dim t As New cTenant(ConnectionString)
             t.GetByID(CLng(UniqueIdentifier))
             Return t
         End Get
@@ -127,7 +139,7 @@ Public Class TenantNode
     Public Overrides ReadOnly Property Children() As Collection
         Get
             Dim nodes As New Collection
-            For Each t As TenantEntity In New TenantEntity(ConnectionString).GetListOf(Nothing, "Name")
+            For Each t As cTenant In New cTenant(ConnectionString).GetListOf(Nothing, "Name")
                 nodes.Add(New TenantNode With {.ClsID = "RalvorixTests.TenantNode", .UniqueIdentifier = t.ID, .Name = t.Name, .TypeName = "Tenant"})
             Next
             Return nodes

@@ -107,6 +107,28 @@ namespace SQLPlanner.Tests
         }
 
         [Fact]
+        public void TextWithABackslashIsCopiedToTheWorkerDatabaseUnchanged()
+        {
+            using (OdbcConnection conn = new OdbcConnection(SourceDatabase.ConnectionString))
+            {
+                conn.Open();
+                OdbcCommand cmd = new OdbcCommand("INSERT INTO customers (id, name, city, joined) VALUES (9, ?, 'Oslo', '2000-01-01')", conn);
+                cmd.Parameters.AddWithValue("name", @"Nor\way");
+                cmd.ExecuteNonQuery();
+                try
+                {
+                    DataTable result = (DataTable)Executer().Execute("SELECT customers.name FROM customers WHERE customers.id = 9");
+
+                    Assert.Equal(new[] { @"Nor\way" }, Rows(result));
+                }
+                finally
+                {
+                    new OdbcCommand("DELETE FROM customers WHERE id = 9", conn).ExecuteNonQuery();
+                }
+            }
+        }
+
+        [Fact]
         public void ReturnsAnADODBRecordsetWhenAsked()
         {
             SQLExecuter executer = Executer();

@@ -219,18 +219,25 @@ namespace SimplySData.Tests
             }
         }
 
-        protected static object Scalar(string sql)
+        /// <summary>Each ? of the query takes the next of the values as a parameter.</summary>
+        protected static object Scalar(string sql, params object[] values)
         {
             using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
             using (System.Data.IDbCommand command = operation.CreateCommand(sql))
             {
+                foreach (object value in values)
+                {
+                    System.Data.IDbDataParameter parameter = command.CreateParameter();
+                    parameter.Value = value;
+                    command.Parameters.Add(parameter);
+                }
                 return command.ExecuteScalar();
             }
         }
 
-        protected static int Count(string sql)
+        protected static int Count(string sql, params object[] values)
         {
-            return Convert.ToInt32(Scalar(sql));
+            return Convert.ToInt32(Scalar(sql, values));
         }
     }
 

@@ -46,9 +46,9 @@ namespace SimplySData.Tests
             Guid birchUuid = GetRemote<tradingAccountTypeFeedEntry>("tradingAccounts", birch.Key).UUID;
             Assert.NotEqual(Guid.Empty, birchUuid);
             int birchId = Convert.ToInt32(Scalar("SELECT lId FROM tCustomr WHERE sName = 'Birch Bakery'"));
-            Assert.Equal(birchUuid.ToString(), Scalar("SELECT sGuid FROM tSDataUUID WHERE nTable = 50 AND bPreferred = 1 AND lForeignId = " + birchId));
+            Assert.Equal(birchUuid.ToString(), Scalar("SELECT sGuid FROM tSDataUUID WHERE nTable = 50 AND bPreferred = 1 AND lForeignId = ?", birchId));
             // Cedar Cafe, new to the company, keeps the service's uuid
-            Assert.Equal(1, Count("SELECT COUNT(*) FROM tSDataUUID WHERE nTable = 50 AND sGuid = '" + cedarUuid + "'"));
+            Assert.Equal(1, Count("SELECT COUNT(*) FROM tSDataUUID WHERE nTable = 50 AND sGuid = ?", cedarUuid.ToString()));
             Assert.Equal(1, Count("SELECT COUNT(*) FROM tCustomr WHERE sName = 'Birch Bakery'"));
         }
 
@@ -69,8 +69,8 @@ namespace SimplySData.Tests
             Assert.Equal(1, SDataLogger.Instance.GetCount(SDataSyncInfo.SDataType.Invoice));
             Assert.Equal(1, SDataLogger.Instance.GetCount(SDataSyncInfo.SDataType.Receipt));
             int customer = Convert.ToInt32(Scalar("SELECT lId FROM tCustomr WHERE sName = 'Acme Hardware'"));
-            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE sInvNum = 'INV-1001' AND lCusId = " + customer)));
-            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dTotal FROM tRcptHdr WHERE sRcptNum = 'R-2001' AND lCusId = " + customer)));
+            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dTotal FROM tSalInv WHERE sInvNum = 'INV-1001' AND lCusId = ?", customer)));
+            Assert.Equal(105.0, Convert.ToDouble(Scalar("SELECT dTotal FROM tRcptHdr WHERE sRcptNum = 'R-2001' AND lCusId = ?", customer)));
             Assert.Equal("INV-1001", Scalar("SELECT l.sInvNum FROM tRcptLine l JOIN tRcptHdr h ON h.lId = l.lHdrId WHERE h.sRcptNum = 'R-2001'"));
             Assert.Equal(4, Count("SELECT COUNT(*) FROM tSDataUUID WHERE lForeignId > 0 AND sCRC32 <> ''"));
 
@@ -87,15 +87,15 @@ namespace SimplySData.Tests
         {
             RemoteCustomer("Acme Hardware", Guid.NewGuid());
             Sync();
-            string localDigest = "SELECT d.lTick FROM tSDataDigest d JOIN tSDataNode n ON n.lId = d.lNodeId WHERE d.nTable = 50 AND n.sUrl = '" + SyncUtil.SimplyURL + "'";
-            int tick = Count(localDigest);
+            string localDigest = "SELECT d.lTick FROM tSDataDigest d JOIN tSDataNode n ON n.lId = d.lNodeId WHERE d.nTable = 50 AND n.sUrl = ?";
+            int tick = Count(localDigest, SyncUtil.SimplyURL);
 
             Sync();
-            Assert.Equal(tick, Count(localDigest));
+            Assert.Equal(tick, Count(localDigest, SyncUtil.SimplyURL));
 
             Execute("UPDATE tCustomr SET sName = 'Acme Hardware Ltd'");
             Sync();
-            Assert.Equal(tick + 1, Count(localDigest));
+            Assert.Equal(tick + 1, Count(localDigest, SyncUtil.SimplyURL));
         }
 
         [Fact]
@@ -113,7 +113,7 @@ namespace SimplySData.Tests
             Assert.NotEqual(Guid.Empty, second);
             Assert.NotEqual(first, second);
             Assert.Equal(second.ToString(), Scalar("SELECT sGuid FROM tSDataUUID WHERE nTable = 50 AND bPreferred = 1"));
-            Assert.Equal(0, Count("SELECT bPreferred FROM tSDataUUID WHERE sGuid = '" + first + "'"));
+            Assert.Equal(0, Count("SELECT bPreferred FROM tSDataUUID WHERE sGuid = ?", first.ToString()));
             Assert.Equal(1, Count("SELECT COUNT(*) FROM tCustomr"));
         }
 

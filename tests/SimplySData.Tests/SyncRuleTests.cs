@@ -59,7 +59,7 @@ namespace SimplySData.Tests
             Alert.Answer = AlertResult.Yes;
             Assert.NotNull(Login("bob@example.com", "pw2"));
             Assert.Equal(0, Count("SELECT COUNT(*) FROM tSDataUUID"));
-            Assert.Equal("http://localhost:" + Server.Port + "/sdata/invoicing/crmErp/bobco/", Scalar("SELECT sUrl FROM tSDataNode WHERE lId = " + CompOther.Instance.BillingBossUserId));
+            Assert.Equal("http://localhost:" + Server.Port + "/sdata/invoicing/crmErp/bobco/", Scalar("SELECT sUrl FROM tSDataNode WHERE lId = ?", CompOther.Instance.BillingBossUserId));
         }
 
         [Fact]

@@ -1,3 +1,4 @@
+using System.Threading;
 using System.Windows.Forms;
 using Simply.TroubleshootTool;
 using SimplyTools.Tests;
@@ -99,6 +100,31 @@ namespace TroubleshootTool.Tests
                 Reflect.Field<Button>(form, "m_startOver").PerformClick();
                 Assert.True(model.IsIndex());
                 Assert.False(back.Visible);
+            }
+        }
+
+        [Fact]
+        public void SecondStart_HandsItsTopicToTheRunningForm()
+        {
+            SingleInstanceManager running = new SingleInstanceManager();
+            Assert.True(running.IsFirstInstance());
+            using (MainForm form = new MainForm(new[] { "en", "CANNOT_OPEN" }))
+            {
+                running.Listen(form);
+                form.Show();
+
+                SingleInstanceManager second = new SingleInstanceManager();
+                Assert.False(second.IsFirstInstance());
+                second.HandOver(new[] { "en", "OTHER_USERS" });
+                for (int i = 0; i < 100 && Reflect.Field<NavigationModel>(form, "m_model").StartID != "OTHER_USERS"; i++)
+                {
+                    Thread.Sleep(50);
+                    Application.DoEvents();
+                }
+
+                NavigationModel model = Reflect.Field<NavigationModel>(form, "m_model");
+                Assert.Equal("Other computers can't connect to my company file", model.GetErrorTitle());
+                Assert.True(model.NoScripts); // kept from the running form
             }
         }
     }

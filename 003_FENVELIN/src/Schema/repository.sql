@@ -3,8 +3,9 @@
 --   mysql -h127.0.0.1 -uenterprise -penterprise -e "CREATE DATABASE IF NOT EXISTS evdavia"
 --   mysql -h127.0.0.1 -uenterprise -penterprise evdavia < 003_FENVELIN/src/Schema/repository.sql
 -- Column names keep the case that the field maps name, since CDataEntity matches them exactly.
--- The program's connections set sql_mode='MSSQL,IGNORE_SPACE' (InitStmt of the ODBC connection
--- string), under which the [bracketed] names and "COUNT (*)" of the given SQL are read.
+-- The program's connections set sql_mode='MSSQL,IGNORE_SPACE,NO_BACKSLASH_ESCAPES' (InitStmt of the ODBC
+-- connection string), under which the [bracketed] names and "COUNT (*)" of the given SQL are read, and a
+-- backslash in its text is kept.
 
 CREATE TABLE accesor (
   id INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
@@ -219,7 +220,7 @@ CREATE TABLE report (
   post_macros VARCHAR(255),
   run_addins VARCHAR(255),
   render_method INT,
-  description VARCHAR(255),
+  description VARCHAR(255) NOT NULL DEFAULT '',
   distinct_rows SMALLINT,
   auto_format_sheet_1 SMALLINT,
   params_to_sheet_2 SMALLINT,

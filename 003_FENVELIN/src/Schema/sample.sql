@@ -9,9 +9,9 @@ SET @acme = LAST_INSERT_ID();
 INSERT INTO tenant (code, name) VALUES ('GLOBEX', 'Globex Corporation');
 SET @globex = LAST_INSERT_ID();
 
-INSERT INTO connection_type (name) VALUES ('SQL Server');
+INSERT INTO connection_type (name, format, distinct_support, datetime_delimeter) VALUES ('SQL Server', 'Driver={ODBC Driver 18 for SQL Server};Server=%SERVER%;Database=%CAT%;Uid=%UID%;Pwd=%PWD%', 1, '''');
 SET @sqlserver = LAST_INSERT_ID();
-INSERT INTO connection_type (name) VALUES ('MariaDB');
+INSERT INTO connection_type (name, format, distinct_support, datetime_delimeter) VALUES ('MariaDB', 'Driver={MariaDB Unicode};Server=%SERVER%;Port=3306;Database=%CAT%;Uid=%UID%;Pwd=%PWD%', 1, '''');
 SET @mariadb = LAST_INSERT_ID();
 
 -- The Tenant Viewer stores the passwords encrypted; none is set yet.
@@ -25,16 +25,19 @@ SET @sales = LAST_INSERT_ID();
 INSERT INTO groups (name, type) VALUES ('Finance', 'GROUP');
 SET @finance = LAST_INSERT_ID();
 
-INSERT INTO container (name) VALUES ('Orders');
+-- Each container reads its source through a connection of a connection type.
+INSERT INTO connection_info (name, connection_type_id, server, catalog, uid) VALUES ('Acme sales', @sqlserver, 'sql01', 'acme_sales', 'acme');
+INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('Orders', LAST_INSERT_ID(), 'orders', 0);
 SET @orders = LAST_INSERT_ID();
-INSERT INTO container (name) VALUES ('General Ledger');
+INSERT INTO connection_info (name, connection_type_id, server, catalog, uid) VALUES ('Globex ledger', @mariadb, '127.0.0.1', 'globex', 'globex');
+INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('General Ledger', LAST_INSERT_ID(), 'journals', 0);
 SET @ledger = LAST_INSERT_ID();
 
-INSERT INTO report (name, consolidator, published) VALUES ('Sales by Region', 0, 0);
+INSERT INTO report (name, description, consolidator, published) VALUES ('Sales by Region', 'Order totals by sales region', 0, 0);
 SET @r1 = LAST_INSERT_ID();
-INSERT INTO report (name, consolidator, published) VALUES ('Monthly Orders', 0, 0);
+INSERT INTO report (name, description, consolidator, published) VALUES ('Monthly Orders', 'Orders taken each month', 0, 0);
 SET @r2 = LAST_INSERT_ID();
-INSERT INTO report (name, consolidator, published) VALUES ('Trial Balance', 0, 0);
+INSERT INTO report (name, description, consolidator, published) VALUES ('Trial Balance', 'Balances of the ledger accounts', 0, 0);
 SET @r3 = LAST_INSERT_ID();
 
 -- Entity type 1 ties a report to its container; member type 1 puts a report in a folder.

@@ -11,9 +11,19 @@ namespace Simply.TroubleshootTool
       [STAThread]
       static void Main(string[] args)
       {
+         // a second start hands its arguments to the running tool and ends
+         SingleInstanceManager manager = new SingleInstanceManager();
+         if (!manager.IsFirstInstance())
+         {
+            manager.HandOver(args);
+            return;
+         }
+
          Application.EnableVisualStyles();
          Application.SetCompatibleTextRenderingDefault(false);
-         Application.Run(new MainForm(args));
+         MainForm form = new MainForm(args);
+         manager.Listen(form);
+         Application.Run(form);
       }
    }
 }

@@ -50,11 +50,12 @@ namespace SQL_Planner.SQL_Execution
 
             if (_dbType == "SQLCE" && !String.IsNullOrEmpty(ConfigurationManager.AppSettings["WorkerDBServer"]))
             {
-                // A new database on the worker server; the connection reads SQL CE's bracketed names there.
+                // A new database on the worker server; the connection reads SQL CE's bracketed names there, and a
+                // backslash in the copied text (its quotes doubled) as text.
                 _workerDBServer = ConfigurationManager.AppSettings["WorkerDBServer"];
                 _workerDBFile = "alcworker_" + DateTime.Now.Ticks;
                 new FENVELIN.CData(_workerDBServer).ExecuteScalar("CREATE DATABASE " + _workerDBFile);
-                _workerDBConnStr = _workerDBServer + ";Database=" + _workerDBFile + ";InitStmt=SET sql_mode='MSSQL'";
+                _workerDBConnStr = _workerDBServer + ";Database=" + _workerDBFile + ";InitStmt=SET sql_mode='MSSQL,NO_BACKSLASH_ESCAPES'";
             }
             else if (_dbType == "ACCESS")
             {
