@@ -11,7 +11,7 @@ Module modDBPasswords
 
         Dim objBlowfish As New clsBlowfish
 
-        EncString = objBlowfish.DecryptString(EncString, PSWD_ENCRYPT_KEY, False)
+        EncString = objBlowfish.DecryptString(EncString, PSWD_ENCRYPT_KEY, True)
 
         objBlowfish = Nothing
 
@@ -20,14 +20,14 @@ Module modDBPasswords
     End Function
 
     ''' <summary>
-    ''' Uses the same Blowfish arguments as CAsciiScrambler.Scramble but without the numeric stream
-    ''' encoding.
+    ''' Uses the same Blowfish arguments as CAsciiScrambler.Scramble but writes the result as hexadecimal
+    ''' text instead of the numeric stream encoding; Decrypt reads it back as hexadecimal.
     ''' </summary>
     Public Function Encrypt(ByVal EncString As String) As String
 
         Dim objBlowfish As New clsBlowfish
 
-        EncString = objBlowfish.EncryptString(EncString, PSWD_ENCRYPT_KEY, False, 10)
+        EncString = objBlowfish.EncryptString(EncString, PSWD_ENCRYPT_KEY, True, 10)
 
         objBlowfish = Nothing
 

@@ -57,7 +57,7 @@ namespace Simply.Conversion.Verification
             setList.Add(new FinancialHistSet());
 
             VerificationEngine.Instance.Progress.AddProgress(this.CheckerName, 9, false);
-            DbTable dbTable = new DbCustomTable("DATADICT", "SELECT TABLENAME FROM DATADICT");
+            DbTable dbTable = new DbCustomTable("datadict", "SELECT TABLENAME FROM datadict");
             DataSet resultset = new DataSet();
 
             try

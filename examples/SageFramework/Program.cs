@@ -2,6 +2,7 @@
 using System;
 using System.Configuration;
 using System.IO;
+using LorriTo.DataAccess;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 using Sage.DALRONO.RALNONO.Framework.Common;
 using Sage.DALRONO.RALNONO.Framework.DataAccess;
@@ -13,11 +14,11 @@ namespace SageFramework
     {
         public static int Main()
         {
-            MariaDbManager manager = new MariaDbManager();
+            ConnectionManager manager = ConnectionManager.Instance;
             ConnectionParameters parameters = new ConnectionParameters(
                 ConfigurationManager.AppSettings["Server"], ConfigurationManager.AppSettings["Database"],
                 ConfigurationManager.AppSettings["User"], ConfigurationManager.AppSettings["Password"]);
-            manager.OpenDatabase(parameters, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "contact.sql"));
+            manager.CreateCompany(parameters, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "contact.sql"));
             Console.WriteLine("Database {0} on {1}", manager.DefaultDatabase, manager.DefaultServer);
 
             Contact contact = new Contact();

@@ -46,22 +46,24 @@ Public Class TenantViewerTests
         Dim row = RowOf(g, "Acme Ltd")
         Assert.Equal("SQL Server", g.GetCellValue(row, 1))
 
-        ' The server and the password hold a backslash, and so does the password's encrypted text.
+        ' The server holds a backslash; the passwords' encrypted bytes hold D8 and a NUL.
         g.SetCellValue(row, 2, "srv\inst")
-        g.SetCellValue(row, 5, "s3\rev")
+        g.SetCellValue(row, 5, "letmein2024")
+        g.SetCellValue(RowOf(g, "Globex"), 5, "Tr0ub4dor&3")
         Assert.Equal("srv\inst", RepositoryFixture.Scalar("SELECT db_server FROM tenant_conn_cache WHERE id = 1"))
         Using prompts As New Ui.Prompts()
             Ui.Find(Of Button)(mForm, "btnSave").PerformClick()
             Assert.Empty(prompts.Seen)
         End Using
-
-        Dim stored = CStr(RepositoryFixture.Scalar("SELECT db_pswd FROM tenant_conn_cache WHERE id = 1"))
-        Assert.NotEqual("s3\rev", stored)
-        Assert.Equal("s3\rev", Ui.CallShared(PasswordModule, "Decrypt", stored))
         mForm.Dispose()
         g = Grid()
+
+        Dim stored = CStr(RepositoryFixture.Scalar("SELECT db_pswd FROM tenant_conn_cache WHERE id = 1"))
+        Assert.NotEqual("letmein2024", stored)
+        Assert.Equal("letmein2024", Ui.CallShared(PasswordModule, "Decrypt", stored))
+        Assert.Equal("Tr0ub4dor&3", Ui.CallShared(PasswordModule, "Decrypt", CStr(RepositoryFixture.Scalar("SELECT db_pswd FROM tenant_conn_cache WHERE id = 2"))))
         Assert.Equal("srv\inst", g.GetCellValue(RowOf(g, "Acme Ltd"), 2))
-        Assert.Equal("******", g.GetCellValue(RowOf(g, "Acme Ltd"), 5))
+        Assert.Equal("***********", g.GetCellValue(RowOf(g, "Acme Ltd"), 5))
     End Sub
 
     <Fact>

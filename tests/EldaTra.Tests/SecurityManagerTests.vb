@@ -54,10 +54,6 @@ Public Class SecurityManagerTests
         Return Ui.Find(Of RichTextBox)(mForm, "rtfOutput")
     End Function
 
-    Private Shared Function Id(ByVal sql As String) As Integer
-        Return CInt(RepositoryFixture.Scalar(sql))
-    End Function
-
     Private Shared Function Count(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
         Return CInt(RepositoryFixture.Scalar(sql, values))
     End Function
@@ -71,10 +67,10 @@ Public Class SecurityManagerTests
         ' The window takes input again once the prompt is gone.
         Assert.True(mForm.Enabled)
 
-        Dim roleId = Id("SELECT id FROM role WHERE name = 'Auditors'")
+        Dim roleId = Count("SELECT id FROM role WHERE name = 'Auditors'")
         Assert.Equal(1, Count("SELECT object_access_mode FROM role WHERE id = ?", roleId))
         Assert.Equal(CStr(roleId), Roles().SelectedNode.Name)
-        Assert.True(Roles().SelectedNode.Index < Roles().Nodes.IndexOfKey(CStr(Id("SELECT id FROM role WHERE name = 'Sales Team'"))))
+        Assert.True(Roles().SelectedNode.Index < Roles().Nodes.IndexOfKey(CStr(Count("SELECT id FROM role WHERE name = 'Sales Team'"))))
     End Sub
 
     <Fact>
@@ -92,7 +88,7 @@ Public Class SecurityManagerTests
     <Fact>
     Public Sub RenameRole_SavesTheEditedLabel_ButNotOneOver50Characters()
         RepositoryFixture.Exec("INSERT INTO role (name, access_mode, object_access_mode, admint_access_mode, admint_object_access_mode) VALUES ('Buyers', 2, 1, 2, 2)")
-        Dim roleId = Id("SELECT MAX(id) FROM role")
+        Dim roleId = Count("SELECT MAX(id) FROM role")
         Start()
         Dim node = Roles().Nodes(CStr(roleId))
 
@@ -107,7 +103,7 @@ Public Class SecurityManagerTests
     <Fact>
     Public Sub DeleteRole_RemovesTheRoleItsUserAssignmentsAndItsAccessEntries()
         RepositoryFixture.Exec("INSERT INTO role (name, access_mode, object_access_mode, admint_access_mode, admint_object_access_mode) VALUES ('Temps', 2, 1, 2, 2)")
-        Dim roleId = Id("SELECT MAX(id) FROM role")
+        Dim roleId = Count("SELECT MAX(id) FROM role")
         RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Temps - alice', ?, 1)", roleId)
         Start()
         Assert.True(Count("SELECT COUNT(*) FROM ace WHERE role_id = ?", roleId) > 0)
@@ -135,7 +131,7 @@ Public Class SecurityManagerTests
     <Fact>
     Public Sub RenameUser_SavesTheNewNameOfTheSelectedUser()
         RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('dave', 'd', 1, 0)")
-        Dim userId = Id("SELECT MAX(id) FROM accesor")
+        Dim userId = Count("SELECT MAX(id) FROM accesor")
         Start()
         Users().SelectedItem = "dave"
         Using New Ui.Prompts("david")
@@ -149,7 +145,7 @@ Public Class SecurityManagerTests
     <Fact>
     Public Sub DeleteUser_RemovesTheUserAndItsRoleAssignments()
         RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('erin', 'e', 1, 0)")
-        Dim userId = Id("SELECT MAX(id) FROM accesor")
+        Dim userId = Count("SELECT MAX(id) FROM accesor")
         RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Sales Team - erin', 1, ?)", userId)
         Start()
         SelectRole("Sales Team")
@@ -165,7 +161,7 @@ Public Class SecurityManagerTests
     <Fact>
     Public Sub TickingAUser_AssignsItToTheSelectedRole_AndUntickingRemovesIt()
         RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('frank', 'f', 1, 0)")
-        Dim userId = Id("SELECT MAX(id) FROM accesor")
+        Dim userId = Count("SELECT MAX(id) FROM accesor")
         Start()
         SelectRole("Sales Team")
         Dim index = Users().Items.IndexOf("frank")
@@ -274,7 +270,7 @@ Public Class SecurityManagerTests
         Ui.SetShared(MainModule, "gStrTenantCode", "NEWCO")
         Start()
 
-        Dim tenantId = Id("SELECT id FROM tenant WHERE code = 'NEWCO'")
+        Dim tenantId = Count("SELECT id FROM tenant WHERE code = 'NEWCO'")
         Assert.Equal(2, Count("SELECT COUNT(*) FROM tenant_roles WHERE tenant_id = ?", tenantId))
         Assert.Equal({"Users"}, Roles().Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
         Assert.Equal({"[1] Sales by Region", "[2] Trial Balance"}, Reports().Items.Cast(Of String)())

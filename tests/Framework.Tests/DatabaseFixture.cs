@@ -1,14 +1,14 @@
 using System;
 using System.Data.Odbc;
 using System.IO;
+using LorriTo.DataAccess;
 using Sage.DALRONO.RALNONO.Framework.DataAccess;
-using SageFramework;
 using Xunit;
 
 namespace Framework.Tests
 {
     /// <summary>
-    /// The host's start-up for the tests: the example's MariaDB DbManager on a database of the tests' own,
+    /// The host's start-up for the tests: the host stand-in's MariaDB DbManager on a database of the tests' own,
     /// with the example's schema (made afresh each run), and log4net configured from Logging.Config.
     /// </summary>
     public class DatabaseFixture
@@ -22,8 +22,7 @@ namespace Framework.Tests
                 server.Open();
                 drop.ExecuteNonQuery();
             }
-            MariaDbManager manager = new MariaDbManager();
-            manager.OpenDatabase(new ConnectionParameters("127.0.0.1", "sageframework_tests", "enterprise", "enterprise"),
+            ConnectionManager.Instance.CreateCompany(new ConnectionParameters("127.0.0.1", "sageframework_tests", "enterprise", "enterprise"),
                 Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "contact.sql"));
         }
     }

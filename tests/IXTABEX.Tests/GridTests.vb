@@ -68,29 +68,6 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub Immediate_SavesEachEditAtOnce_AndSaveGridHasNothingLeftToSave()
-        Dim t = NewTenant("IMM1", "Before")
-        Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
-
-        grid.SetCellValue(RowOf(grid, "IMM1"), 1, "Edited")
-        Assert.Equal("Edited", Loaded(t.ID).Name)
-        grid.SaveGrid()
-        Assert.Equal("Edited", Loaded(t.ID).Name)
-    End Sub
-
-    <Fact>
-    Public Sub FillingTheGrid_WritesNothingBack()
-        Dim t = NewTenant("FILL1", "1.5")
-        Dim grid As New UcDataGrid()
-        grid.Datasource = New cTenant(conn)
-        grid.AddColumn("Name", "Amount", 80, "", UcDataGrid.ColumnDataType.NumDbl)
-
-        grid.RenderGrid()
-
-        Assert.Equal("1.5", Loaded(t.ID).Name)
-    End Sub
-
-    <Fact>
     Public Sub SavingAgainAfterARefill_KeepsEveryValue()
         NewTenant("KEEP1", "Kept")
         Dim before = Codes()

@@ -1,10 +1,7 @@
 using System;
-using System.Data.Odbc;
-using LorriTo.DataAccess;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds;
 using Sage.Common.Syndication;
-using Sage.DALRONO.RALNONO.Framework.DataAccess;
 using Simply.Domain.Utility;
 using Simply.SData.Utility;
 using Xunit;
@@ -12,36 +9,10 @@ using Xunit;
 namespace LorriToIntegrationSDataFeeds.Tests
 {
     /// <summary>
-    /// The host's start-up for the tests: a company database of the tests' own, made afresh each run from the
-    /// host stand-in's schema file, opened through its ConnectionManager.
-    /// </summary>
-    public class CompanyFixture
-    {
-        public const string Database = "simply_sdatafeeds_tests";
-
-        public CompanyFixture()
-        {
-            string server = Environment.GetEnvironmentVariable("MARIADB_HOST") ?? "127.0.0.1";
-            using (OdbcConnection connection = new OdbcConnection("Driver={MariaDB Unicode};Server=" + server + ";Uid=enterprise;Pwd=enterprise;"))
-            using (OdbcCommand drop = new OdbcCommand("DROP DATABASE IF EXISTS " + Database, connection))
-            {
-                connection.Open();
-                drop.ExecuteNonQuery();
-            }
-            ConnectionManager.Instance.CreateCompany(new ConnectionParameters(server, Database, "enterprise", "enterprise"), ConnectionManager.SchemaFile);
-        }
-    }
-
-    [CollectionDefinition("company")]
-    public class CompanyCollection : ICollectionFixture<CompanyFixture>
-    {
-    }
-
-    /// <summary>
     /// Each test starts on a company without records, the sync's log cleared and the program's alert in place.
     /// </summary>
     [Collection("company")]
-    public abstract class CompanyTest
+    public abstract class CompanyTest : CompanyDatabaseTest
     {
         public const string RemoteNode = "http://127.0.0.1/sdata/invoicing/crmErp/-/";
 
@@ -56,31 +27,6 @@ namespace LorriToIntegrationSDataFeeds.Tests
             Execute("UPDATE tCompany SET bUseMultiCurr = 0, sMerchantId = '', sMerchantKey = ''");
             SDataLogger.Instance.ClearLogging();
             SimplySystem.Instance.AlertInstance = new MessageAlert();
-        }
-
-        protected static void Execute(string sql)
-        {
-            using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
-            using (System.Data.IDbCommand command = operation.CreateCommand(sql))
-            {
-                command.ExecuteNonQuery();
-            }
-        }
-
-        /// <summary>Each ? of the query takes the next of the values as a parameter.</summary>
-        protected static object Scalar(string sql, params object[] values)
-        {
-            using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
-            using (System.Data.IDbCommand command = operation.CreateCommand(sql))
-            {
-                foreach (object value in values)
-                {
-                    System.Data.IDbDataParameter parameter = command.CreateParameter();
-                    parameter.Value = value;
-                    command.Parameters.Add(parameter);
-                }
-                return command.ExecuteScalar();
-            }
         }
 
         /// <summary>An entry as the invoicing service sends it: its UUID and sync state.</summary>

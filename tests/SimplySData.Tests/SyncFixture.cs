@@ -1,17 +1,14 @@
 using System;
 using System.ComponentModel;
-using System.Data.Odbc;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Reflection;
 using System.Runtime.ExceptionServices;
 using LorriTo.Common.Interfaces;
-using LorriTo.DataAccess;
 using LorriTo.Domain.Entities;
 using LorriTo.Integration.SData.Feeds.GCRM;
 using Sage.Common.Syndication;
-using Sage.DALRONO.RALNONO.Framework.DataAccess;
 using Sage.Integration.Messaging.Model;
 using Simply.Domain.Utility;
 using Simply.SData;
@@ -22,38 +19,12 @@ using Xunit;
 namespace SimplySData.Tests
 {
     /// <summary>
-    /// The host's start-up for the tests: a company database of the tests' own, made afresh each run from the
-    /// host stand-in's schema file.
-    /// </summary>
-    public class CompanyFixture
-    {
-        public const string Database = "simply_sdata_tests";
-
-        public CompanyFixture()
-        {
-            string server = Environment.GetEnvironmentVariable("MARIADB_HOST") ?? "127.0.0.1";
-            using (OdbcConnection connection = new OdbcConnection("Driver={MariaDB Unicode};Server=" + server + ";Uid=enterprise;Pwd=enterprise;"))
-            using (OdbcCommand drop = new OdbcCommand("DROP DATABASE IF EXISTS " + Database, connection))
-            {
-                connection.Open();
-                drop.ExecuteNonQuery();
-            }
-            ConnectionManager.Instance.CreateCompany(new ConnectionParameters(server, Database, "enterprise", "enterprise"), ConnectionManager.SchemaFile);
-        }
-    }
-
-    [CollectionDefinition("sync")]
-    public class SyncCollection : ICollectionFixture<CompanyFixture>
-    {
-    }
-
-    /// <summary>
     /// Each test starts on a company without records or sync settings, and on an invoicing service of its own:
     /// the SData stand-in server on a free port of 127.0.0.1, with the account ann@example.com (dataset annco),
     /// that BBSData.ini points the sync at.
     /// </summary>
-    [Collection("sync")]
-    public abstract class SyncTest : IDisposable
+    [Collection("company")]
+    public abstract class SyncTest : CompanyDatabaseTest, IDisposable
     {
         public const string Email = "ann@example.com";
         public const string Password = "secret";
@@ -208,31 +179,6 @@ namespace SimplySData.Tests
             T reference = new T();
             reference.UUID = uuid;
             return reference;
-        }
-
-        protected static void Execute(string sql)
-        {
-            using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
-            using (System.Data.IDbCommand command = operation.CreateCommand(sql))
-            {
-                command.ExecuteNonQuery();
-            }
-        }
-
-        /// <summary>Each ? of the query takes the next of the values as a parameter.</summary>
-        protected static object Scalar(string sql, params object[] values)
-        {
-            using (DbOperationContext operation = ConnectionManager.Instance.GetOperationContext(true))
-            using (System.Data.IDbCommand command = operation.CreateCommand(sql))
-            {
-                foreach (object value in values)
-                {
-                    System.Data.IDbDataParameter parameter = command.CreateParameter();
-                    parameter.Value = value;
-                    command.Parameters.Add(parameter);
-                }
-                return command.ExecuteScalar();
-            }
         }
 
         protected static int Count(string sql, params object[] values)
