@@ -555,7 +555,12 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 		/// </summary>
 		public bool MoveNext()
 		{
-			return (GetNext() != null);
+			bool hasNext = (GetNext() != null);
+			if (!hasNext)
+			{
+				IsFirstRequest = true;
+			}
+			return hasNext;
 		}
 
 		/// <summary>
