@@ -54,7 +54,7 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_dho == null ? 0 : m_dho.GetHashCode();
         }
 
         public virtual object Clone()
