@@ -19,7 +19,15 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 
         public ValidationException(SerializationInfo info, StreamingContext context)
             : base(info, context)
-        { }
+        {
+            m_problemList = (ValidationProblemList)info.GetValue("ProblemList", typeof(ValidationProblemList));
+        }
+
+        public override void GetObjectData(SerializationInfo info, StreamingContext context)
+        {
+            base.GetObjectData(info, context);
+            info.AddValue("ProblemList", m_problemList, typeof(ValidationProblemList));
+        }
 
         public ValidationProblemList ProblemList
         {

@@ -9,12 +9,14 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
     /// Details a problem found when attempting to validate a class. Errors compare less than
     /// warnings; within the same result, problems are ordered by <code>Priority</code>.
     /// </summary>
+    [Serializable]
     public class ValidationProblem : System.IComparable<ValidationProblem>
     {
         #region Fields
 
         string m_message = string.Empty;
         ValidationResult m_result;
+        [NonSerialized]
         ValidatingComponent m_object;
         string m_propertyName = string.Empty;
         object m_tag;

@@ -2,6 +2,7 @@ using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 
 namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 {
+    [System.Serializable]
     public class ValidationProblemInvalidCharacter : ValidationProblem
     {
         #region Constructors

@@ -6,6 +6,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
     /// Details a validation problem when a property's value does not parse
     /// or is not in the legal set of values.
     /// </summary>
+    [System.Serializable]
     public class ValidationProblemInvalidFormat : ValidationProblem
     {
         #region Constructors

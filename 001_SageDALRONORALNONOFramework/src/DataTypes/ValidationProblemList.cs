@@ -4,6 +4,7 @@ using System.Collections.Generic;
 
 namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 {
+    [Serializable]
     public sealed class ValidationProblemList : IEnumerable
     {
         private List<ValidationProblem> m_list;

@@ -8,6 +8,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
     /// Details a validation problem when a value is outside of legal bounds.
     /// </summary>
     /// <typeparam name="T">The type of value involved.</typeparam>
+    [Serializable]
     public class ValidationProblemRangeViolation<T> : ValidationProblem where T : struct
     {
         #region Instance Data
