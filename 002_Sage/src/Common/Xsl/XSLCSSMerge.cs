@@ -151,6 +151,7 @@ namespace Sage.Common.Xsl
         {
             int quoteStart = value.IndexOf("\"");
             int quoteEnd = value.IndexOf("\"", quoteStart + 1);
+            if (quoteStart == -1 || quoteEnd == -1) { return value; }
             string className = value.Substring(quoteStart + 1, quoteEnd - quoteStart - 1);
 
             string style;
@@ -205,6 +206,8 @@ namespace Sage.Common.Xsl
                     writer.WriteString(value);
                     break;
                 case XmlNodeType.CDATA:
+                    writer.WriteCData(value);
+                    break;
                 case XmlNodeType.EntityReference:
                 case XmlNodeType.Entity:
                 case XmlNodeType.EndEntity:
