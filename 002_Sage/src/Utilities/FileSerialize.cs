@@ -14,9 +14,12 @@ namespace Sage.Utilities
     /// </remarks>
     public class FileSerialize<T>
     {
+        private const int MaxAttempts = 10;
+
         public T Load(string filename)
         {
             bool retry = true;
+            int attempts = 0;
             while (retry)
             {
                 retry = false;
@@ -63,6 +66,7 @@ namespace Sage.Utilities
                     }
                 }
 
+                if (retry && ++attempts >= MaxAttempts) { retry = false; }
                 if (retry) { Thread.Sleep(500); }
             }
             
@@ -73,6 +77,7 @@ namespace Sage.Utilities
         public void Save(T o, string filename)
         {
             bool retry;
+            int attempts = 0;
             do
             {
                 retry = false;
@@ -88,7 +93,12 @@ namespace Sage.Utilities
                         }
                     }
                 }
-                catch (IOException ex) { retry = true; }
+                catch (IOException ex)
+                {
+                    if (++attempts >= MaxAttempts) { throw; }
+                    retry = true;
+                    Thread.Sleep(500);
+                }
             }
             while (retry);
         }
