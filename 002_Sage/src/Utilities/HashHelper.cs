@@ -11,7 +11,11 @@ namespace Sage.Utilities
 
         public static string ComputeHash(string value)
         {
-            return ComputeHash(DefaultMD5, DefaultEncoding, value);
+            MD5CryptoServiceProvider md5 = DefaultMD5;
+            lock (md5)
+            {
+                return ComputeHash(md5, DefaultEncoding, value);
+            }
         }
 
         public static string ComputeHash(MD5CryptoServiceProvider md5, Encoding encoding, string value)
