@@ -84,10 +84,11 @@ namespace Simply.SData
                         catch (NullReferenceException)
                         {
                             //Carry on if invoke failed
+                            m_someSyncFailed = true;
                         }
                         catch (Exception)
                         { 
-                            
+                            m_someSyncFailed = true;
                         }
                     }
 
