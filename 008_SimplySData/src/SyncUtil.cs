@@ -211,9 +211,11 @@ namespace Simply.SData
 
                 SDataDigestList digestList = new SDataDigestList();
                 digestList.Load(new SDataDigestByNodeAndTableFilter(SyncDigestTableId, nodeId));
+                int digestTick = 1;
                 if (digestList.Count > 0)
                 {
                     digestList[0].Tick = digestList[0].Tick + 1;
+                    digestTick = digestList[0].Tick;
                     digestList[0].Date = nullableDate;
                     digestList[0].Time = nullableTime;
                     digestList.Save();
@@ -229,6 +231,8 @@ namespace Simply.SData
                     digest.Time = nullableTime;
                     digest.Save();
                 }
+
+                UpdatePerResourceSyncState(digestTick, nodeId);
             }
 
             m_syncDigestEntries.Load(SyncDigestTableId);
@@ -244,6 +248,9 @@ namespace Simply.SData
 
             foreach (SDataUUID uuid in uuids)
             {
+                if (uuid.ForeignId <= 0)
+                    continue;
+
                 if (IsResourceChanged(uuid, digestTick, nodeId))
                 {
                     isDirty = true;
