@@ -351,7 +351,12 @@ namespace Sage.Integration.Client
     public static HttpWebResponse EndSend(IAsyncResult asyncResult)
     {
       AsyncResult localAsyncResult = (AsyncResult)asyncResult;
-      return localAsyncResult.WaitForCompletion();
+      HttpWebResponse response = localAsyncResult.WaitForCompletion();
+      if (localAsyncResult.Exception != null)
+      {
+        throw localAsyncResult.Exception;
+      }
+      return response;
     }
 
     /// <summary>
@@ -383,6 +388,10 @@ namespace Sage.Integration.Client
       {
         serializer = MediaTypeSerializer.CreateInstance(_eResponseContentType);
         stream = response.GetResponseStream();
+      }
+      else
+      {
+        response.Close();
       }
 
       return _eHttpStatusCode;
@@ -702,7 +711,7 @@ namespace Sage.Integration.Client
         }
 
         // If there is no un-authorized issues exit out from within
-        if ((!request.UseDefaultCredentials) && (response.StatusCode != System.Net.HttpStatusCode.Unauthorized))
+        if (response.StatusCode != System.Net.HttpStatusCode.Unauthorized)
         {
           if (response.StatusCode != System.Net.HttpStatusCode.NoContent)
           {
@@ -759,6 +768,7 @@ namespace Sage.Integration.Client
           hasTriedAuthenticating = true;
         } // if ( || hasTriedAuthenticating )
 
+        response.Close();
         tryCount++;
       } // while ( true )
     }
