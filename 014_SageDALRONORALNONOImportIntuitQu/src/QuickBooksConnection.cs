@@ -307,7 +307,16 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
 
             m_shouldBlockUntilOpen = true;
 
-            QuickBooksConnection qb = new QuickBooksConnection(m_blockFileName);
+            QuickBooksConnection qb;
+            try
+            {
+                qb = new QuickBooksConnection(m_blockFileName);
+            }
+            catch (Exception)
+            {
+                m_shouldBlockUntilOpen = false;
+                return;
+            }
 
             while (qb.GetVersion(m_blockFileName) != "NOSHARE" && m_shouldBlockUntilOpen == true)
             {
