@@ -35,6 +35,9 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
             DatabaseFoundHandler databaseFoundHandler = DatabaseFound;
             if (databaseFoundHandler != null)
                 DatabaseFound(this, e);
+            DatabaseFoundHandler dbFoundHandler = m_dbFoundHandler;
+            if (dbFoundHandler != null)
+                dbFoundHandler(this, e);
         }
         protected virtual void OnSearchStarted(object sender, System.EventArgs e)
         {
@@ -166,6 +169,8 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
                 throw new InvalidOperationException( "Can't Start() as Suspended Search()" );
 
             m_isSearching = true;
+            m_shouldStopSearch = false;
+            m_manualEvent.Reset();
 
             OnSearchStarted( this, new System.EventArgs() );
             SearchFirstLocations( false );
@@ -193,6 +198,12 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
                 m_isSearching = false;
                 m_isSuspended = false;
 
+                m_lastSearchDictionary.Clear();
+            }
+            else if( m_isSuspended )
+            {
+                m_isSuspended = false;
+                m_shouldSuspendSearch = false;
                 m_lastSearchDictionary.Clear();
             }
         }
@@ -225,10 +236,10 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
         public void Search()
         {
             // Search each drives
+            Interlocked.Add( ref m_numberOfSearchesOn, m_drivesToSearch.Length );
             foreach( string drive in m_drivesToSearch )
             {
                 m_lastSearchDictionary.Add( drive, drive );
-                m_numberOfSearchesOn++;
 
                 ThreadPool.QueueUserWorkItem( new WaitCallback( SearchConcurrently ), drive );
             }        
@@ -236,7 +247,8 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
 
         protected virtual void SearchConcurrently( object state )
         {
-            Thread.CurrentThread.Name = string.Format( "Drive {0} Searcher", state.ToString() );
+            if( Thread.CurrentThread.Name == null )
+                Thread.CurrentThread.Name = string.Format( "Drive {0} Searcher", state.ToString() );
             s_currentSearchKey = state.ToString();
             s_storeLastSearchRef = true;
 
@@ -298,9 +310,10 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
                     m_manualEvent.Set();
                     return;
                 }
-                foreach( string startDirectory in m_lastSearchDictionary.Keys )
+                List<string> startDirectories = new List<string>( m_lastSearchDictionary.Keys );
+                Interlocked.Add( ref m_numberOfSearchesOn, startDirectories.Count );
+                foreach( string startDirectory in startDirectories )
                 {
-                    m_numberOfSearchesOn++;
                     ThreadPool.QueueUserWorkItem( new WaitCallback( SearchConcurrently ), startDirectory );
                 }
 
@@ -400,8 +413,8 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
                     files = Directory.GetFiles( directory, m_searchFilter );
                     if( lastFile != string.Empty )
                     {
-                        int lastSearchLocation = Array.BinarySearch( files, lastFile, new CaseInsensitiveComparer() );
-                        if( lastSearchLocation > 0 )
+                        int lastSearchLocation = Array.BinarySearch( files, directory + lastFile, new CaseInsensitiveComparer() );
+                        if( lastSearchLocation >= 0 )
                         {
                             searchArgs.FileName = lastFile;
                             searchArgs.SearchStatus = SearchStatus.FileSkipped;
@@ -604,17 +617,18 @@ namespace Sage.DALRONO.RALNONO.Import.Intuit.QuickBooks
 
         protected void EndStatusUpdateCore()
         {
-            m_numberOfSearchesOn--;
+            int remainingSearches = Interlocked.Decrement( ref m_numberOfSearchesOn );
 
             SearchArgs searchArgs = new SearchArgs();
             string current = string.Empty;
+            lock( m_syncRoot )
             foreach( string search in m_lastSearchDictionary.Keys )
             {
                 current += string.Format( "\nKey: {0} \n Value: {1}\n", search, m_lastSearchDictionary[search] );
             }
             searchArgs.DirectoryName = current;
 
-            if( m_numberOfSearchesOn == 0 )
+            if( remainingSearches == 0 )
             {
                 if( m_shouldSuspendSearch )
                 {
