@@ -370,7 +370,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Binding {
         public MethodInfo SetConvertForControl(string methodName) {
             BindingFlags flags = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
             Type[] paramTypes = new Type[] { typeof(object), typeof(Type) };
-            this.ConvertForControl = m_boundObjectPropertyType.GetMethod(methodName,
+            this.ConvertForControl = m_boundObjectType.GetMethod(methodName,
                 flags,
                 null,
                 paramTypes,
@@ -407,7 +407,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Binding {
         public MethodInfo SetConvertForBoundObject(string methodName) {
             BindingFlags flags = BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic;
             Type[] paramTypes = new Type[] { typeof(object), typeof(Type) };
-            this.ConvertForBoundObject = m_boundObjectPropertyType.GetMethod(methodName,
+            this.ConvertForBoundObject = m_boundObjectType.GetMethod(methodName,
                 flags,
                 null,
                 paramTypes,
