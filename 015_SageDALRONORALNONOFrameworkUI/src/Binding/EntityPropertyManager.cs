@@ -130,6 +130,11 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Binding
             }
             m_controlDictionary.Clear();
 
+            if (m_currencyManager != null)
+            {
+                m_currencyManager.CurrentChanged -= new EventHandler(CurrencyManagerCurrentChangedHandler);
+                m_currencyManager = null;
+            }
             ListenForEventsFromNewObject(null);
         }
         /// <summary>
