@@ -531,12 +531,12 @@ namespace Simply.Conversion.Verification.CabSdk
 
                 time = (ushort)((lastModified.Hour << 11) |
                     (lastModified.Minute << 5) |
-                    (lastModified.Second << 1));
+                    (lastModified.Second >> 1));
 
                 FileStream stream = File.Open(szName, FileMode.Open, FileAccess.Read);
                 ret = (int)(IntPtr)GCHandle.Alloc(stream);
             }
-            catch (IOException)
+            catch (Exception)
             {
             }
             return ret;
