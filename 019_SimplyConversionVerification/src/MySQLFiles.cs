@@ -105,8 +105,10 @@ namespace Simply.Conversion.Verification
                 CopyFolder(FullFolderFilePath, newFolder.FullFolderFilePath, true, true);
 			} catch (IOException ex) {
 				LogManager.Instance.LogEngine.WriteException(ex);
-				LogManager.Instance.LogEngine.WriteRawLine("Removing folder: " + folder);
-				Directory.Delete(folder, true);
+				if (cleanFolder && Directory.Exists(folder)) {
+					LogManager.Instance.LogEngine.WriteRawLine("Removing folder: " + folder);
+					Directory.Delete(folder, true);
+				}
 				return null;
 			}
 
@@ -137,7 +139,7 @@ namespace Simply.Conversion.Verification
 					LogManager.Instance.LogEngine.WriteRawLine("Removing File: " + FullFilePath);
 					File.Delete(FullFilePath);
                     LogManager.Instance.LogEngine.WriteRawLine("Removing Folder: " + FullFolderFilePath);
-                    Directory.Delete(FullFolderFilePath);
+                    Directory.Delete(FullFolderFilePath, true);
 				}
 			} catch (IOException ex) {
 				LogManager.Instance.LogEngine.WriteException(ex);
