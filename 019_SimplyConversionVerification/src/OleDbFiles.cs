@@ -100,8 +100,10 @@ namespace Simply.Conversion.Verification
 				File.Copy(FullWgFilePath, newFolder.FullWgFilePath, true);
 			} catch (IOException ex) {
 				LogManager.Instance.LogEngine.WriteException(ex);
-				LogManager.Instance.LogEngine.WriteRawLine("Removing folder: " + folder);
-				Directory.Delete(folder, true);
+				if (cleanFolder) {
+					LogManager.Instance.LogEngine.WriteRawLine("Removing folder: " + folder);
+					Directory.Delete(folder, true);
+				}
 				return null;
 			}
 
