@@ -99,6 +99,7 @@ namespace Simply.Conversion.Verification
 
             private bool FixSqlInvalidRecords(SimplyCustomSqlChecker checker)
             {
+                bool success = true;
                 try
                 {
                     List<SimplySqlInvalidRecord> list = checker.InvalidRecordList;
@@ -113,20 +114,21 @@ namespace Simply.Conversion.Verification
 
                         foreach (string sqlStatement in record.SqlStatements)
                         {
-                            DbEngine.ExecuteCommand(sqlStatement);
+                            success &= DbEngine.ExecuteCommand(sqlStatement);
                         }
                     }
                 }
                 catch (Exception ex)
                 {
                     LogManager.Instance.LogEngine.WriteException(ex);
+                    return false;
                 }
                 finally
                 {
                     DbEngine.CloseConnection();
                 }
 
-                return true;
+                return success;
             }
         }
     }
