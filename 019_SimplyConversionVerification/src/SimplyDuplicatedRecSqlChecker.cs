@@ -100,7 +100,7 @@ namespace Simply.Conversion.Verification
                 sqlBuilder.SqlBuilderUtility.AppendString(tableName);
                 sqlBuilder.SqlBuilderUtility.AppendString("SELECT DISTINCT");
                 sqlBuilder.SqlBuilderUtility.BeginList("", "", ",");
-                sqlBuilder.SqlBuilderUtility.AddStringsToList(fields);
+                sqlBuilder.SqlBuilderUtility.AddStringsToList(new string[] { "*" });
                 sqlBuilder.SqlBuilderUtility.AppendString("FROM");
                 sqlBuilder.SqlBuilderUtility.AppendString("dbver_" + tableName);
 
