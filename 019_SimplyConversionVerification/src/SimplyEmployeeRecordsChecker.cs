@@ -344,12 +344,14 @@ namespace Simply.Conversion.Verification
                         catch(Exception e)
                         {
                             LogManager.Instance.LogEngine.WriteException(e);
+                            success = false;
                         }
                     }    
                 }
                 catch(Exception e)
                 {
                    LogManager.Instance.LogEngine.WriteException(e);
+                   success = false;
                 }
                 finally
                 {
