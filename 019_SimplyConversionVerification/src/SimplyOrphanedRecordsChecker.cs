@@ -190,6 +190,7 @@ namespace Simply.Conversion.Verification
                 List<SimplyOrphanedRecordsChecker.SimplyDataRowInvalidRecord> recordList = checker.OrphanedRecordList;
                 List<DataTable> tableList = GetTablesFromRecordList(recordList);
                 VerificationEngine.Instance.Progress.AddProgress(checker.CheckerName, tableList.Count, false);
+                bool success = true;
 
                 try
                 {
@@ -223,6 +224,7 @@ namespace Simply.Conversion.Verification
                         catch (Exception exc)
                         {
                             LogManager.Instance.LogEngine.WriteException(exc);
+                            success = false;
                             continue;
                         }
                     }
@@ -230,6 +232,7 @@ namespace Simply.Conversion.Verification
                 catch (Exception exc)
                 {
                     LogManager.Instance.LogEngine.WriteException(exc);
+                    success = false;
                 }
                 finally
                 {
@@ -237,7 +240,7 @@ namespace Simply.Conversion.Verification
                 }
 
                 VerificationEngine.Instance.Progress.RemoveProgress();
-                return true;
+                return success;
             }
 
 
