@@ -1,3 +1,4 @@
+using System;
 using System.Data;
 using System.Data.Common;
 
@@ -51,6 +52,16 @@ namespace Simply.Conversion.Verification
                 dataSet.Relations.Add(relation);
             }
             catch (DbException exc)
+            {
+                LogManager.Instance.LogEngine.WriteException(exc);
+                return false;
+            }
+            catch (DataException exc)
+            {
+                LogManager.Instance.LogEngine.WriteException(exc);
+                return false;
+            }
+            catch (ArgumentException exc)
             {
                 LogManager.Instance.LogEngine.WriteException(exc);
                 return false;
