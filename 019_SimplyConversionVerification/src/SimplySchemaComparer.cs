@@ -248,6 +248,7 @@ namespace Simply.Conversion.Verification
       if ((tableDifference.ColumnsToAdd.Count > 0) && (tableDifference.ColumnsToRemove.Count > 0))
       {
         SortedList<int, KeyValuePair<string, string>> renameDictionary = new SortedList<int,KeyValuePair<string,string>>(tableDifference.ColumnsToAdd.Count * tableDifference.ColumnsToRemove.Count);
+        int pairIndex = 0;
 
         foreach (string addedColumn in tableDifference.ColumnsToAdd)
         {
@@ -257,7 +258,7 @@ namespace Simply.Conversion.Verification
             {
               int namesAlgorithmDifferencePercent = PercentOfNamesDifferent(addedColumn.ToUpper(), removedColumn.ToUpper());
               int namesPositionDifferencePercent = (100 * Math.Abs(destTable.Columns.IndexOf(removedColumn)-srcTable.Columns.IndexOf(addedColumn)) / Math.Max(1, srcTable.Columns.IndexOf(addedColumn)));
-              renameDictionary.Add(namesAlgorithmDifferencePercent + namesPositionDifferencePercent, new KeyValuePair<string,string>(removedColumn, addedColumn));
+              renameDictionary.Add((namesAlgorithmDifferencePercent + namesPositionDifferencePercent) * (tableDifference.ColumnsToAdd.Count * tableDifference.ColumnsToRemove.Count) + pairIndex++, new KeyValuePair<string,string>(removedColumn, addedColumn));
             }
           }
         }
@@ -335,7 +336,7 @@ namespace Simply.Conversion.Verification
         {
           foreach (string keyToRemove in tableDifference.KeysToRemove)
           {
-            if (!keysToRemoveCopyQueue.Contains(keyToRemove))
+            if (!keysToRemoveCopyQueue.Contains(keyToRemove) && !keysToAddCopyQueue.Contains(keyToAdd))
             {
               if (AreSameConstraints(srcTable.Constraints[keyToAdd], destTable.Constraints[keyToRemove]))
               {
