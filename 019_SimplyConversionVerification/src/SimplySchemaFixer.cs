@@ -134,7 +134,6 @@ namespace Simply.Conversion.Verification
                     {
                         // we're not removing any columns in this step, no operation is really done.
                         LogManager.Instance.LogEngine.WriteRawLine("Extra columns not removed.");
-                        return false;
                     }
                 }
                 succeed &= DbEngine.ModifyTable(comparer.DestSchema.Tables[tableName], comparer.SrcSchema.Tables[tableName], renameColumns);
@@ -156,7 +155,7 @@ namespace Simply.Conversion.Verification
                 if (removeColumns)
                 {
                     // Not necessary to remove any columns.
-                    return false;
+                    continue;
                 }
             }
 
