@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Linq;
 
 namespace Simply.Conversion.Verification
 {
@@ -152,7 +153,14 @@ namespace Simply.Conversion.Verification
         {
             for (int n = 0; n < row1.Table.Columns.Count; n++)
             {
-                if (!row1[n].Equals(row2[n]))
+                byte[] bytes1 = row1[n] as byte[];
+                byte[] bytes2 = row2[n] as byte[];
+                if (bytes1 != null && bytes2 != null)
+                {
+                    if (!bytes1.SequenceEqual(bytes2))
+                        return false;
+                }
+                else if (!row1[n].Equals(row2[n]))
                     return false;
             }
             return true;
