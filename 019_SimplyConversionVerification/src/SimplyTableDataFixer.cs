@@ -93,7 +93,7 @@ namespace Simply.Conversion.Verification
       {
         destination.Rows.Add(values);
       }
-      catch (DbException)
+      catch (DataException)
       {
         return false;
       }
@@ -112,7 +112,7 @@ namespace Simply.Conversion.Verification
           destRow[i] = srcRow[i];
         }
       }
-      catch (DbException)
+      catch (DataException)
       {
         return false;
       }
