@@ -111,6 +111,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -187,6 +188,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -263,6 +265,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -339,6 +342,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -413,6 +417,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -487,6 +492,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -561,6 +567,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -635,6 +642,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -709,6 +717,7 @@ namespace Simply.Conversion.Verification
             catch (Exception ex)
             {
                 LogManager.Instance.LogEngine.WriteException(ex);
+                success = false;
             }
 
             LogManager.Instance.LogEngine.Unindent();
@@ -781,6 +790,7 @@ namespace Simply.Conversion.Verification
 			catch (Exception ex)
 			{
 				LogManager.Instance.LogEngine.WriteException(ex);
+				success = false;
 			}
 
 			LogManager.Instance.LogEngine.Unindent();
@@ -890,6 +900,7 @@ namespace Simply.Conversion.Verification
 			catch (Exception ex)
 			{
 				LogManager.Instance.LogEngine.WriteException(ex);
+				success = false;
 			}
 
 			LogManager.Instance.LogEngine.Unindent();
