@@ -20,7 +20,7 @@ namespace Evdavia.NET {
 
                 COLS = 0;
 
-                using (StreamReader dataDataStream = new StreamReader(FileName, Encoding.UTF7)) {
+                using (StreamReader dataDataStream = new StreamReader(FileName, Encoding.UTF8, true)) {
                     while ((Row = dataDataStream.ReadLine()) != null) {
                         alCols = CSVParser(Row);
                         // determine the number of columns expected (1st time only)
