@@ -1599,8 +1599,8 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 
 		private bool HandleMouseWeelMessage(ref Message m)
 		{
-			int z = Win32.HiWord((int)m.WParam);
-			int fwKeys = Win32.LoWord((int)m.WParam);
+			int z = Win32.HiWord(unchecked((int)m.WParam.ToInt64()));
+			int fwKeys = Win32.LoWord(unchecked((int)m.WParam.ToInt64()));
 			MouseButtons button = MouseButtons.None;
 			if ((fwKeys & Win32.MK_LBUTTON) == Win32.MK_LBUTTON)
 			{
@@ -1626,8 +1626,8 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 			// The low-order word indicates whether various 
 			// virtual keys are down. 
 			// The high-order word indicates the distance the wheel is rotated
-			int x = Win32.LoWord((int)m.LParam);
-			int y = Win32.HiWord((int)m.LParam);
+			int x = Win32.LoWord(unchecked((int)m.LParam.ToInt64()));
+			int y = Win32.HiWord(unchecked((int)m.LParam.ToInt64()));
 			int clicks = 0;
 			MouseEventArgs e = new MouseEventArgs(button,
 							clicks, x, y, z);
