@@ -464,6 +464,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                     }
 
                     startIdx = idx + 1;
+                    textLength = text.Length;
                 }
                 while (startIdx < textLength);
             }
