@@ -109,7 +109,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 			Point p = PointToClient(m_hotspotRegion.PointToScreen(e.Location));
 			MouseEventArgs ee = new MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta);
 
-			if (ClientRectangle.Contains(ee.Location))
+			if (ClientRectangle.Contains(ee.Location) && !m_hotspotRegion.MouseOverHotspot)
 				Checked = !Checked;
 			
 			OnMouseClick(ee);
@@ -162,6 +162,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 			set
 			{
 				base.Font = value;
+				HotSpotRegion.Font = base.Font;
 				SetRtfBoundingRect();
 			}
 		}
@@ -469,6 +470,9 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
 					break;
 				}
 			}
+			if (checkAlign == ContentAlignment.MiddleCenter)
+				checkAlign = ContentAlignment.MiddleLeft;
+
 			switch (checkAlign)
 			{
 				case ContentAlignment.TopLeft:
