@@ -533,7 +533,15 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             {
                 if (m_listBox != null)
                 {
+                    int nOldNdx = m_listBox.SelectedIndex;
                     m_listBox.SelectedItem = value;
+                    if (value != null && m_listBox.SelectedIndex != nOldNdx)
+                    {
+                        m_bPerformAutoComplete = false;
+                        Text = m_listBox.Text;
+                        m_bPerformAutoComplete = true;
+                        OnSelectedIndexChanged(new EventArgs());
+                    }
                 }
                 if (value == null)
                 {
@@ -1112,7 +1120,6 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                             }
                             else
                             {
-                                ndx++;
                                 bResult = SelectMatchingString(stringToMatch, ndx, out bSelectedIndexChanged);
                             }
                         }
