@@ -308,16 +308,20 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                         currentBackgroundColor = this.GetBackColor(node.Control);
 
                         // Always keep the original background current.
-                        if (currentBackgroundColor != node.OrigionalBackgroundColor)
+                        if (currentBackgroundColor != node.OrigionalBackgroundColor && currentBackgroundColor != this.HighlightBackgroundColor)
                         {
                             node.OrigionalBackgroundColor = currentBackgroundColor;
                         }
 
                         // Determine whether the background color of the target control has been reset.
-                        if (!highlightDiiffersFromCurrentControlColor && (this.HighlightBackgroundColor == currentBackgroundColor))
+                        if (node.LastBackgroundColor == this.HighlightBackgroundColor)
                         {
                             node.LastBackgroundColor = node.OrigionalBackgroundColor;
                             this.ResetBackColor(node.Control);
+                            if (this.GetBackColor(node.Control) != node.OrigionalBackgroundColor)
+                            {
+                                this.SetBackColor(node.Control, node.OrigionalBackgroundColor);
+                            }
                             node.RemainingFlashes -= 1;  // Only decrement if we are resetting the background
                         }
                         else
