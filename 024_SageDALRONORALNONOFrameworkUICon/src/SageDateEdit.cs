@@ -358,8 +358,8 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             if (m.Msg == WM_MOUSEWHEEL)
             {
                 int direction = unchecked((int)(long)m.WParam);
-                int locationX = m.LParam.ToInt32() & 0xFFFF;
-                int locationY = (m.LParam.ToInt32() >> 16) & 0xFFFF;
+                int locationX = unchecked((short)(long)m.LParam);
+                int locationY = unchecked((short)((long)m.LParam >> 16));
                 MouseEventArgs args = new MouseEventArgs(MouseButtons.None, 0, locationX, locationY, direction);
                 if (Enabled)
                 {
