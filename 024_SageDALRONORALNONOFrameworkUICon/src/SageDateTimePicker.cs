@@ -142,6 +142,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             m_textBox.DisplayDateFormatChanged += new EventHandler(m_textBox_DisplayDateFormatChanged);
             m_textBox.ParserChanged += new EventHandler(m_textBox_ParserChanged);
             m_textBox.ModifiedChanged += new EventHandler(m_textBox_ModifiedChanged);
+            m_textBox.ValidationComplete += new CancelEventHandler(m_textBox_ValueChanged);
 
             m_textBox.HideSelection = false;
             DropdownControl = m_monthCalendar;
@@ -224,13 +225,13 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
         void m_textBox_EditDateFormatChanged(object sender, EventArgs e) { OnEditDateFormatChanged(e); }
 
         /// <summary>
-        /// This event handler is called when the underlying value changes
+        /// This event handler is called when the typed value has been validated, and reports the value change
         /// by forwarding the notification with this as the sender, which is consistent
         /// with DateTimePicker.
         /// </summary>
-        void m_textBox_ValueChanged(object sender, EventArgs e)
+        void m_textBox_ValueChanged(object sender, CancelEventArgs e)
         {
-            OnValueChanged(e);
+            if (!e.Cancel) OnValueChanged(e);
         }
 
         void m_monthCalendar_BackColorChanged(object sender, EventArgs e)
