@@ -22,10 +22,11 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
         {
             SageLabelGridCell newCell = base.Clone() as SageLabelGridCell;
 
-            if (Text != null && Text.Length > 0)
+            if (m_hotspotRegion != null)
             {
                 newCell.HotSpotRegion = new HotSpotRegion();
-                newCell.MarkupText = MarkupText;
+                if (MarkupText != null)
+                    newCell.MarkupText = MarkupText;
                 newCell.HotSpotRegion.HotSpotMouseEnterDelegate = HotSpotRegion.HotSpotMouseEnterDelegate;
                 newCell.HotSpotRegion.HotSpotMouseLeaveDelegate = HotSpotRegion.HotSpotMouseLeaveDelegate;
                 newCell.HotSpotRegion.HotSpotMouseClickDelegate = HotSpotRegion.HotSpotMouseClickDelegate;
@@ -76,7 +77,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             DataGridViewCellStyle cellStyle = null;
             if (this.HasStyle)
             {
-                cellStyle = this.Style;
+                cellStyle = this.InheritedStyle;
             }
             else
             {
