@@ -388,6 +388,10 @@ public string CustomEditFormat
                 //
                 m_formattedValue = GetFormattedValue(InternalParsedEditStyle.EditFormatSpecifier, retVal, EditFormatProvider);
             }
+            else
+            {
+                throw new FormatException("The value entered is not valid.");
+            }
 
 			return retVal;
 		}
