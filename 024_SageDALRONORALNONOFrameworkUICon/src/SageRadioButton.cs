@@ -158,6 +158,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             set
             {
                 base.Font = value;
+                this.HotSpotRegion.Font = base.Font;
                 SetRtfBoundingRect();
             }
         }
@@ -457,6 +458,9 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                 case FlatStyle.Standard:
                     break;
             }
+
+            if (checkAlign == ContentAlignment.MiddleCenter)
+                checkAlign = ContentAlignment.MiddleLeft;
 
             switch (checkAlign)
             {
