@@ -528,7 +528,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
                 {
                     SageControlUserNotificationManager.Instance.Notify(this, beep, flash);
                 }
-                DoValidationRestoreExternal(e);
+                DoValidationRestore(e);
             }
         }
 
