@@ -234,7 +234,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             }
             set
             {
-                m_BoldedDates = ArrayList.Adapter (value);
+                m_BoldedDates = new ArrayList (value);
             }
         }
 
@@ -255,7 +255,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             }
             set
             {
-                m_MonthlyBoldedDates = ArrayList.Adapter (value);
+                m_MonthlyBoldedDates = new ArrayList (value);
             }
         }
 
@@ -271,7 +271,7 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             }
             set
             {
-                m_AnnuallyBoldedDates = ArrayList.Adapter (value);
+                m_AnnuallyBoldedDates = new ArrayList (value);
             }
         }
         #endregion
