@@ -133,7 +133,7 @@ namespace LorriTo.Globals
 			string fullKey = ReplaceHkey( REGISTRY_LANGUAGE_KEY, GetCountryCode() );
 			string key = String.Format(fullKey, REGISTRY_YEAR, GetCountryCode().ToString());
 
-			Object readValue = Registry.GetValue(key, REGISTRY_LANGUAGE_VALUE, "0");
+			Object readValue = Registry.GetValue(key, REGISTRY_LANGUAGE_VALUE, "0") ?? "0";
 			return Int32.Parse((string)readValue);
 		}
 
