@@ -123,7 +123,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return m_value.GetHashCode();
 		}
 		
 		#endregion
