@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.Serialization;
 
 namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 {
@@ -22,7 +23,29 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 		{
 			m_keyMissingData = missingKey;
 		}
+
+		/// <summary>
+		/// Constructs a MissingDataException object from serialized data.
+		/// </summary>
+		/// <param name="info">The serialized object data.</param>
+		/// <param name="context">The source of the serialized data.</param>
+		private MissingDataException(SerializationInfo info, StreamingContext context)
+			: base(info, context)
+		{
+			m_keyMissingData = info.GetValue("KeyMissingData", typeof(object));
+		}
 		#endregion Constructors
+
+		/// <summary>
+		/// Stores the exception data, including the missing data key, for serialization.
+		/// </summary>
+		/// <param name="info">The serialized object data.</param>
+		/// <param name="context">The destination of the serialized data.</param>
+		public override void GetObjectData(SerializationInfo info, StreamingContext context)
+		{
+			base.GetObjectData(info, context);
+			info.AddValue("KeyMissingData", m_keyMissingData);
+		}
 
 		#region Properties
 		/// <summary>
