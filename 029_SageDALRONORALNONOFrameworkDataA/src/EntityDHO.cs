@@ -197,9 +197,9 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess
 
         protected void SetModifiedFlag()
         {
-            if (this.m_entityState != EntityPersistState.Added)
+            if (!this.IsAdded)
             {
-                this.m_entityState = EntityPersistState.Modified;
+                this.IsModified = true;
             }
         }
     }
