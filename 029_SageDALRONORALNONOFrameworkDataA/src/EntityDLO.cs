@@ -761,7 +761,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess
 
             PostExecuteCommand(operation, dho, groupNumber, dbOperation, command);
 
-            if (HasAutoIncrementKey)
+            if (HasAutoIncrementKey && dho.IsAdded && 0 == groupNumber)
             {
                 this.GetLastInsertedAutoIncrementID(dho, dbOperation);
             }
@@ -1061,7 +1061,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess
                         string propString = ColumnNameFromEnum(propOrder.Property);
                         string operString = this.GetComparisonOperator(isMovingForward, propOrder.Direction);
 
-                        string insVal = DbManager.Instance.FormatParameter("LastSort");
+                        string insVal = DbManager.Instance.FormatParameter("LastSort" + index.ToString());
                         whereText.AppendFormat(" {0} {1} {2}", propString, operString, insVal);
                         AppendValueParameter(command, insVal, propOrder, dho);
                         whereText.Append(" )");
