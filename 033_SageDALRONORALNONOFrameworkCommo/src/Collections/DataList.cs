@@ -244,7 +244,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
             get { return m_dataSource; }
             set
             {
-                if (m_dataSource != null)
+                if (m_dataSource != value)
                 {
                     m_dataSource = value;
                     OnDataSourceChanged();
@@ -452,7 +452,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
 
                         BindableEntityListAttribute biAttr = (BindableEntityListAttribute)(attributes[0]);
                         PropertyDescriptorCollection descriptors = TypeDescriptor.GetProperties(biAttr.ItemType);
-                        s_ItemDescriptorCache.Add(biAttr.ItemType, descriptors);
+                        s_ItemDescriptorCache[biAttr.ItemType] = descriptors;
                         s_ListDescriptorCache.Add(listType, biAttr.ItemType);
                         
                         foreach (PropertyDescriptor descriptor in descriptors)
@@ -1670,7 +1670,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
         /// <returns>The zero-based page index that contains the requested index</returns>
         protected int GetPageFor(int index)
         {
-            if (index < PageSize)
+            if (index < PageSize || PageSize <= 0)
                 return 0;
             else
                 return (int)(index / PageSize);
