@@ -155,7 +155,7 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
         /// </returns>
         public virtual bool ContainsKey(KeyValuePair entry)
         {
-            return (-1 != this.IndexOfKey(entry));
+            return (-1 != this.IndexOfKey(entry.Key));
         }
 
         /// <summary>
@@ -216,6 +216,14 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
         public virtual void CopyTo(KeyValuePair[] array, int index)
         {
             List.CopyTo(array, index);
+        }
+
+        /// <summary>
+        /// Removes all entries from this collection.
+        /// </summary>
+        public new virtual void Clear()
+        {
+            base.Clear();
         }
 
         #endregion
@@ -695,7 +703,13 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
 
             public void CopyTo(Array array, int startIndex)
             {
-                this.CopyTo(array as KeyValuePair[], startIndex);
+                for (int i = 0; i < this.m_list.Count; i++)
+                {
+                    if (this.m_list[i].Value != null)
+                    {
+                        array.SetValue(this.m_list[i].Value, startIndex++);
+                    }
+                }
             }
 
             public void CopyTo(KeyValuePair[] array, int startIndex)
@@ -979,6 +993,65 @@ namespace Sage.DALRONO.RALNONO.Framework.Common.Collections
           }	// 6/7/04
 
         }	// 6/7/04
+
+        /// <summary>
+        /// Finds the entry with the specified key in this synchronized collection.
+        /// </summary>
+        /// <param name="key">
+        /// The key of the <see cref="KeyValuePair"/> object to find.
+        /// </param>
+        /// <returns>
+        /// The index of the entry, or -1 if not found.
+        /// </returns>
+        public override int IndexOfKey(object key)
+        {
+            lock (this.SyncRoot)
+            {
+                return base.IndexOfKey(key);
+            }
+        }
+
+        /// <summary>
+        /// Removes a range of items from this synchronized collection.
+        /// </summary>
+        /// <param name="index">
+        /// The initial index of the range of items to remove.
+        /// </param>
+        /// <param name="count">
+        /// The number of items to remove.
+        /// </param>
+        public override void RemoveRange(int index, int count)
+        {
+            lock (this.SyncRoot)
+            {
+                base.RemoveRange(index, count);
+            }
+        }
+
+        /// <summary>
+        /// Sorts this synchronized collection.
+        /// </summary>
+        /// <param name="comparer">
+        /// The <see cref="IComparer"/> object used to sort the collection.
+        /// </param>
+        public override void Sort(IComparer comparer)
+        {
+            lock (this.SyncRoot)
+            {
+                base.Sort(comparer);
+            }
+        }
+
+        /// <summary>
+        /// Removes all entries from this synchronized collection.
+        /// </summary>
+        public override void Clear()
+        {
+            lock (this.SyncRoot)
+            {
+                base.Clear();
+            }
+        }
 
 
 
