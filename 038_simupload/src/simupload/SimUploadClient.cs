@@ -96,9 +96,8 @@ namespace simupload
 
                 if (myService.BeginSubmitLog())
                 {
-                    myService.SubmitLogLine(fileToSend);
-                    myService.EndSubmitLog();
-                    success = true;
+                    bool lineSubmitted = myService.SubmitLogLine(fileToSend);
+                    success = myService.EndSubmitLog() && lineSubmitted;
                 }
 
                 file.Close();
