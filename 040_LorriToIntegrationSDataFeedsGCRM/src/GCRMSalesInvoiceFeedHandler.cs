@@ -108,6 +108,10 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
                                  DbPredicate.Eq("RLdgrId", accountComposite.Model.Ledger.ID),
                                  DbPredicate.Eq("RTrans", invoiceEntry.transactionID.ToString())}));
             }
+            catch (SDataDependencyNotFoundException)
+            {
+                throw;
+            }
             catch (Exception error)
             {
                 if (SimplySystem.Instance.TransactionManager.InTransaction)
