@@ -52,7 +52,7 @@ namespace LorriTo.Integration.SData.Feeds.GCRM
         {
             taxCode.type = Model.SDTax.Name;
             taxCode.value = (decimal)Model.SDTax.Rate;
-            taxCode.orderOfPrecedence = (decimal)Model.SDTax.Precedence;
+            taxCode.orderOfPrecedence = (Model.SDTax.Precedence == NOPRECEDENCE) ? (decimal?)null : (decimal)Model.SDTax.Precedence;
         }
         
         public override string GetName()
