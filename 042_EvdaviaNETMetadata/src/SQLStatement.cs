@@ -320,7 +320,9 @@ namespace Evdavia.NET.Metadata
                 //if this is an "AND" join
                 if (right_table == last_table)
                 {
-                    toret += String.Format(" AND {0}.{1} = {2}.{3}", left_table, left_field, right_table, right_field);
+                    toret += String.Format(" AND {0}.{1} = {2}.{3}",
+                                           this._report.Connection.GetTableNameDelimited(left_table), this._report.Connection.GetFieldNameDelimited(left_field),
+                                           this._report.Connection.GetTableNameDelimited(right_table), this._report.Connection.GetFieldNameDelimited(right_field));
 
                 }
                 else
