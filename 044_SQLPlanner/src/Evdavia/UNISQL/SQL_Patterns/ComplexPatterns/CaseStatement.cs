@@ -137,6 +137,11 @@ namespace Evdavia.UNISQL.SQL_Patterns.ComplexPatterns
                                 WHENs.Add(result[k + 1] as CONDITIONCONTAINER);
                                 THENs.Add(result[k + 3] as IOperand);
                             }
+                            else
+                            {
+                                allRight = false;
+                                break;
+                            }
                             k += 4;
 
                         }
