@@ -135,6 +135,7 @@ namespace Evdavia.UNISQL.SQL_Patterns.ComplexPatterns
                         IsContained = true;
                         this.ConsumedParts.Add(tokensOrPatterns[i]);
                         i++;
+                        if (i >= tokensOrPatterns.Count) break;
                         continue;
                     }
                     else if (itspLastToken == null && IsContained)
@@ -149,6 +150,7 @@ namespace Evdavia.UNISQL.SQL_Patterns.ComplexPatterns
                 {
                     ConsumedParts.Add(tokensOrPatterns[i]);
                     i++;
+                    if (i >= tokensOrPatterns.Count) break;
                     continue;
                 }
                 else
