@@ -17,7 +17,7 @@ namespace Evdavia.UNISQL.SQL_Token_Types.Functions
 
             bool dtfound = false;
 
-            switch (SQLDinner)
+            switch ((SQLDinner ?? "").ToLowerInvariant())
             {
                 case "year":
                     dtfound = true;
