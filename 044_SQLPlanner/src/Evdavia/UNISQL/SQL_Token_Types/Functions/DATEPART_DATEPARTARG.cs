@@ -14,7 +14,7 @@ namespace Evdavia.UNISQL.SQL_Token_Types.Functions
             eatresult.AteSomething = false;
             eatresult.AtePortion = "";
             bool found = false;
-            switch (SQLDinner)
+            switch ((SQLDinner ?? "").ToLowerInvariant())
             {
                 case "year":
                     found = true;
