@@ -39,7 +39,7 @@ namespace SQL_Planner
                 if(second=="IN" && SQLDinner .Length>2)
                 {
                     string str = SQLDinner.Substring(2, 1);
-                    if (str != " " && str != "\r" && str != "\n" && str != "\t")
+                    if (str != " " && str != "\r" && str != "\n" && str != "\t" && str != "(")
                         second = "";
                 }
             }
