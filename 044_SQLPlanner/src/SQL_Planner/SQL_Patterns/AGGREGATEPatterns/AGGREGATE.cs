@@ -109,6 +109,7 @@ typeof(CloseRoundBracket)};
                 tfs.TableName = sqlParts[2].AtePortion;
                 tfs.FieldName = sqlParts[4].AtePortion;
                 this.Argument = tfs;
+                this.Parts = new List<Object> { sqlParts[0], sqlParts[1], tfs, sqlParts[5] };
 
 
                 k = 0;
