@@ -132,13 +132,19 @@ namespace SQL_Planner.SQL_Patterns
                                 {
                                     for (int p = 0; p < possibleOps.Count; p++)
                                     {
+                                        int q = p - 1;
+                                        while (q > 0 && possibleOps[q] is WhiteSpaceSequence)
+                                        {
+                                            q--;
+                                        }
+
                                         if (possibleOps[p] is OpenRoundBracket)
                                         {
                                             continue;
                                         }
                                         else if (possibleOps[p] is IValue)
                                         {
-                                            if (possibleOps[p - 1] is OpenRoundBracket || possibleOps[p - 1] is Comma)
+                                            if (possibleOps[q] is OpenRoundBracket || possibleOps[q] is Comma)
                                             {
                                                 //ok
                                             }
@@ -151,7 +157,7 @@ namespace SQL_Planner.SQL_Patterns
                                         }
                                         else if (possibleOps[p] is Comma)
                                         {
-                                            if (possibleOps[p - 1] is IValue)
+                                            if (possibleOps[q] is IValue)
                                             {
                                                 //ok
                                             }
@@ -164,7 +170,7 @@ namespace SQL_Planner.SQL_Patterns
                                         }
                                         else if (possibleOps[p] is CloseRoundBracket)
                                         {
-                                            if (possibleOps[p - 1] is IValue)
+                                            if (possibleOps[q] is IValue)
                                             {
                                                 //ok
                                             }
