@@ -256,10 +256,10 @@ namespace SQL_Planner.SQL_Patterns
                         str = str + " *= ";
                     }
                     else
-                        str = str + " = ";
+                        str = str + " " + this.Comparator.ToString() + " ";
                 }
                 else
-                    str = str + " = ";
+                    str = str + " " + this.Comparator.ToString() + " ";
             }
             else
                 str = str + " " + this.Comparator.ToString() + " ";
