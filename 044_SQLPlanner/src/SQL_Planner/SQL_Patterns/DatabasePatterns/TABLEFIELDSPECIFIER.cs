@@ -77,8 +77,8 @@ namespace SQL_Planner.SQL_Patterns.DatabasePatterns
                 {
                     pat = advancedTableFieldSpecifier;
                     this.ConnectionID = sqlParts[0+itsp].AtePortion;
-                    this.TableName = sqlParts[1 + (1 + (1 + itsp))].AtePortion;
-                    this.FieldName = sqlParts[1 + (1 + (1 + (1 + (1 + itsp))))].AtePortion;
+                    this.TableName = sqlParts[1 + (1 + itsp)].AtePortion;
+                    this.FieldName = sqlParts[1 + (1 + (1 + (1 + itsp)))].AtePortion;
 
                 }
                 step = 0;
