@@ -78,11 +78,15 @@ namespace SQL_Planner.SQL_Patterns
                             else
                             {
                                 ret.Clear();
+                                this.ConsumedParts.RemoveAt(this.ConsumedParts.Count - 1);
+                                this._OrderByItem = null;
                             }
                         }
                         else    
                         {
                             ret.Clear();
+                            this.ConsumedParts.RemoveAt(this.ConsumedParts.Count - 1);
+                            this._OrderByItem = null;
                         }
                     }
             }
