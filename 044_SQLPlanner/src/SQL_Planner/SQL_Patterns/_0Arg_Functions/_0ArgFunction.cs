@@ -67,7 +67,7 @@ namespace SQL_Planner.SQL_Patterns._0Arg_Functions
                     {
                         if (tokensOrPatterns[itsp] is NOW)
                         {
-                            if (x == itsp+1) { break; } else { rv.Clear(); break; }
+                            if (rv.Count == 1) { this.ConsumedParts.RemoveRange(1, this.ConsumedParts.Count - 1); break; } else { rv.Clear(); break; }
                         }
                         else
                         {
