@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using SQL_Planner.Interfaces;
 using Evdavia.UNISQL;
 
@@ -71,7 +72,7 @@ namespace SQL_Planner.SQL_Token_Types.Literals
                 return AtePortion;
             }
             string sAtePortionWithoutHashes = AtePortion.Replace("#", "");
-            string sDateTimeISOFormat = DateTime.Parse(sAtePortionWithoutHashes).ToString("yyyy-MM-dd HH:mm:ss");
+            string sDateTimeISOFormat = DateTime.Parse(sAtePortionWithoutHashes, CultureInfo.InvariantCulture).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
             return "{ts '" + sDateTimeISOFormat + "'}";
         }
         public string Alias
