@@ -36,7 +36,7 @@ namespace SQL_Planner.SQL_Token_Types.Literals
 
 
 
-                if (count > SQLDinner.Length)
+                if (count >= SQLDinner.Length)
                 {
                     pass = false;
                     break;
