@@ -267,10 +267,11 @@ namespace SQL_Planner
         public static bool DoesSQLPatternMatch(Type[] pattern, List<ISQLEater> sqlParts)
         {
             bool ret = true;
+            int tokenOffset = 0;
 
             for (int id = 0; id < pattern.Length; id++)
             {
-                if (id > sqlParts.Count - 1)
+                if (id + tokenOffset > sqlParts.Count - 1)
                 {
                     ret = false;
                     break;
@@ -297,7 +298,7 @@ namespace SQL_Planner
 
                 if (isISQLEater)
                 {
-                    if (sqlParts[id].GetType() != pattern[id])
+                    if (sqlParts[id + tokenOffset].GetType() != pattern[id])
                     {
                         ret = false;
                         break;
@@ -308,12 +309,13 @@ namespace SQL_Planner
                 if (isISQLPatternEater)
                 {
                     ISQLPatternEater p = Activator.CreateInstance(pattern[id]) as ISQLPatternEater;
-                    PatternEatResult pr = p.TryEat(Utilities.CopyListOfSQLEaters(sqlParts, id));
+                    PatternEatResult pr = p.TryEat(Utilities.CopyListOfSQLEaters(sqlParts, id + tokenOffset));
                     if (!pr.AteSomething)
                     {
                         ret = false;
                         break;
                     }
+                    tokenOffset = sqlParts.Count - pr.Remaining.Count - id - 1;
                 }
 
             }
@@ -473,7 +475,7 @@ namespace SQL_Planner
                     break;
                 }
 
-                if (pattern[id] is ISQLEater)
+                if (typeof(ISQLEater).IsAssignableFrom(pattern[id]))
                 {
                     if (sqlParts[id].GetType() != pattern[id])
                     {
@@ -482,9 +484,9 @@ namespace SQL_Planner
                     }
 
                 }
-                else if (pattern[id] is ISQLPatternEater)
+                else if (typeof(ISQLPatternEater).IsAssignableFrom(pattern[id]))
                 {
-                    ISQLPatternEater p = pattern[id] as ISQLPatternEater;
+                    ISQLPatternEater p = Activator.CreateInstance(pattern[id]) as ISQLPatternEater;
                     PatternEatResult pr = p.TryEat(Utilities.CopyListOfSQLEaters(sqlParts, id));
                     if (!pr.AteSomething)
                     {
@@ -594,6 +596,13 @@ namespace SQL_Planner
 
                 if ( ret.Remaining.Count==0|| !ret.IsMatch)
                 {
+                    for (int rest = id + 1; ret.IsMatch && rest < mixedBag.Length; rest++)
+                    {
+                        if (Array.IndexOf<Type>(mixedBag[rest], null) < 0)
+                        {
+                            ret.IsMatch = false;
+                        }
+                    }
                     break;
                 }
             }
