@@ -42,9 +42,17 @@ namespace Sage.DALRONO.RALNONO.Framework.DataTypes
 		/// </summary>
 		public RecordNotFoundException(SerializationInfo info, StreamingContext context)
 			: base(info, context)
-		{ }
+		{
+			m_key = info.GetString("Key");
+		}
 
 		#endregion
+
+		public override void GetObjectData(SerializationInfo info, StreamingContext context)
+		{
+			base.GetObjectData(info, context);
+			info.AddValue("Key", m_key);
+		}
 
 		#region Properties
 

@@ -1,4 +1,5 @@
 using System;
+using System.Runtime.Serialization;
 using Sage.DALRONO.RALNONO.Framework.DataTypes;
 
 namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic.DataTypes
@@ -18,6 +19,16 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic.DataTypes
 		public CalcFieldDependancyException(string propertyName)
 		{
 			m_PropertyName = propertyName;
+		}
+		private CalcFieldDependancyException(SerializationInfo info, StreamingContext context)
+			: base(info, context)
+		{
+			m_PropertyName = info.GetString("PropertyName");
+		}
+		public override void GetObjectData(SerializationInfo info, StreamingContext context)
+		{
+			base.GetObjectData(info, context);
+			info.AddValue("PropertyName", m_PropertyName);
 		}
         /// <summary>
         /// The displayable message that should be associated with this exception.
