@@ -62,6 +62,10 @@ namespace Simply.Conversion.Verification
 			else if(value is DateTime)
 			{
 				DateTime date = (DateTime)value;
+				if(date.TimeOfDay != TimeSpan.Zero)
+				{
+					return string.Format("#{0}/{1}/{2} {3}:{4}:{5}#", date.Month, date.Day, date.Year, date.Hour, date.Minute, date.Second);
+				}
 				return string.Format("#{0}/{1}/{2}#", date.Month, date.Day, date.Year);
 			}
 			return value.ToString();
