@@ -79,7 +79,11 @@ namespace Simply.Conversion.Verification
                 DbEngine.BeginTransaction();
                 foreach (string sql in sqlStatements)
                 {
-                    DbEngine.ExecuteCommand(sql);
+                    if (!DbEngine.ExecuteCommand(sql))
+                    {
+                        DbEngine.DiscardTransaction();
+                        return false;
+                    }
                 }
                 DbEngine.CommitTransaction();
             }
