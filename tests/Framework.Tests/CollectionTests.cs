@@ -42,6 +42,14 @@ namespace Framework.Tests
             }
         }
 
+        public class LateRows : KeyedDataList
+        {
+            public override object Clone()
+            {
+                return MemberwiseClone();
+            }
+        }
+
         public class Listener
         {
             public int Calls;
@@ -79,6 +87,25 @@ namespace Framework.Tests
             Assert.Equal(typeof(Contact), rows.ItemType);
             Assert.NotNull(rows.GetItemProperties(null).Find("CreditLimit", false));
             Assert.Throws<InvalidOperationException>(() => new EntityDHOList(new ContactSource()).ItemType);
+        }
+
+        [Fact]
+        public void DataSourceCanBeGivenAfterConstruction()
+        {
+            EntityTests.NewContact("Late", 1m);
+            LateRows rows = new LateRows();
+            rows.DataSource = new ContactSource();
+            Assert.True(rows.Count > 0);
+        }
+
+        [Fact]
+        public void KeyValuePairListFindsAPairsKeyAndCopiesNonNullValues()
+        {
+            KeyValuePairList list = new KeyValuePairList();
+            list.Add(new KeyValuePair(1, "one"));
+            list.Add(new KeyValuePair(2));
+            Assert.True(list.ContainsKey(new KeyValuePair(1)));
+            Assert.Equal(new object[] { "one" }, new ArrayList(list.NonNullValues).ToArray());
         }
 
         [Fact]

@@ -1,4 +1,7 @@
 using System;
+using System.IO;
+using System.Runtime.Serialization.Formatters.Binary;
+using Sage.DALRONO.RALNONO.Framework.BusinessLogic.DataTypes;
 using Sage.DALRONO.RALNONO.Framework.BusinessLogic;
 using Sage.DALRONO.RALNONO.Framework.DataTypes;
 using SageFramework;
@@ -115,6 +118,30 @@ namespace Framework.Tests
             Assert.Equal(2, problems.Count);
             Assert.Equal(1, validating);
             Assert.Throws<ValidationException>(() => contact.Save());
+        }
+
+        private static T RoundTrip<T>(T value)
+        {
+            BinaryFormatter formatter = new BinaryFormatter();
+            using (MemoryStream stream = new MemoryStream())
+            {
+                formatter.Serialize(stream, value);
+                stream.Position = 0;
+                return (T)formatter.Deserialize(stream);
+            }
+        }
+
+        [Fact]
+        public void ExceptionsKeepTheirMessageAcrossSerialization()
+        {
+            Contact contact = new Contact();
+            ValidationException refused = Assert.Throws<ValidationException>(() => contact.CreditLimit = -1m);
+            ValidationException copy = RoundTrip(refused);
+            Assert.Equal(refused.Message, copy.Message);
+            Assert.Equal("CreditLimit", copy.ProblemList[0].PropertyName);
+
+            CalcFieldDependancyException circular = new CalcFieldDependancyException("Contact.Doubled");
+            Assert.Equal(circular.Message, RoundTrip(circular).Message);
         }
 
         [Fact]

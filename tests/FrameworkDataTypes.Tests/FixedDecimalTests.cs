@@ -30,6 +30,14 @@ public class FixedDecimalTests
     }
 
     [Fact]
+    public void EqualValuesAreOneKey()
+    {
+        System.Collections.Generic.HashSet<Currency> set = new System.Collections.Generic.HashSet<Currency> { 1.50m, 1.5m };
+        Assert.Single(set);
+        Assert.Contains((Currency)1.50m, set);
+    }
+
+    [Fact]
     public void APrecisionChangeAppliesToNewValues()
     {
         int old = Quantity.QuantityPrecision;
