@@ -1,6 +1,9 @@
 using System;
 using System.ComponentModel;
+using System.Drawing;
 using System.Globalization;
+using System.Threading;
+using System.Windows.Forms;
 using Sage.DALRONO.RALNONO.Framework.DataTypes;
 using Sage.DALRONO.RALNONO.Framework.UI.Controls;
 using Xunit;
@@ -226,6 +229,33 @@ namespace FrameworkUI.Tests
             finally
             {
                 SageControlUserNotificationManager.Instance = saved;
+            }
+        }
+
+        [Fact]
+        public void GridCellRefusesTextThatDoesNotParse()
+        {
+            SageDecimalEditGridCell cell = new SageDecimalEditGridCell();
+            cell.ExtendedStyle = cell.CreateExtendedStyle();
+            Assert.Equal(5m, cell.ParseFormattedValue("5", null, null, null));
+            Assert.Throws<FormatException>(() => cell.ParseFormattedValue("12x5", null, null, null));
+        }
+
+        [Fact]
+        public void FlashingRestoresTheBackColour()
+        {
+            using (SageControlUserNotifier notifier = new SageControlUserNotifier(Color.Red, 2, 10, null))
+            using (Panel panel = new Panel())
+            {
+                panel.BackColor = Color.Yellow;
+                notifier.Notify(panel, false, true);
+                DateTime end = DateTime.Now.AddMilliseconds(500);
+                while (DateTime.Now < end)
+                {
+                    Application.DoEvents();
+                    Thread.Sleep(5);
+                }
+                Assert.Equal(Color.Yellow, panel.BackColor);
             }
         }
 

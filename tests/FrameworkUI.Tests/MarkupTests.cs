@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using Sage.DALRONO.RALNONO.Framework.UI.Controls;
 using Xunit;
 
@@ -41,6 +42,31 @@ namespace FrameworkUI.Tests
                 string markup = label.MarkupText;
                 label.MarkupText = markup;
                 Assert.Equal("Plain", label.Text);
+            }
+        }
+
+        [Fact]
+        public void TextEndingInAnAmpersandLaysOut()
+        {
+            using (SageLabel label = new SageLabel())
+            {
+                label.CreateControl();
+                label.Text = "Tom && Jerry &";
+                Assert.Single(label.HotSpots);
+            }
+        }
+
+        [Fact]
+        public void CheckInTheMiddleCentreLaysOut()
+        {
+            using (SageCheckBox box = new SageCheckBox())
+            using (SageRadioButton radio = new SageRadioButton())
+            {
+                box.CheckAlign = ContentAlignment.MiddleCenter;
+                radio.CheckAlign = ContentAlignment.MiddleCenter;
+                box.Width = radio.Width = 200;
+                Assert.Equal(ContentAlignment.MiddleCenter, box.CheckAlign);
+                Assert.Equal(ContentAlignment.MiddleCenter, radio.CheckAlign);
             }
         }
 
