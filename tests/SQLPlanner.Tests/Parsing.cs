@@ -106,11 +106,31 @@ namespace SQLPlanner.Tests
         [InlineData("IIF(c.qty > 1, 'many', 'one')", "CASE WHEN ( \"c\".\"qty\" > 1 ) THEN 'many' ELSE 'one' END ")]
         [InlineData("MID(c.name, 2, 3)", "SUBSTRING(\"c\".\"name\",2,3)")]
         [InlineData("c.qty * 2 + 1", "\"c\".\"qty\" * 2 + 1")]
+        [InlineData("NOW", "GETDATE()")]
+        [InlineData("DATEPART(QUARTER, c.joined)", "DATEPART(QUARTER,\"c\".\"joined\")")]
         public void EachFunctionFamilyIsWrittenInTheWorkerDialect(string expression, string written)
         {
             SELECTQuery q = Parse("SELECT " + expression + " FROM c");
 
             Assert.Equal(written, Utilities.GetCorrectToString(Assert.Single(q.SELECT.Items), AsWritten));
+        }
+
+        [Theory]
+        [InlineData("c.id IN(1,2)")]
+        [InlineData("c.id IN ( 1, 2 )")]
+        public void InListsAreReadWithOrWithoutSpaces(string condition)
+        {
+            SELECTQuery q = Parse("SELECT c.id FROM c WHERE " + condition);
+
+            Assert.Equal(" \"c\".\"id\" IN (1,2) ", Utilities.GetCorrectToString(Assert.Single(q.WHERE.Items), AsWritten));
+        }
+
+        [Fact]
+        public void FieldWithAConnectionNumberKeepsItsTableAndName()
+        {
+            SELECTQuery q = Parse("SELECT 2.c.name FROM c");
+
+            Assert.Equal("\"c\".\"name\"", Utilities.GetCorrectToString(Assert.Single(q.SELECT.Items), AsWritten));
         }
     }
 }
