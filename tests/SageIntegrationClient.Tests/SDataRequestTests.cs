@@ -186,6 +186,18 @@ namespace SageIntegrationClient.Tests
         }
 
         [Fact]
+        public void EndSend_ThrowsWhenTheServerCantBeReached()
+        {
+            TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            SDataRequest request = new SDataRequest(new Uri("http://127.0.0.1:" + port + "/sdata/app/crmErp/-/users"), new RequestOperation(RequestVerb.Read));
+
+            Assert.Throws<WebException>(() => SDataRequest.EndSend(request.BeginSend(null)));
+        }
+
+        [Fact]
         public void FindCredentials_TakesTheProducerCredentialsOfTheUrlsProductAndDataset()
         {
             Consumer consumer = new Consumer();

@@ -71,6 +71,16 @@ namespace SageUtilities.Tests
         }
 
         [Fact]
+        public void FileSerialize_SaveIntoAMissingFolderGivesUp()
+        {
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString(), "customer.xml");
+            System.Threading.Tasks.Task save = System.Threading.Tasks.Task.Run(() => new FileSerialize<Customer>().Save(new Customer(), file));
+
+            AggregateException error = Assert.Throws<AggregateException>(() => save.Wait(30000));
+            Assert.IsType<DirectoryNotFoundException>(error.InnerException);
+        }
+
+        [Fact]
         public void TranslationManager_LooksUpTheTablesOfATranslationFileType()
         {
             Exception[] errors = TranslationManager.Current.LoadFromType("tests", typeof(Translated));

@@ -99,6 +99,22 @@ namespace SimplySData.Tests
         }
 
         [Fact]
+        public void ARecordChangedInTheCompanyMovesItsDigestOnOnce()
+        {
+            RemoteCustomer("Acme Hardware", Guid.NewGuid());
+            RemoteCustomer("\u014Csaka Trading", Guid.NewGuid());
+            Sync();
+            string localDigest = "SELECT d.lTick FROM tSDataDigest d JOIN tSDataNode n ON n.lId = d.lNodeId WHERE d.nTable = 50 AND n.sUrl = ?";
+            int tick = Count(localDigest, SyncUtil.SimplyURL);
+
+            Execute("UPDATE tCustomr SET sName = 'Acme Hardware Ltd'");
+            Sync();
+            Sync();
+
+            Assert.Equal(tick + 1, Count(localDigest, SyncUtil.SimplyURL));
+        }
+
+        [Fact]
         public void ARecordDeletedOnTheServiceAndMadeAgainGetsANewLink()
         {
             Guid first = Guid.NewGuid();
