@@ -23,4 +23,19 @@ public class CSVTests
             File.Delete(file);
         }
     }
+
+    [Fact]
+    public void PlusSignsAndAccentsAreReadAsWritten()
+    {
+        string file = Path.GetTempFileName();
+        File.WriteAllLines(file, new[] { "key,text", "sum,1+1=2 café" });
+        try
+        {
+            Assert.Equal("1+1=2 café", new CSV().ToArray(file)[1, 1]);
+        }
+        finally
+        {
+            File.Delete(file);
+        }
+    }
 }

@@ -93,6 +93,17 @@ namespace ImportIntuitQuickBooks.Tests
         }
 
         [Fact]
+        public void WaitingForAMissingFileEndsWithoutACallback()
+        {
+            bool called = false;
+            QuickBooksConnection.BlockUntilOpenAsync(Path.Combine(CompanyFile.NewFolder(), "Missing.qbw"), delegate { called = true; });
+
+            Thread.Sleep(1000);
+            Assert.False(called);
+            Assert.False(QuickBooksConnection.ShouldBlockUntilOpen);
+        }
+
+        [Fact]
         public void CachingInTheBackgroundReportsTheResultAndTheErrorOfAFailure()
         {
             string path = CompanyFile.Make("2008");

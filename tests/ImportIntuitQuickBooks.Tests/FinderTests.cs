@@ -71,5 +71,26 @@ namespace ImportIntuitQuickBooks.Tests
             Assert.True(ended.WaitOne(30000));
             Assert.Equal(new[] { "Main.qbw", "Other.qbw" }, found);
         }
+
+        [Fact]
+        public void ASearchStoppedWhileRunningCanBeStartedAgainWithAHandler()
+        {
+            string folder = CompanyFile.NewFolder();
+            CompanyFile.Write(folder, "Shop.qbw", "2008");
+            QuickBooksDatabaseFinder finder = new QuickBooksDatabaseFinder();
+            ManualResetEvent inSearch = new ManualResetEvent(false), goOn = new ManualResetEvent(false), ended = new ManualResetEvent(false);
+            finder.DatabaseFound += delegate { inSearch.Set(); goOn.WaitOne(); };
+            finder.StartSearch(folder);
+            Assert.True(inSearch.WaitOne(30000));
+            ThreadPool.QueueUserWorkItem(delegate { Thread.Sleep(500); goOn.Set(); });
+            finder.StopSearch();
+
+            List<string> found = new List<string>();
+            finder.SearchEnded += delegate { ended.Set(); };
+            finder.StartSearch(delegate(object sender, DatabaseFoundArgs e) { lock (found) found.Add(e.FileInfo.Name); });
+
+            Assert.True(ended.WaitOne(30000));
+            Assert.Equal(new[] { "Shop.qbw" }, found);
+        }
     }
 }

@@ -51,6 +51,20 @@ namespace Simply.Conversion.Verification.Tests
         }
 
         [Fact]
+        public void DuplicatedRecordsKeepTheirOtherColumns()
+        {
+            DbEngine dbEngine = SampleDatabase.Engine(SampleDatabase.Create());
+            SampleDatabase.Scalar("ALTER TABLE tRptOpts ADD sName varchar(20)");
+            SampleDatabase.Scalar("UPDATE tRptOpts SET sName = CONCAT('Report ', lId)");
+            SimplyDuplicatedRecSqlChecker checker = VerificationEngine.Instance.CheckDuplicatedRecSqlRecords(dbEngine, SampleDatabase.Version(dbEngine));
+
+            Assert.True(VerificationEngine.Instance.FixDuplicatedRecSqlRecords(checker));
+
+            Assert.Equal(2, SampleDatabase.Count("SELECT COUNT(*) FROM tRptOpts"));
+            Assert.Equal("Report 7", SampleDatabase.Scalar("SELECT sName FROM tRptOpts WHERE lId = 7"));
+        }
+
+        [Fact]
         public void WrongNextIdIsFoundAndReset()
         {
             DbEngine dbEngine = SampleDatabase.Engine(SampleDatabase.Create());
