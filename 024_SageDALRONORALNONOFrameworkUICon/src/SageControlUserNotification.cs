@@ -299,7 +299,6 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             if (firstNode != null)
             {
                 Color currentBackgroundColor = this.GetBackColor(firstNode.Control);
-                bool highlightDiiffersFromCurrentControlColor = (this.HighlightBackgroundColor != currentBackgroundColor);
 
                 foreach (FlashArrayNode node in m_flashControlArray)
                 {

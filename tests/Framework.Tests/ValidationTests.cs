@@ -132,7 +132,7 @@ namespace Framework.Tests
         }
 
         [Fact]
-        public void ExceptionsKeepTheirMessageAcrossSerialization()
+        public void ExceptionsKeepTheirDataAcrossSerialization()
         {
             Contact contact = new Contact();
             ValidationException refused = Assert.Throws<ValidationException>(() => contact.CreditLimit = -1m);
@@ -142,6 +142,10 @@ namespace Framework.Tests
 
             CalcFieldDependancyException circular = new CalcFieldDependancyException("Contact.Doubled");
             Assert.Equal(circular.Message, RoundTrip(circular).Message);
+            MissingDataException missing = RoundTrip(new MissingDataException(42));
+            Assert.Equal(42, missing.KeyMissingData);
+            Assert.Equal("Key value 42 not found in data source", missing.Message);
+            Assert.Equal("7", RoundTrip(new RecordNotFoundException("7", "gone")).Key);
         }
 
         [Fact]
