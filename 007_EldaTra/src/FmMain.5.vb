@@ -350,7 +350,8 @@ Partial Public Class FmMain
                      "report.name, " &
                      "0 " &
                      "FROM report INNER JOIN report_entity ON report.id = report_entity.report_id " &
-                     "WHERE (((report_entity.report_entity_type_id)=9))"
+                     "WHERE (((report_entity.report_entity_type_id)=9)) " &
+                     "ORDER BY " & gStrReportSortField & " " & IIf(gBlnReportSortDesc, "DESC", "ASC")
         Else
             'For Webreporting: Main.gStrTenantCode contains a tenant code.
             'Determine the corresponding ID and only show reports
@@ -420,9 +421,7 @@ Partial Public Class FmMain
         Dim objDR As IDataReader
 
 
-        ' This filters on tenant.name, while the other queries use tenant.code; see
-        ' CreateTenantRecordIfNotExists.
-        Dim strSQL As String = "SELECT accesor.id, accesor.name, accesor.extra_1, accesor.type_id FROM (accesor INNER JOIN tenant_accesors ON accesor.id = tenant_accesors.accesor_id) INNER JOIN tenant ON tenant_accesors.tenant_id = tenant.id WHERE (((tenant.name)='" & Replace(Main.gStrTenantCode, "'", "''") & "')) ORDER BY accesor.name"
+        Dim strSQL As String = "SELECT accesor.id, accesor.name, accesor.extra_1, accesor.type_id FROM (accesor INNER JOIN tenant_accesors ON accesor.id = tenant_accesors.accesor_id) INNER JOIN tenant ON tenant_accesors.tenant_id = tenant.id WHERE (((tenant.code)='" & Replace(Main.gStrTenantCode, "'", "''") & "')) ORDER BY accesor.name"
 
         objDR = objSQL.GetDataReader(strSQL)
 

@@ -240,9 +240,21 @@ Public Class ALDateDim
         Me.TableNameSafeWrapperLeftChar = ""
         Me.TableNameSafeWrapperRightChar = ""
         mstrDayName = ""
-        ' Kept for GetNewInstance and SetFieldPropertyMappings, which both depend on which table
-        ' is in use.
+        ' Kept for GetNewInstance and the month columns below, which both depend on which table
+        ' is in use. They are mapped here, as SetFieldPropertyMappings runs before this name is set.
         mstrDateDimTableName = TableName
+        ' Plain string match on the table name as passed in. Every other table gets the
+        ' cal_month_of_the_year columns.
+        If mstrDateDimTableName = "ixmerix_date_dim" Then
+            'for some reason, someone stored the month of the year in here as "cal_mon_of_the_yr",
+            'while elsewhere its cal_month_of_the_year...Ugh!
+            Me.AddFieldPropertyMap("cal_mon_of_the_yr", "CalendarMonthOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
+            Me.AddFieldPropertyMap("cal_mon_of_the_yr_ch", "CalendarMonthOfYearTxt", FENVELIN.CData.SQLFormatEnum.eALString)
+        Else
+            Me.AddFieldPropertyMap("cal_month_of_the_year", "CalendarMonthOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
+            Me.AddFieldPropertyMap("cal_month_of_the_year_txt", "CalendarMonthOfYearTxt", FENVELIN.CData.SQLFormatEnum.eALString)
+
+        End If
     End Sub
 
     Public Property DayName() As String
@@ -299,18 +311,6 @@ Public Class ALDateDim
         Me.AddFieldPropertyMap("cal_day_of_the_month", "CalendarDayOfMonth", FENVELIN.CData.SQLFormatEnum.eALString)
         Me.AddFieldPropertyMap("cal_day_of_the_year", "CalendarDayOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
         Me.AddFieldPropertyMap("cal_week_of_the_year", "CalendarWeekOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
-        ' Plain string match on the table name as passed in. Every other table gets the
-        ' cal_month_of_the_year columns.
-        If mstrDateDimTableName = "ixmerix_date_dim" Then
-            'for some reason, someone stored the month of the year in here as "cal_mon_of_the_yr",
-            'while elsewhere its cal_month_of_the_year...Ugh!
-            Me.AddFieldPropertyMap("cal_mon_of_the_yr", "CalendarMonthOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
-            Me.AddFieldPropertyMap("cal_mon_of_the_yr_ch", "CalendarMonthOfYearTxt", FENVELIN.CData.SQLFormatEnum.eALString)
-        Else
-            Me.AddFieldPropertyMap("cal_month_of_the_year", "CalendarMonthOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
-            Me.AddFieldPropertyMap("cal_month_of_the_year_txt", "CalendarMonthOfYearTxt", FENVELIN.CData.SQLFormatEnum.eALString)
-
-        End If
         Me.AddFieldPropertyMap("cal_quarter", "CalendarQuarter", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)
         Me.AddFieldPropertyMap("cal_quarter_txt", "CalendarQuarterTxt", FENVELIN.CData.SQLFormatEnum.eALString)
         Me.AddFieldPropertyMap("fin_day_of_the_year", "FinDayOfYear", FENVELIN.CData.SQLFormatEnum.eALIntNotNull)

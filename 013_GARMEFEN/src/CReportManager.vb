@@ -134,7 +134,7 @@ Public Class CReportManager
 
 	Public Function Groups_Seek(ByVal lngGrpID As Long) As Boolean
 		Try
-			Me.objGroups.CastBrowsable.SSeek(lngGrpID)
+			Return Me.objGroups.CastBrowsable.SSeek(lngGrpID)
 		Catch ex As Exception
 			LogEvent("Groups_Seek - " & ex.Message, "Error")
 			Throw ex

@@ -47,9 +47,10 @@ Public Class CSAASGroup
 
     Public Property AddDateStamp() As Nullable(Of Date)
         Get
-            Return Nothing
+            AddDateStamp = mdtAddDateStamp
         End Get
         Set(ByVal Value As Nullable(Of Date))
+            mdtAddDateStamp = Value
         End Set
     End Property
 

@@ -57,9 +57,9 @@ Public Class Name
 
         nameNode = Nothing
         If Not sheetObj Is Nothing Then
-            ' A sheet-scoped name must match both the name and localSheetId, which is Index - 1.
+            ' A sheet-scoped name must match both the name and localSheetId, which is the sheet's Index - 1.
             nameNode = (From node In wbObj.WBXDocument.<workbook>.<definedNames>.<definedName> _
-                        Where node.@name = Me.Name And node.@localSheetId = Me.Index - 1 Select node).First
+                        Where node.@name = Me.Name And node.@localSheetId = CStr(sheetObj.Index - 1) Select node).First
         Else
             ' Matches on the name alone, so the first node with this name is removed, whatever its
             ' scope.
@@ -119,7 +119,7 @@ Public Class Names
         If mblnSheetIsParent Then
             Dim sheetIndex As Integer = mobjSheet.Index
             definedNamesNodes = (From x In definedNamesNodes _
-                                 Where x.@localSheetId = sheetIndex - 1)
+                                 Where x.@localSheetId = CStr(sheetIndex - 1))
         End If
 
         For Each nmNode In definedNamesNodes

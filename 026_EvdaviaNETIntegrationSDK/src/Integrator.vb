@@ -22,7 +22,7 @@ Public Class Integrator
     ''' the report-user role below.
     ''' </summary>
     Private Const SECURITY_ADMIN_ROLE As String = "Administrators"
-    Private Const SECURITY_USER_ROLE As String = "Report Users"
+    Private Const SECURITY_USER_ROLE As String = "Users"
 
     Private moLauncher As Launcher
 

@@ -325,8 +325,9 @@ Public Class ucDataEntityEditor
             Me.DataEntity.Save()
         Else
             Me.DataEntity.MasterRelation.AddChild(Me.DataEntity)
-            sender.Parent.Close()
-            sender.Parent.Dispose()
+            Dim objForm As Form = sender.FindForm()
+            objForm.Close()
+            objForm.Dispose()
         End If
 
     End Sub
@@ -335,8 +336,9 @@ Public Class ucDataEntityEditor
     ''' Cancel copies no control values into DataEntity, so edits made on screen are dropped.
     ''' </summary>
     Public Sub CancelButtonHandler(ByVal sender As Object, ByVal e As System.EventArgs)
-        sender.Parent.Close()
-        sender.Parent.Dispose()
+        Dim objForm As Form = sender.FindForm()
+        objForm.Close()
+        objForm.Dispose()
     End Sub
 
 

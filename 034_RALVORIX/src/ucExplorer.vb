@@ -160,9 +160,9 @@ Public Class ucExplorer
             tnTimeA = Now
             ' Children are reloaded from the entity before the node is toggled, so an expand shows
             ' current data.
+            tvwExplore.SelectedNode.Nodes.Clear()
             ShowAIEntityTreeNode(tvwExplore, New CTreeObjIdentifier(tvwExplore.SelectedNode.Tag), True, tvwExplore.SelectedNode, ConnectionString)
             If tvwExplore.SelectedNode.IsExpanded Then
-                ShowAIEntityTreeNode(tvwExplore, New CTreeObjIdentifier(tvwExplore.SelectedNode.Tag), True, tvwExplore.SelectedNode, ConnectionString)
                 tvwExplore.SelectedNode.Collapse()
             Else
                 tvwExplore.SelectedNode.Expand()

@@ -343,7 +343,7 @@ Public Class ucJoiner
             Return mblnUseInvertedCommas
         End Get
         Set(ByVal Value)
-            mblnUseInvertedCommas = False
+            mblnUseInvertedCommas = Value
         End Set
     End Property
     Public Property SQLStyle()

@@ -234,7 +234,7 @@ namespace Evdavia.NET
             get
             {
                 Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eWaiting, (this.User), null);
+                RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, (eRequestStatus)(-1), (this.User), null);
                 return Requests;
             }
         }
@@ -266,7 +266,7 @@ namespace Evdavia.NET
         public RequestCollection RunningRequests()
         {
             Connectivity.EnsureMetaDataExists(GlobalSessionState.SessionVariables);
-            RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eWaiting, (this.User), null);
+            RequestCollection Requests = RequestObjectDataInterface.GetRequestObjects(this, eRequestStatus.eRunning, (this.User), null);
             return Requests;
         }
 

@@ -36,7 +36,8 @@ Partial Public Class UcDataGrid
     Private gcdentDatasource As CDataEntity
     ''' <summary>
     ''' Holds the CDataEntity behind each grid row in the same order, so garrRows(i) is the record
-    ''' for grid row i. Every add and delete changes both lists together.
+    ''' for grid row i. Every add and delete changes both lists together; a sort reorders it by
+    ''' the record each row carries in its Tag.
     ''' </summary>
     Private garrRows As ArrayList
     Private glstColumns As New List(Of ArrayList)
@@ -145,7 +146,7 @@ Partial Public Class UcDataGrid
         Dim p As Integer
         ' Copies a mapped field's Size onto the descriptor with the same property name (slot 10).
         ' CellValueChanged truncates text to that length.
-        For p = 0 To Datasource.FieldPropertyMappings.GetUpperBound(0) - 1
+        For p = 0 To Datasource.FieldPropertyMappings.GetUpperBound(0)
             Dim strFieldName As String = Datasource.FieldPropertyMappings(p).PropertyName
             Dim q As Integer
             For q = 0 To glstColumns.Count - 1
@@ -208,7 +209,7 @@ Partial Public Class UcDataGrid
             For j = 0 To glstColumns.Count - 1
                 listRowValues.Add(CallByName(rowCurr, glstColumns(j)(0), CallType.Get))
             Next
-            thisDataGridView.Rows.Add(listRowValues.ToArray)
+            thisDataGridView.Rows(thisDataGridView.Rows.Add(listRowValues.ToArray)).Tag = rowCurr
             ' "/" is floating-point division, so the percentage is fractional before conversion to
             ' Long. For example, the 3rd of 8 rows gives 100 * 0.375 = 37.5, passed as 38. With no
             ' rows the loop never runs, so there is no division by zero.
@@ -397,6 +398,9 @@ Partial Public Class UcDataGrid
         If (gBlnHighlightRow = True) Then
             thisDataGridView.CurrentRow.DefaultCellStyle = gSelectedStyle
         End If
+        For Each rowCurr As DataGridViewRow In thisDataGridView.Rows
+            garrRows(rowCurr.Index) = rowCurr.Tag
+        Next
     End Sub
 
 #End Region
@@ -410,7 +414,7 @@ Partial Public Class UcDataGrid
     Private Sub AssignDefaults(ByRef objEntity As CDataEntity)
         Dim arrValues() As String = GetDefaultRowArray()
         Dim i As Integer
-        For i = 0 To arrValues.GetUpperBound(0) - 1
+        For i = 0 To arrValues.GetUpperBound(0)
             CallByName(objEntity, glstColumns(i)(0), CallType.Set, arrValues(i))
         Next
     End Sub
@@ -447,7 +451,7 @@ Partial Public Class UcDataGrid
     ''' </summary>
     Private Sub DoAddRow(ByRef DataObject As CDataEntity)
         garrRows.Add(DataObject)
-        thisDataGridView.Rows.Add(GetDefaultRowArray)
+        thisDataGridView.Rows(thisDataGridView.Rows.Add(GetDefaultRowArray)).Tag = DataObject
         AssignDefaults(DataObject)
         ' In AtCellEdit mode a new row is saved at once with its defaults. In AtSaveMethodCall
         ' mode it waits for SaveGrid.
@@ -466,10 +470,10 @@ Partial Public Class UcDataGrid
             If Not IsNothing(objCurr.ID) Then
                 objCurr.DeleteCurrent()
             End If
-            ' The record is removed first because SelectedCells(0).RowIndex is read again on the
-            ' next line and must still point at the same row.
-            garrRows.RemoveAt(thisDataGridView.SelectedCells(0).RowIndex)
+            ' The grid row goes first: under Mono removing it raises CellValueChanged and
+            ' CellBeginEdit, which must still find each row's own record in garrRows.
             thisDataGridView.Rows.RemoveAt(thisDataGridView.SelectedCells(0).RowIndex)
+            garrRows.Remove(objCurr)
         End If
         thisDataGridView.Refresh()
         'added to correct problems encountered following deletion of the last record in a datagridview
@@ -600,7 +604,7 @@ Partial Public Class UcDataGrid
             intResult = MessageBox.Show(MessageText, MessageHeader, _
                 MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         End If
-        If Not Silent And intResult = MsgBoxResult.Yes Then
+        If Silent Or intResult = MsgBoxResult.Yes Then
             DoDeleteRow()
         End If
     End Sub

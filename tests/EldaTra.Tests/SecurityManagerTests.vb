@@ -282,6 +282,29 @@ Public Class SecurityManagerTests
     End Sub
 
     <Fact>
+    Public Sub ReportsFollowTheSortPicked_AndATenantListsItsUsersByTheTenantCode()
+        Start()
+        ' As the saved sort is selected at start, without saving it.
+        Ui.Find(Of RadioButton)(mForm, "rbSortName").Checked = True
+        Ui.Find(Of RadioButton)(mForm, "rbSortDesc").Checked = True
+        Assert.Equal({"Trial Balance", "Sales by Region"}, Reports().Items.Cast(Of String)())
+        mForm.Dispose()
+
+        ' A tenant whose name differs from its code, with alice in its role Sales Team.
+        RepositoryFixture.Exec("INSERT INTO tenant (code, name) VALUES ('ACME', 'Acme Ltd')")
+        Dim tenantId = Count("SELECT id FROM tenant WHERE code = 'ACME'")
+        RepositoryFixture.Exec("INSERT INTO tenant_accesors (tenant_id, accesor_id) VALUES (?, 1)", tenantId)
+        RepositoryFixture.Exec("INSERT INTO tenant_roles (tenant_id, role_id) VALUES (?, 1)", tenantId)
+        RepositoryFixture.Exec("INSERT INTO role_assign (name, role_id, accesor_id) VALUES ('Sales Team - alice', 1, 1)")
+        Ui.SetShared(MainModule, "gStrTenantCode", "ACME")
+        Start()
+        SelectRole("Sales Team")
+
+        Assert.Equal({"alice"}, Users().Items.Cast(Of String)())
+        Assert.True(Users().GetItemChecked(0))
+    End Sub
+
+    <Fact>
     Public Sub MasterPassword_IsNotAskedWhileSecurityIsOff()
         RepositoryFixture.Exec("UPDATE master SET security_on = 0, pswd = 'unused' WHERE id = 1")
         Try

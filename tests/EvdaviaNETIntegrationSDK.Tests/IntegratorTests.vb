@@ -91,4 +91,17 @@ Public Class IntegratorTests
         Assert.Equal({"ann", "bob", "cy"}, users.OrderBy(Function(u) u).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub SyncUsersGivesTheAdminsAdministratorsAndTheOthersTheTenantsUsersRole()
+        Dim integrator As Integrator = RepositoryFixture.NewIntegrator()
+        Assert.True(integrator.SyncUsers({"carol", "dave", "alice"}, {"dave"}, "pw", "BETA1"))
+
+        Dim roles As Data.DataTable = New FENVELIN.CData(RepositoryFixture.ConnectionString).GetDataTable(
+            "SELECT CONCAT(accesor.name, ':', role.name) FROM accesor " &
+            "INNER JOIN tenant_accesors ON tenant_accesors.accesor_id = accesor.id INNER JOIN tenant ON tenant.id = tenant_accesors.tenant_id " &
+            "INNER JOIN role_assign ON role_assign.accesor_id = accesor.id INNER JOIN role ON role.id = role_assign.role_id " &
+            "WHERE tenant.code = 'BETA1' ORDER BY accesor.name")
+        Assert.Equal({"alice:Users", "carol:Users", "dave:Administrators"}, roles.Rows.Cast(Of Data.DataRow)().Select(Function(r) CStr(r(0))))
+    End Sub
+
 End Class

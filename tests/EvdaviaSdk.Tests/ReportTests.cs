@@ -1,3 +1,4 @@
+using System.Data.Odbc;
 using System.Linq;
 using Evdavia.NET;
 using Evdavia.NET.Interfaces;
@@ -62,6 +63,37 @@ namespace EvdaviaSdk.Tests
             Request terminated = (Request)repository.Requests[id.ToString()];
             Assert.Equal(eRequestStatus.eTerminated, terminated.Status);
             Assert.Equal("stopped by the test", terminated.Errordetails);
+        }
+
+        [Fact]
+        public void UserRequestsHoldEveryStatusAndRunningRequestsTheRunningOnes()
+        {
+            Repository repository = Open();
+            Report byUser = Report(repository, "1", "1");
+            int waiting = byUser.LogRequest(1, "ann"), running = byUser.LogRequest(1, "ann"), done = byUser.LogRequest(1, "ann");
+            repository.ChangeRequestStatus(running, eRequestStatus.eRunning);
+            repository.ChangeRequestStatus(done, eRequestStatus.eSuccess);
+
+            RequestCollection mine = repository.UserRequests;
+            Assert.True(mine.Contains(waiting.ToString()) && mine.Contains(running.ToString()) && mine.Contains(done.ToString()));
+            Assert.True(repository.RunningRequests().Contains(running.ToString()));
+            Assert.False(repository.RunningRequests().Contains(waiting.ToString()));
+        }
+
+        [Fact]
+        public void ARequestRunningTooLongOnThisMachineIsHanging()
+        {
+            Repository repository = Open();
+            int id = Report(repository, "1", "1").LogRequest(1, "ann");
+            using (OdbcConnection conn = new OdbcConnection(RepositoryFixture.ConnectionString))
+            {
+                OdbcCommand cmd = new OdbcCommand("UPDATE request SET status = 1, StartTime = '2001-01-01', ProcessServer = ? WHERE id = ?", conn);
+                cmd.Parameters.AddWithValue("server", System.Environment.MachineName);
+                cmd.Parameters.AddWithValue("id", id);
+                conn.Open();
+                cmd.ExecuteNonQuery();
+            }
+            Assert.True(repository.HangingRequestsOrTerminationRequested(5).Contains(id.ToString()));
         }
 
         [Fact]

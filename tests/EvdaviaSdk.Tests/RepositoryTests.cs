@@ -64,6 +64,15 @@ namespace EvdaviaSdk.Tests
         }
 
         [Fact]
+        public void TenantsBelongToTheRepository()
+        {
+            Repository repository = Open();
+            ITenant t1 = (ITenant)repository.Tenants["1"];
+            Assert.Same(repository, t1.Repository);
+            Assert.Same(repository.Application, t1.Application);
+        }
+
+        [Fact]
         public void SecurityAndUsersAreReadFromTheRepository()
         {
             Repository repository = Open();

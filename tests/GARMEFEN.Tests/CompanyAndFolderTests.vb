@@ -45,4 +45,21 @@ Public Class CompanyAndFolderTests
         Assert.True(manager.Reports_EOF())
     End Sub
 
+    <Fact>
+    Public Sub AFolderKeepsItsAddStampAndTheManagerSeeksItByID()
+        Dim added As New Date(2024, 1, 2, 3, 4, 5)
+        Dim id = RepositoryFixture.Insert("INSERT INTO groups (name, type, add_dt_stamp) VALUES ('Ledgers', 'GROUP', ?)", added)
+        Dim folder As New CSAASGroup(RepositoryFixture.ConnectionString)
+        Assert.True(folder.GetByID(id))
+        Assert.Equal(added, folder.AddDateStamp.Value)
+        folder.Description = "Ledger reports"
+        folder.Save()
+        Assert.Equal(added, RepositoryFixture.Scalar("SELECT add_dt_stamp FROM groups WHERE id = ?", id))
+
+        Dim manager As New CReportManager(RepositoryFixture.ConnectionString)
+        manager.Groups_Refresh()
+        Assert.True(manager.Groups_Seek(id))
+        Assert.False(manager.Groups_Seek(id + 1000))
+    End Sub
+
 End Class

@@ -30,6 +30,22 @@ Public Class GridTests
         Return grid
     End Function
 
+    Private Function Dgv(ByVal grid As UcDataGrid) As DataGridView
+        Return CType(grid.GetType().GetProperty("thisDataGridView", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid, Nothing), DataGridView)
+    End Function
+
+    ''' <summary>A tenant whose mappings carry field sizes: code 4, name 6.</summary>
+    Private Class SizedTenant
+        Inherits cTenant
+        Public Sub New(ByVal conn As String)
+            MyBase.New(conn)
+        End Sub
+        Protected Overrides Sub SetFieldPropertyMappings()
+            AddFieldPropertyMap("code", "Code", CData.SQLFormatEnum.eVarChar, 4)
+            AddFieldPropertyMap("name", "Name", CData.SQLFormatEnum.eVarChar, 6)
+        End Sub
+    End Class
+
     Private Function RowOf(ByVal grid As UcDataGrid, ByVal code As String) As Integer
         For i As Integer = 0 To grid.RowCount - 1
             If grid.GetCellValue(i, 0) = code Then Return i
@@ -100,5 +116,56 @@ Public Class GridTests
 
         Assert.Equal("2", grid.GetCellValue(rows, 0))
         Assert.Equal("0", grid.GetCellValue(rows + 1, 0))
+    End Sub
+
+    <Fact>
+    Public Sub EveryMappedColumnTakesItsSize_AndANewRecordEveryDefault()
+        Dim grid As New UcDataGrid()
+        grid.Datasource = New SizedTenant(conn)
+        grid.SaveMode = UcDataGrid.SaveModeType.AtSaveMethodCall
+        grid.AddColumn("Code", "Code", 80, "NEW")
+        grid.AddColumn("Name", "Name", 200, "New tenant")
+        grid.RenderGrid()
+        Dim added As New cTenant(conn)
+        grid.AddRow(added)
+
+        grid.SetCellValue(grid.RowCount - 1, 0, "ABCDEFGH")
+        grid.SetCellValue(grid.RowCount - 1, 1, "Headquarters")
+
+        Assert.Equal("New tenant", added.Name)
+        Assert.Equal("ABCD", grid.GetCellValue(grid.RowCount - 1, 0))
+        Assert.Equal("Headqu", grid.GetCellValue(grid.RowCount - 1, 1))
+    End Sub
+
+    <Fact>
+    Public Sub SilentDelete_TakesTheSelectedRowAndItsRecord_AndLeavesTheNext()
+        Dim t1 = NewTenant("DEL1", "One")
+        Dim t2 = NewTenant("DEL2", "Two")
+        NewTenant("DEL3", "Three")
+        Using f As New Form()
+            Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
+            f.Controls.Add(grid)
+            f.Show()
+            Dgv(grid).CurrentCell = Dgv(grid).Rows(RowOf(grid, "DEL1")).Cells(0)
+
+            grid.DeleteSelectedRow(True)
+        End Using
+
+        Assert.False(New cTenant(conn).GetByID(t1.ID))
+        Assert.Equal("DEL2/Two", Loaded(t2.ID).Code & "/" & Loaded(t2.ID).Name)
+    End Sub
+
+    <Fact>
+    Public Sub AfterASort_EditsAndSaveGoToEachRowsOwnRecord()
+        Dim a = NewTenant("SORTA", "First")
+        Dim b = NewTenant("SORTB", "Second")
+        Dim grid = NewGrid(UcDataGrid.SaveModeType.AtSaveMethodCall)
+        Dgv(grid).Sort(Dgv(grid).Columns(0), ComponentModel.ListSortDirection.Descending)
+
+        grid.SetCellValue(RowOf(grid, "SORTA"), 1, "Renamed")
+        grid.SaveGrid()
+
+        Assert.Equal("SORTA/Renamed", Loaded(a.ID).Code & "/" & Loaded(a.ID).Name)
+        Assert.Equal("SORTB/Second", Loaded(b.ID).Code & "/" & Loaded(b.ID).Name)
     End Sub
 End Class

@@ -118,6 +118,19 @@ Public Class WorkbookTests
     End Sub
 
     <Fact>
+    Public Sub SheetNames_ListOnlyTheSheetsOwn_AndDeleteBySheetIndex()
+        Dim wb = excel.OpenWorkbook(NewBook())
+        Dim ws = wb.Sheets("Data")
+        ws.Range(ws.Cells(3, 1), ws.Cells(4, 2)).Name = "Data!Block"
+        Assert.Equal(1, ws.Names.Count)
+
+        ws.Names("Block").Delete()
+        Assert.Equal(0, ws.Names.Count)
+        Assert.Equal("RawData", wb.Names(1).Name)
+        wb.Close()
+    End Sub
+
+    <Fact>
     Public Sub DocumentProperties_AreReadAndWritten()
         Dim file = NewBook()
         Dim wb = excel.OpenWorkbook(file)

@@ -37,6 +37,21 @@ Public Class ControlTests
         CType(editors(4), Button).PerformClick()
         Assert.Same(edit.EditFields, edit.Updated)
     End Sub
+
+    <Fact>
+    Public Sub DataEntityEditor_SaveToAMaster_AndCancel_CloseTheEditorsWindow()
+        For Each button In {"Save", "Cancel"}
+            Dim editor As New ucDataEntityEditor With {.DataEntity = New cTenant(conn) With {.Code = "ED", .Name = "Edited", .MasterRelation = New cTenant(conn)}}
+            editor.ShowData()
+            Dim window As New Form
+            window.Controls.Add(editor)
+            window.Show()
+
+            editor.Controls.OfType(Of Button)().Single(Function(b) b.Text = button).PerformClick()
+
+            Assert.True(window.IsDisposed, button)
+        Next
+    End Sub
 End Class
 
 ''' <summary>

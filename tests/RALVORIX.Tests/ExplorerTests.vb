@@ -23,9 +23,13 @@ Public Class ExplorerTests
         explorer.AddRootNode("RalvorixTests.TenantNode.")
         tree = explorer.Controls.OfType(Of TreeView)().Single()
         tree.SelectedNode = tree.Nodes(0)
-        GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {New TreeNodeMouseClickEventArgs(tree.Nodes(0), MouseButtons.Left, 2, 0, 0)})
+        DoubleClickRoot(tree)
         Return explorer
     End Function
+
+    Private Shared Sub DoubleClickRoot(ByVal tree As TreeView)
+        GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tree, {New TreeNodeMouseClickEventArgs(tree.Nodes(0), MouseButtons.Left, 2, 0, 0)})
+    End Sub
 
     <Fact>
     Public Sub Explorer_ListsTheChildrenOfItsRootNode_AndGivesTheSelectedEntity()
@@ -56,6 +60,18 @@ Public Class ExplorerTests
 
         Dim names = New cTenant(conn).GetListOf(Nothing, "Name").Cast(Of cTenant)().Select(Function(t) t.Name)
         Assert.Equal(names, tree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+    End Sub
+
+    <Fact>
+    Public Sub Explorer_DoubleClickedAgain_ListsEachChildOnce()
+        Dim tree As TreeView = Nothing
+        ExplorerOnTenants(tree)
+        Dim names = New cTenant(conn).GetListOf(Nothing, "Name").Cast(Of cTenant)().Select(Function(t) t.Name)
+
+        For i = 1 To 2
+            DoubleClickRoot(tree)
+            Assert.Equal(names, tree.Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        Next
     End Sub
 
     <Fact>

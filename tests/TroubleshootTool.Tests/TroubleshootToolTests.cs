@@ -50,6 +50,13 @@ namespace TroubleshootTool.Tests
         }
 
         [Fact]
+        public void Model_GivesTheIndexTitleInTheChosenLanguage()
+        {
+            Assert.Equal("Choisissez votre problème", new NavigationModel("fr", NavigationModel.INDEXID).GetErrorTitle());
+            Assert.Equal("Elija su problema", new NavigationModel("sp", NavigationModel.INDEXID).GetErrorTitle());
+        }
+
+        [Fact]
         public void Html_HasTheAnswerButtonsOnlyWhenScriptsRun()
         {
             NavigationModel model = new NavigationModel("", "CANNOT_OPEN");

@@ -288,7 +288,7 @@ CREATE TABLE request (
   DeliveryMethod INT,
   ScheduledFor DATETIME,
   ExternalDataFile TEXT,
-  tenant_id INT,
+  tenant_id BIGINT,
   shell_extra VARCHAR(255),
   repos_code VARCHAR(255)
 );

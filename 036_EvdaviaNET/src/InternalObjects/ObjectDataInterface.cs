@@ -164,6 +164,7 @@ namespace Evdavia.NET.InternalObjects
                 TempTenant.ID = row["id"].ToString();
                 TempTenant.Name = row["name"].ToString();
                 TempTenant.Code = row["code"].ToString();
+                TempTenant.Parent = caller;
                 TempTenant.DBConnection = null;
 
                 TenantDBDetails = Data.GetDataTable(SQL.GetTenantDBConnectionDetails(int.Parse(TempTenant.ID)));
