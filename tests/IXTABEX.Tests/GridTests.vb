@@ -93,7 +93,7 @@ Public Class GridTests
             f.Show()
             grid.RenderGrid()
             ' Leaving the grid (as for the Save button) commits the current cell's editing text.
-            CType(grid.GetType().GetProperty("thisDataGridView", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid, Nothing), DataGridView).EndEdit()
+            Dgv(grid).EndEdit()
             grid.SaveGrid()
         End Using
         Assert.Equal(before, Codes())
