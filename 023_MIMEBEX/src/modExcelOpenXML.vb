@@ -58,7 +58,7 @@ Module modExcelOpenXML
             ' matches localSheetId "2".
             definedNameNode = (From node In wb.WBXDocument...<definedName> _
                                Where node.@name = name And _
-                                     node.@localSheetId = wb.Sheets(sheet).Index - 1 _
+                                     node.@localSheetId = CStr(wb.Sheets(sheet).Index - 1) _
                                Select node).FirstOrDefault
         End If
 

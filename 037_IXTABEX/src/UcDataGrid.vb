@@ -657,8 +657,8 @@ Partial Public Class UcDataGrid
         If RowId < thisDataGridView.RowCount - 1 Then
             Dim objData As CDataEntity = garrRows(RowId)
             objData.DeleteCurrent()
-            garrRows.RemoveAt(RowId)
             thisDataGridView.Rows.RemoveAt(RowId)
+            garrRows.RemoveAt(RowId)
         End If
     End Sub
 

@@ -56,12 +56,14 @@ Public Class DateDimensionTests
     Public Sub Holidays_AreMarkedOnTheirDays_EveryYearOrOnlyInTheYearGiven()
         AddHoliday("Christmas Day", 12, 25, "0")
         AddHoliday("Founders Day", 3, 1, "2025")
+        AddHoliday("Harvest Festival", 9, 21, "")
 
         Generate(#1/1/2024#, 2, True)
 
-        Assert.Equal(3, CInt(RepositoryFixture.Scalar("SELECT COUNT(*) FROM " & DATE_TABLE & " WHERE is_public_holiday = 1")))
+        Assert.Equal(5, CInt(RepositoryFixture.Scalar("SELECT COUNT(*) FROM " & DATE_TABLE & " WHERE is_public_holiday = 1")))
         Assert.Equal("Christmas Day", Day(#12/25/2024#).PublicHolidayName)
         Assert.True(Day(#12/25/2025#).PublicHoliday)
+        Assert.Equal("Harvest Festival", Day(#9/21/2024#).PublicHolidayName)
         Assert.Equal("Founders Day", Day(#3/1/2025#).PublicHolidayName)
         Assert.False(Day(#3/1/2024#).PublicHoliday)
         Assert.Equal("", Day(#3/1/2024#).PublicHolidayName)

@@ -138,10 +138,11 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub SilentDelete_TakesTheSelectedRowAndItsRecord_AndLeavesTheNext()
+    Public Sub Deletes_TakeTheChosenRowAndItsRecord_AndLeaveTheNext()
         Dim t1 = NewTenant("DEL1", "One")
         Dim t2 = NewTenant("DEL2", "Two")
-        NewTenant("DEL3", "Three")
+        Dim t3 = NewTenant("DEL3", "Three")
+        NewTenant("DEL4", "Four")
         Using f As New Form()
             Dim grid = NewGrid(UcDataGrid.SaveModeType.Immediate)
             f.Controls.Add(grid)
@@ -149,10 +150,15 @@ Public Class GridTests
             Dgv(grid).CurrentCell = Dgv(grid).Rows(RowOf(grid, "DEL1")).Cells(0)
 
             grid.DeleteSelectedRow(True)
+            Assert.False(New cTenant(conn).GetByID(t1.ID))
+            Assert.Equal("DEL2/Two", Loaded(t2.ID).Code & "/" & Loaded(t2.ID).Name)
+
+            Dgv(grid).CurrentCell = Dgv(grid).Rows(RowOf(grid, "DEL2")).Cells(0)
+            grid.DeleteRecord(RowOf(grid, "DEL2"))
         End Using
 
-        Assert.False(New cTenant(conn).GetByID(t1.ID))
-        Assert.Equal("DEL2/Two", Loaded(t2.ID).Code & "/" & Loaded(t2.ID).Name)
+        Assert.False(New cTenant(conn).GetByID(t2.ID))
+        Assert.Equal("DEL3/Three", Loaded(t3.ID).Code & "/" & Loaded(t3.ID).Name)
     End Sub
 
     <Fact>

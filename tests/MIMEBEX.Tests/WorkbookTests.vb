@@ -127,6 +127,10 @@ Public Class WorkbookTests
         ws.Names("Block").Delete()
         Assert.Equal(0, ws.Names.Count)
         Assert.Equal("RawData", wb.Names(1).Name)
+
+        ws.Range(ws.Cells(3, 1), ws.Cells(4, 2)).Name = "Data!RawData"
+        Assert.Equal(1, ws.Names.Count)
+        Assert.Equal("Data!$A$1:$B$1", wb.Names(2).Value)
         wb.Close()
     End Sub
 
