@@ -489,7 +489,7 @@ Public MustInherit Class CDataEntity
 
         If Not blnForeignKeyFilled And ForeignKey <> "" Then
             strFields &= ", " & GetSafeFieldName(ForeignKey)
-            strVals &= ", @" & ForeignKey
+            strVals &= ", ?"
             cmd.Parameters.Add("@" & ForeignKey, OleDbType.Integer, 8, ForeignKey)
         End If
 
@@ -717,7 +717,7 @@ Public MustInherit Class CDataEntity
                         Else
                             strWhere = strWhere & " AND "
                         End If
-                        strWhere = strWhere & " " & GetSafeFieldName("ID") & " = " & CData.SQLFormatVal(searchWhat(1, i), CData.SQLFormatEnum.eNumber, False)
+                        strWhere = strWhere & " " & GetSafeFieldName(mstrIDField) & " = " & CData.SQLFormatVal(searchWhat(1, i), CData.SQLFormatEnum.eNumber, False)
                     End If
                 End If
 
@@ -987,7 +987,7 @@ Public MustInherit Class CDataEntity
             da.Update(dt)
 
             meRecordState = RecordState.eUpdateable
-            ID = dt.Rows(0)(mstrIDProperty)
+            ID = dt.Rows(0)(mstrIDField)
         End If
 
         ' The ODBC path goes through ADO: a keyset, optimistic-lock recordset on the empty query,
@@ -1009,7 +1009,7 @@ Public MustInherit Class CDataEntity
             SetRowObjectValues(objRecordSet)
             objRecordSet.Update()
             meRecordState = RecordState.eUpdateable
-            ID = objRecordSet(mstrIDProperty).Value
+            ID = objRecordSet(mstrIDField).Value
             objRecordSet.Close()
             objRecordSet = Nothing
             objConnection.Close()
@@ -1256,9 +1256,9 @@ Public MustInherit Class CDataEntity
         If e.Status = UpdateStatus.Continue And e.StatementType = StatementType.Insert Then
             ' Runs once per inserted row during da.Update. It must use the same connection as the
             ' insert, which is why cmdGetIdentity shares db.Connection. The new key goes into the
-            ' row's "ID" column, and AcceptChanges keeps that assignment from counting as a
+            ' row's id column, and AcceptChanges keeps that assignment from counting as a
             ' pending change.
-            e.Row("ID") = Integer.Parse(cmdGetIdentity.ExecuteScalar().ToString())
+            e.Row(mstrIDField) = Integer.Parse(cmdGetIdentity.ExecuteScalar().ToString())
             e.Row.AcceptChanges()
         End If
 
@@ -1344,7 +1344,7 @@ Public MustInherit Class CDataEntity
         db = New CData(mstrConnStr)
 
         strSql = "DELETE FROM " & GetSafeTableName(mstrTableName) & _
-                 " WHERE " & GetSafeFieldName(mstrIDField) & " = " & CallByName(Me, mstrIDField, CallType.Get)
+                 " WHERE " & GetSafeFieldName(mstrIDField) & " = " & CallByName(Me, mstrIDProperty, CallType.Get)
         db.ExecTransaction(strSql)
 
         db.DisConnect()
@@ -1389,7 +1389,6 @@ Public MustInherit Class CDataEntity
         If drd.Read Then
             blnFound = True
             'populating common fields
-            meRecordState = RecordState.eUpdateable
             GetNewClonedInstance = CType(Me.GetNewInstance(), CDataEntity)
             PopulateObjectFromRecord(drd, GetNewClonedInstance, True)
         End If
