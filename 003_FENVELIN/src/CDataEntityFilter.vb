@@ -62,12 +62,12 @@ Public Class CDataEntityFilter
                 strItem = strItem & "(" & _GetExpressionListAsString(listItem.ExpressionItem) & ") "
             Else
                 expr = listItem.ExpressionItem
-                ' Null tests write LHS.Value as given, without mapping the property name to its
-                ' column.
+                ' Null tests pass the left side through ParseExprValue so the property name becomes
+                ' its mapped column.
                 If expr.Op.Type = CDEExprOperator.Types.otIsNull Then
-                    strItem = strItem & " " & mobjBuildProvider.ParseIsNull(expr.LHS.Value)
+                    strItem = strItem & " " & mobjBuildProvider.ParseIsNull(mobjBuildProvider.ParseExprValue(expr.LHS))
                 ElseIf expr.Op.Type = CDEExprOperator.Types.otIsNotNull Then
-                    strItem = strItem & " " & mobjBuildProvider.ParseIsNotNull(expr.LHS.Value)
+                    strItem = strItem & " " & mobjBuildProvider.ParseIsNotNull(mobjBuildProvider.ParseExprValue(expr.LHS))
                 Else
                     ' The left side goes through ParseExprValue so the property name becomes its
                     ' mapped column.

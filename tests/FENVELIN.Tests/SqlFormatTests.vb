@@ -34,7 +34,7 @@ Public Class SqlFormatTests
         filter.AddExpression(New CDEExprJoiner(CDEExprJoiner.Types.AndJ), New CDataEntityProperty("ID"), New CDEExprOperator(CDEExprOperator.Types.IN_LIST), New ArrayList({1, 2}))
         filter.AddInnerExpressionList(New CDEExprJoiner(CDEExprJoiner.Types.eAND), inner)
 
-        Assert.Equal("WHERE  code = 'A''B'" & vbNewLine & "AND  id IN (1, 2)" & vbNewLine & "AND ( Name is null " & vbNewLine & "OR  name < '2020-01-02 00:00:00') ",
+        Assert.Equal("WHERE  code = 'A''B'" & vbNewLine & "AND  id IN (1, 2)" & vbNewLine & "AND ( name is null " & vbNewLine & "OR  name < '2020-01-02 00:00:00') ",
                      filter.GetOutput())
     End Sub
 
@@ -44,7 +44,7 @@ Public Class SqlFormatTests
         filter.AddExpression(Nothing, New CDataEntityProperty("Code"), New CDEExprOperator(CDEExprOperator.Types.otIsNotNull), Nothing)
         filter.AddExpression(New CDEExprJoiner(CDEExprJoiner.Types.ejAND), New CDataEntityProperty("Name"), New CDEExprOperator(CDEExprOperator.Types.otGTEqualTo), #1/2/2020#)
 
-        Assert.Equal("WHERE  Not IsNull(Code) " & vbNewLine & "AND  name >= #2020-01-02 00:00:00#", filter.GetOutput())
+        Assert.Equal("WHERE  Not IsNull(code) " & vbNewLine & "AND  name >= #2020-01-02 00:00:00#", filter.GetOutput())
     End Sub
 
     <Fact>
