@@ -52,10 +52,11 @@ Friend Class CDataEntitySQLBuildProviderBase
                     Exit For
                 End If
             Next
-            ' An unmapped "ID" falls back to the entity's IDField; any other unmapped name returns
-            ' Nothing, which adds no text.
+            ' An unmapped "ID" falls back to the entity's IDField; any other unmapped name throws.
             If Not blnFound And CType(exprVal, CDataEntityProperty).Value.ToUpper = "ID" Then
                 strReturn = mobjDataEntity.IDField
+            ElseIf Not blnFound Then
+                Throw New Exception("Invalid property name " & CType(exprVal, CDataEntityProperty).Value & " on " & mobjDataEntity.ToString)
             End If
         ElseIf TypeOf exprVal Is System.Collections.ArrayList Then
             ' Three items give "(a, b, c)", each formatted by ParseSingleValue; an empty list
