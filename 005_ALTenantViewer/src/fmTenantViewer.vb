@@ -216,6 +216,7 @@ Public Class fmTenantViewer
           strRepositoryFilePath = objPopup.SelectedPath
         End If
 
+        objPopup.Dispose()
         objPopup = Nothing
 
       End If
