@@ -69,6 +69,7 @@ Partial Public Class FmMain
                     SetProperty(treeRoles, PropertyTypes.AddTreeNode, roleid, name)
                 End If
             End While
+            DataReader.Close()
         End If
     End Sub
 
@@ -462,6 +463,7 @@ Partial Public Class FmMain
             Catch ex As Exception
                 MsgBox("SQL Load Internal: " & ex.Message)
             End Try
+            DataReader.Close()
             DataReader = Nothing
             objData = Nothing
             ' The report entry is deleted first, then the container entry found by the query.
