@@ -236,7 +236,7 @@ Partial Public Class FmMain
         Dim objDR As IDataReader = objSQL.GetDataReader("SELECT id FROM tenant WHERE code = '" & Replace(Main.gStrTenantCode, "'", "''") & "'")
         Try
             'DONT add code that may throw an exception after Read
-            'statement as the connection will NEVER be closed
+            'statement as the missing tenant check relies on it
             objDR.Read()
             ' Read returns False when no tenant row exists, and GetValue then throws
             ' InvalidOperationException; that exception is how the missing tenant is detected, so
@@ -245,6 +245,7 @@ Partial Public Class FmMain
         Catch ex As System.InvalidOperationException
             'No record - create a new one
             Dim strSQL As String = "INSERT INTO tenant (CODE, NAME) VALUES ('" & Replace(Main.gStrTenantCode, "'", "''") & "', '" & Replace(Main.gStrTenantCode, "'", "''") & "')"
+            objDR.Close()
             objSQL.ExecuteScalar(strSQL)
             'Read the ID back
             objDR = objSQL.GetDataReader("SELECT MAX(id) FROM tenant WHERE code = '" & Replace(Main.gStrTenantCode, "'", "''") & "'")
@@ -257,6 +258,8 @@ Partial Public Class FmMain
         Catch ex As Exception
             ' Other errors are only shown and not rethrown, so the caller continues.
             MsgBox(ex.Message)
+        Finally
+            If objDR IsNot Nothing Then objDR.Close()
         End Try
     End Sub
 
