@@ -90,11 +90,11 @@ Partial Public Class FmMain
                             txtPassword.Tag = strPassword
 
                             objShareConfig.Save()
-                        End If
 
-                        ToOutput("", My.Resources.PASSWORD_CHANGE_COMPLETE)
-                        gBlnSecurityEnabledPasswordNotSet = False
-                        MessageBox.Show(My.Resources.PASSWORD_SET_SUCCESSFULLY, My.Resources.GENERAL_ERROR_HEADER, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            ToOutput("", My.Resources.PASSWORD_CHANGE_COMPLETE)
+                            gBlnSecurityEnabledPasswordNotSet = False
+                            MessageBox.Show(My.Resources.PASSWORD_SET_SUCCESSFULLY, My.Resources.GENERAL_ERROR_HEADER, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        End If
 
                     Catch ex As Exception
                         ' Errors go up to the outer Catch, which reports them through
@@ -284,7 +284,9 @@ Partial Public Class FmMain
             Else
                 ' With no match after the selection, the search goes round once from the top.
                 ' SearchAll stops it after that second pass and shows the no-results message.
-                ListBox.SelectedIndex = 0
+                If ListBox.Items.Count > 0 Then
+                    ListBox.SelectedIndex = 0
+                End If
                 SearchReportList(SearchTerm, SearchType, True) 'search once more from the beginnig of the list
             End If
         End If
