@@ -22,6 +22,9 @@ Partial Public Class FmMain
 
     ' loading panel and progress variable vars
 
+    ' help tooltip shown by lblHelp_Click
+    Private mObjHelpTip As ToolTip
+
 #End Region
 
 #Region "Form Load Event Codes -- PRIVATE FUNCS/SUBS ###########################"
@@ -226,6 +229,9 @@ Partial Public Class FmMain
             End If
 
         Catch ex As Exception
+            ToggleTabContainerEnabled(True)
+            treeRoles.Enabled = True
+            boxRoles.Enabled = True
             AppErrorHandler(ex.Message)
         End Try
 
@@ -264,6 +270,10 @@ Partial Public Class FmMain
             ToggleTabContainerEnabled(True)
 
         Catch ex As Exception
+            btnDeleteUser.Enabled = True
+            treeRoles.Enabled = True
+            boxRoles.Enabled = True
+            ToggleTabContainerEnabled(True)
             AppErrorHandler(ex.Message)
         End Try
 
@@ -303,6 +313,10 @@ Partial Public Class FmMain
             lstUsers.Enabled = True
             Cursor = Cursors.Default
         Catch ex As Exception
+            chkAllUsers.Tag = ""
+            chkAllUsers.Enabled = True
+            lstUsers.Enabled = True
+            Cursor = Cursors.Default
             AppErrorHandler(ex.Message)
         End Try
     End Sub
@@ -495,6 +509,8 @@ Partial Public Class FmMain
 
             treeRoles.LabelEdit = False
         Catch ex As Exception
+            e.CancelEdit = True
+            treeRoles.LabelEdit = False
             AppErrorHandler(ex.Message)
         End Try
     End Sub
@@ -566,7 +582,9 @@ Partial Public Class FmMain
     End Sub
 
     Private Sub lblHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblHelp.Click
+        If mObjHelpTip IsNot Nothing Then mObjHelpTip.Dispose()
         Dim objHelpTip As New ToolTip
+        mObjHelpTip = objHelpTip
         objHelpTip.AutoPopDelay = 15000
         objHelpTip.InitialDelay = 250
         objHelpTip.IsBalloon = False
