@@ -13,10 +13,10 @@ Friend Class CPVS7Wrapper
     <DllImport("W3DBAV75.DLL", EntryPoint:="PvCreateDatabase")> _
     Private Shared Function PvCreateDatabase(ByVal hConnection As Integer, ByVal DBName As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As UInt32) As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV75.DLL", EntryPoint:="PvStart", PreserveSig:=False)> _
+    <DllImport("W3DBAV75.DLL", EntryPoint:="PvStart")> _
     Private Shared Function PvStart() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV75.DLL", EntryPoint:="PvStop", PreserveSig:=False)> _
+    <DllImport("W3DBAV75.DLL", EntryPoint:="PvStop")> _
     Private Shared Function PvStop() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
     <DllImport("W3DBAV75.DLL", EntryPoint:="PvDropDatabase")> _
@@ -144,10 +144,10 @@ Friend Class CPVS8Wrapper
     <DllImport("W3DBAV80.DLL", EntryPoint:="PvCreateDatabase")> _
     Private Shared Function PvCreateDatabase(ByVal hConnection As Integer, ByVal DBName As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As UInt32) As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV80.DLL", EntryPoint:="PvStart", PreserveSig:=False)> _
+    <DllImport("W3DBAV80.DLL", EntryPoint:="PvStart")> _
     Private Shared Function PvStart() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV80.DLL", EntryPoint:="PvStop", PreserveSig:=False)> _
+    <DllImport("W3DBAV80.DLL", EntryPoint:="PvStop")> _
     Private Shared Function PvStop() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
     <DllImport("W3DBAV80.DLL", EntryPoint:="PvDropDatabase")> _
@@ -245,10 +245,10 @@ Friend Class CPVS9Wrapper
     <DllImport("W3DBAV90.DLL", EntryPoint:="PvCreateDatabase")> _
     Private Shared Function PvCreateDatabase(ByVal hConnection As Integer, ByVal DBName As String, ByVal dictPath As String, ByVal dataPath As String, ByVal dbFlags As UInt32) As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV90.DLL", EntryPoint:="PvStart", PreserveSig:=False)> _
+    <DllImport("W3DBAV90.DLL", EntryPoint:="PvStart")> _
     Private Shared Function PvStart() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
-    <DllImport("W3DBAV90.DLL", EntryPoint:="PvStop", PreserveSig:=False)> _
+    <DllImport("W3DBAV90.DLL", EntryPoint:="PvStop")> _
     Private Shared Function PvStop() As <MarshalAs(UnmanagedType.I2)> Short
     End Function
     <DllImport("W3DBAV90.DLL", EntryPoint:="PvDropDatabase")> _
