@@ -7,7 +7,7 @@ Public Class ALDateDim
 
     Private mstrDayName As String
     Private mstrDayNameShort As String
-    Private mdtDatevalue As String
+    Private mdtDatevalue As Date
     Private mstrMonthName As String
     Private mstrMonthNameShort As String
     Private mlngCalendarYear As Long
