@@ -319,11 +319,11 @@ Public Class ALHierarchy
             Dim lngLevelCount As Long
             Dim objParent As ALHierarchy
 
-            objParent = Parent
+            If ParentId <> 0 Then objParent = Parent
 
             Do Until objParent Is Nothing
                 lngLevelCount = lngLevelCount + 1
-                objParent = objParent.Parent
+                If objParent.ParentId = 0 Then objParent = Nothing Else objParent = objParent.Parent
             Loop
             Return 1
         End Get
@@ -370,7 +370,7 @@ Public Class ALHierarchy
 
         strSQLSel = "SELECT h1.name, h1.id, "
         strSQLFrom = ""
-        strSQLWhere = "WHERE h1.isleaf = 1 "
+        strSQLWhere = "WHERE h1.isleaf = 1 AND h1.hierarchy_id = " & HierarchyId & " "
 
 
         ' With LeafAssignEnforceLevel 6, this joins seven copies of accounthierarchy, h1 to h7,
@@ -396,6 +396,7 @@ Public Class ALHierarchy
         strSQL = strSQLSel & vbNewLine & strSQLSelLevelCodes & vbNewLine & strSQLFrom & vbNewLine & strSQLWhere
 
         objItems = objData.GetDataTable(strSQL)
+        objData.DisConnect()
         For i = 0 To objItems.Rows.Count - 1
             objItem = New ALHierarchy(ConnectionString, HierarchyId)
             objItem.Name = objItems.Rows(i)(0)
@@ -494,6 +495,7 @@ Public Class ALHierarchy
         strSQL = strSQLSel & vbNewLine & strSQLSelLevelCodes & "," & strSQLSelLevelNames & vbNewLine & strSQLFrom & vbNewLine & strSQLWhere
 
         objItems = objData.GetDataTable(strSQL)
+        objData.DisConnect()
         For i = 0 To objItems.Rows.Count - 1
             objItem = New ALHierarchy(ConnectionString, HierarchyId)
             objItem.Name = objItems.Rows(i)(0)
@@ -582,6 +584,7 @@ Public Class ALHierarchy
 
         sSQL = "UPDATE accounthierarchy SET parent_id = " & ParentID & " WHERE id IN (" & String.Join(",", colIDs) & ")"
         objData.ExecTransaction(sSQL)
+        objData.DisConnect()
 
     End Sub
 
@@ -597,6 +600,7 @@ Public Class ALHierarchy
         sSQL = "UPDATE accounthierarchy SET parent_id = 0 WHERE isleaf = 1 AND " & _
                 "hierarchy_id = " & mlngHierarchyId
         objData.ExecTransaction(sSQL)
+        objData.DisConnect()
 
     End Sub
 
@@ -612,6 +616,7 @@ Public Class ALHierarchy
                                                     "((parent_id IS NOT NULL) AND " & _
                                                     "(parent_id <> 0))"), 0)
 
+            objData.DisConnect()
             Return lngCount
         End Get
     End Property
