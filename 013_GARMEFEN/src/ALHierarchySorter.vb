@@ -23,7 +23,7 @@ Public Class ALHierarchySorter
 
         Select Case meSelectedSortProp
             Case eSortProperties.ID
-                Return CInt(CType(x, ALHierarchy).ID >= CType(y, ALHierarchy).ID)
+                Return Collections.Comparer.Default.Compare(CType(x, ALHierarchy).ID, CType(y, ALHierarchy).ID)
 
             Case eSortProperties.Code
                 ' String.Compare here is case-sensitive and culture-aware, and Nothing sorts
