@@ -41,7 +41,7 @@ Public Class ALLedgerFact
     End Sub
 
     Public Overrides Function GetNewInstance() As Object
-        Return New ALCostCode(ConnectionString)
+        Return New ALLedgerFact(ConnectionString)
     End Function
 
     Protected Overrides Sub SetChildObjectExposers()
