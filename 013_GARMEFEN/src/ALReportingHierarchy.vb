@@ -45,6 +45,8 @@ Public Class ALReportingHierarchy
             mblnActive = Value
             Dim oData As New FENVELIN.CData(ConnectionString)
             oData.ExecTransaction("UPDATE hierarchy SET active = 0 WHERE id <> " & ID)
+            oData.DisConnect()
+            oData = Nothing
             Save()
         End Set
 	End Property
@@ -97,6 +99,7 @@ Public Class ALReportingHierarchy
         Dim oData As New FENVELIN.CData(ConnectionString)
         oData.ExecTransaction("DELETE FROM accounthierarchy WHERE hierarchy_id = " & ID.ToString)
         oData.ExecTransaction("DELETE FROM hierarchy WHERE id = " & ID.ToString)
+        oData.DisConnect()
         oData = Nothing
     End Sub
 
