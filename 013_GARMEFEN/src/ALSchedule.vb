@@ -230,6 +230,10 @@ Public Class ALSchedule
         Dim arrRunAtHours() As String = Split(RunAtHours, ",")
         Dim datNextRunAt As Date
 
+        If String.IsNullOrEmpty(RunAtHours) Then
+            Return False
+        End If
+
         If modCommonExtensions.IsIn(arrRunOnDays, Now.DayOfWeek.ToString().ToUpper().Substring(0, 3)) Or _
             String.IsNullOrEmpty(RunOnDays) Then
 
