@@ -1051,9 +1051,12 @@ Public Class ALSoftwarePackage
         ' XmlSerializer builds the result through the parameterless constructor, so the returned
         ' object is in disconnected mode. Its ConnectionTypeId setter also runs during
         ' deserialization and throws for an id that the lookup does not find.
-        DePersistsFromFile = CType(xmlS.Deserialize(s), ALSoftwarePackage)
-        s.Close()
-        s.Dispose()
+        Try
+            DePersistsFromFile = CType(xmlS.Deserialize(s), ALSoftwarePackage)
+        Finally
+            s.Close()
+            s.Dispose()
+        End Try
     End Function
 
     Public Sub LoadNewPackages(ByVal UpdateFilePath As String, ByVal UpdateFileWildCard As String)
@@ -1180,16 +1183,16 @@ Public Class ALSoftwarePackage
                     If Directory.Exists(strTemplatesFolder) Then
                         Try
                             'Delete the Folder.
-                            Directory.Delete(strTemplatesFolder)
+                            Directory.Delete(strTemplatesFolder, True)
                         Catch ex As Exception
                             Throw New Exception("Error occurred trying to delete the folder " & strTemplatesFolder & "." & Environment.NewLine & Environment.NewLine & ex.Message)
                         End Try
                     End If
 
+                'Save it to the db
+                RaiseEvent SoftwarePackageTypeUpdated(objOriginalSoftwarePackage.Name)
+                objOriginalSoftwarePackage.Save()
             End If
-            'Save it to the db
-            RaiseEvent SoftwarePackageTypeUpdated(objOriginalSoftwarePackage.Name)
-            objOriginalSoftwarePackage.Save()
             objOriginalSoftwarePackage = Nothing
             objSoftwarePackage = Nothing
         Catch ex As Exception
@@ -1204,6 +1207,7 @@ Public Class ALSoftwarePackage
         ' DTDs or entities.
         Dim objXMLTextReader As New System.Xml.XmlTextReader(FileName)
         objXMLTextReader.XmlResolver = Nothing
+        Try
         While objXMLTextReader.Read
             ' The match is on the qualified element name and is case-sensitive. The first matching
             ' element wins. When nothing matches, the function ends without a value and returns
@@ -1214,7 +1218,9 @@ Public Class ALSoftwarePackage
                 Return strReturnValue
             End If
         End While
-        objXMLTextReader.Close()
+        Finally
+            objXMLTextReader.Close()
+        End Try
     End Function
 
     Public Function GetByGUID(ByVal GUID As String) As ALSoftwarePackage
@@ -1412,26 +1418,26 @@ Public Class ALSoftwarePackage
                     ' This check is case-sensitive and only needs "USER". It is broader than the
                     ' "USERVAR||" test in DeriveUserSelectVariables and stricter on case, so the
                     ' two can disagree.
-                    If .DeriveVariable1.StartsWith("USER") Or _
-                        .DeriveVariable2.StartsWith("USER") Or _
-                        .DeriveVariable3.StartsWith("USER") Or _
-                        .DeriveVariable4.StartsWith("USER") Or _
-                        .DeriveVariable5.StartsWith("USER") Or _
-                        .DeriveVariable6.StartsWith("USER") Or _
-                        .DeriveVariable7.StartsWith("USER") Or _
-                        .DeriveVariable8.StartsWith("USER") Or _
-                        .DeriveVariable9.StartsWith("USER") Or _
-                        .DeriveVariable10.StartsWith("USER") Or _
-                        .DeriveVariable11.StartsWith("USER") Or _
-                        .DeriveVariable12.StartsWith("USER") Or _
-                        .DeriveVariable13.StartsWith("USER") Or _
-                        .DeriveVariable14.StartsWith("USER") Or _
-                        .DeriveVariable15.StartsWith("USER") Or _
-                        .DeriveVariable16.StartsWith("USER") Or _
-                        .DeriveVariable17.StartsWith("USER") Or _
-                        .DeriveVariable18.StartsWith("USER") Or _
-                        .DeriveVariable19.StartsWith("USER") Or _
-                        .DeriveVariable20.StartsWith("USER") Then
+                    If StartsWithUser(.DeriveVariable1) Or _
+                        StartsWithUser(.DeriveVariable2) Or _
+                        StartsWithUser(.DeriveVariable3) Or _
+                        StartsWithUser(.DeriveVariable4) Or _
+                        StartsWithUser(.DeriveVariable5) Or _
+                        StartsWithUser(.DeriveVariable6) Or _
+                        StartsWithUser(.DeriveVariable7) Or _
+                        StartsWithUser(.DeriveVariable8) Or _
+                        StartsWithUser(.DeriveVariable9) Or _
+                        StartsWithUser(.DeriveVariable10) Or _
+                        StartsWithUser(.DeriveVariable11) Or _
+                        StartsWithUser(.DeriveVariable12) Or _
+                        StartsWithUser(.DeriveVariable13) Or _
+                        StartsWithUser(.DeriveVariable14) Or _
+                        StartsWithUser(.DeriveVariable15) Or _
+                        StartsWithUser(.DeriveVariable16) Or _
+                        StartsWithUser(.DeriveVariable17) Or _
+                        StartsWithUser(.DeriveVariable18) Or _
+                        StartsWithUser(.DeriveVariable19) Or _
+                        StartsWithUser(.DeriveVariable20) Then
                         Return True
                     Else
                         Return False
@@ -1443,6 +1449,10 @@ Public Class ALSoftwarePackage
 
         End Get
     End Property
+
+    Private Function StartsWithUser(ByVal Value As String) As Boolean
+        Return Value IsNot Nothing AndAlso Value.StartsWith("USER")
+    End Function
 
     Public ReadOnly Property ExcludedReports() As ArrayList
         Get
