@@ -1438,7 +1438,7 @@ Friend Class CReport
             With oContainerProxy
                 .MoveFirst()
                 Do While Not .EOF
-                    oContainer = MyContainer
+                    oContainer = GetContainerByID(CInt(.raw_data("entity_id")))
                     Select Case oContainer.raw_data("is_join")
                         Case CContainer.eContainerTypes.eJoin
                             strSQLFrom = strSQLFrom & oContainer.CastMe.SourceExpr & ", "
@@ -1527,6 +1527,24 @@ Friend Class CReport
     End Function
 
 
+    Private Function GetContainerByID(ByVal iContainerID As Integer) As IBrowsable
+
+        Dim arrConID(0) As Integer
+        Dim oContainer As CContainer
+        Dim oBrowsable As IBrowsable
+
+        arrConID(0) = iContainerID
+
+        oContainer = New CContainer(ConnectionString)
+        oBrowsable = oContainer
+
+        oBrowsable.Refresh()
+        oContainer.IsInFilter("ID", arrConID)
+
+        Return oBrowsable
+
+    End Function
+
     Private Function SQLFromFile() As String
 
         Dim oFS As System.IO.FileStream
@@ -1573,7 +1591,7 @@ Friend Class CReport
 
             'Form the array of Operator IDs that will be used as argument operators for the SP
             dblParamOrderingCtr = LBound(ParamVals, 2)
-            For i = 0 To dvData.Count - 1
+            For i = 0 To DV.Count - 1
 
                 If DV.Item(i).Item("report_entity_type_id") = enumRptEntityGroups.eParameter _
                     Or DV.Item(i).Item("report_entity_type_id") = enumRptEntityGroups.eAggParameter _
@@ -1586,7 +1604,7 @@ Friend Class CReport
                         'we are passing params against the load tool and the original operator
                         'for pass-through params is discarded in favour of 'BETWEEN' which is used by all parameters
 
-                        SubstituteSysVars(GetSQLExpression(dvData.Item(i).Row), False, False, False, vSYSVars, ParamVals(2, dblParamOrderingCtr - 1))
+                        SubstituteSysVars(GetSQLExpression(DV.Item(i).Row), False, False, False, vSYSVars, ParamVals(2, dblParamOrderingCtr - 1))
 
                     End If
 
