@@ -208,7 +208,9 @@ Public Class CRequest
 			End Try
 
 		Catch
+			strErrorDesc = Err.Description
 			LogEvent("Request GetRequestStatus: " & Err.Description, "Error")
+			Return False
 		End Try
 	End Function
 
@@ -367,9 +369,13 @@ Public Class CRequest
 		Try
 			daDataAdapter.Update(dsDataSet, Table)
 			dsDataSet.AcceptChanges()
+		Catch eX As DBConcurrencyException When eX.Row("Status", DataRowVersion.Original).Equals(eX.Row("Status")) AndAlso eX.Row("OutputFile", DataRowVersion.Original).Equals(eX.Row("OutputFile"))
+			' MariaDB counts no row for an update that changes no value; the row already holds it.
+			dsDataSet.AcceptChanges()
 		Catch
 			LogEvent("Request UpdateRequest: " & Err.Description, "Error")
 			dsDataSet.RejectChanges()
+			Throw
 		Finally
 			With daDataAdapter
 				.UpdateCommand.Connection.Close()
@@ -486,6 +492,8 @@ Public Class CRequest
 				temdvData = dsDataSet.Tables(Table)
 				dvData = temdvData.DefaultView
 			Catch eX As Exception
+				LogEvent("Request Refresh: " & eX.Message, "Error")
+				Throw
 			Finally
 				If .SelectCommand IsNot Nothing Then
 					If .SelectCommand.Connection IsNot Nothing Then .SelectCommand.Connection.Dispose()
