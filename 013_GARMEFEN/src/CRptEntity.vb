@@ -167,6 +167,7 @@ Friend Class CRptEntity
                 dvData = loData.DefaultView ' define the data view
             Catch loError
                 LogEvent("RptEntity_Refresh - " + loError.Message, "Error")
+                Throw
             Finally
                 ' Each refresh creates its own connection in GetLoadCommand, so it is disposed
                 ' here together with the command and the adapter.
@@ -238,9 +239,12 @@ Friend Class CRptEntity
                 loOpr.Refresh()
             End If
             'call seek
-            loOpr.SSeek(dvData.Item(miCurrRow).Item("operator_id"))
-            'return operator name
-            OperatorName = loOpr.Name
+            If loOpr.SSeek(MapNull(dvData.Item(miCurrRow).Item("operator_id"), 0)) Then
+                'return operator name
+                OperatorName = loOpr.Name
+            Else
+                OperatorName = ""
+            End If
         End Get
     End Property
     Public ReadOnly Property OperatorID() As Integer
@@ -370,12 +374,12 @@ Friend Class CRptEntity
             lsSQL = lsSQL & "WHERE report_entity_type_id = " & iBrowsable_Parent.ID & vbCrLf
         End If
 
-        ' Any nonzero ID counts as True. The AND clause continues the WHERE above, so a report ID
-        ' is only usable when the parent is a CRptEntityGrp.
+        ' Any nonzero ID counts as True. The report clause continues the WHERE above, or starts
+        ' one when the parent is not a CRptEntityGrp.
         If miReportID Then
             ' If this is a report, then we need to add the child report entities
             ' SELECT statement
-            lsSQL = lsSQL & "AND report_id=" & miReportID & vbCrLf
+            lsSQL = lsSQL & IIf(InStr(lsSQL, "WHERE") > 0, "AND", "WHERE") & " report_id=" & miReportID & vbCrLf
             ' there can be union reports, and each report that is a union is pulled in w/ a 
             ' seperate select.  Here are adding that statement
             lsSQL = lsSQL & "UNION ALL" & vbCrLf
@@ -387,7 +391,7 @@ Friend Class CRptEntity
             ' re2 are that sub-report's entities. Their entity_order is the union row's
             ' sequence_id, so sub-report entities follow the position of their union entry.
             lsSQL = lsSQL & "FROM report_entity re INNER JOIN report_entity re2 ON re.entity_id = re2.report_id" & vbCrLf
-            lsSQL = lsSQL & "WHERE re.report_entity_type_id=" & modMetaDataEnum.enumRptEntityGroups.eUnionChildReport & " and re.report_id = " & miReportID
+            lsSQL = lsSQL & "WHERE re.report_entity_type_id=" & modMetaDataEnum.enumRptEntityGroups.eUnionChildReport & " and re.report_id = " & miReportID & vbCrLf
             If Not iBrowsable_Parent Is Nothing AndAlso TypeOf (iBrowsable_Parent) Is CRptEntityGrp Then
                 lsSQL = lsSQL & " and re2.report_entity_type_id = " & iBrowsable_Parent.ID & vbCrLf
             End If
