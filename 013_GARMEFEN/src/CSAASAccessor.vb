@@ -19,10 +19,10 @@ Public Class CSAASAccessor
     Private mlngDefaultSystemtypeId As Long
 
 
-    Public Sub New()
+    Public Sub New(Optional ByVal ConnectionString As String = "")
         ' Table and key names are passed as strings and must match the database exactly as
         ' written.
-        MyBase.New("accesor", "id", "ID", New CSAASDB("").ConnectionString, True)
+        MyBase.New("accesor", "id", "ID", New CSAASDB(ConnectionString).ConnectionString, True)
     End Sub
 
     Public Property Name() As String

@@ -30,7 +30,7 @@ Public Class CSAASCustomerAccessor
 		Set(ByVal Value As Long)
 			' Only checks that the customer exists. The looked-up customer is not kept, so no
 			' property returns it.
-			Dim LookupObject As New CSAASCustomer("")
+			Dim LookupObject As New CSAASCustomer(ConnectionString)
 			If LookupObject.GetByID(Value) = True Then
 				mlngFkCustomerId = Value
 			Else
@@ -44,7 +44,7 @@ Public Class CSAASCustomerAccessor
 		End Get
 		Set(ByVal Value As Long)
             Dim oLookup As CSAASAccessor
-			oLookup = New CSAASAccessor
+			oLookup = New CSAASAccessor(ConnectionString)
 			If oLookup.GetByID(Value) = True Then
 				mlngFkAccesorId = Value
 				mobjAccessor = oLookup
