@@ -80,6 +80,7 @@ Imports FENVELIN
 
                 If mobjCurrency.GetByID(mlngFKCurrencyID) = False Then
 
+                    mobjCurrency = Nothing
                     Throw New Exception("Invalid currency id : " & mlngFKCurrencyID)
 
                 End If
@@ -214,7 +215,7 @@ Imports FENVELIN
     End Sub
 
     Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
-        MasterRelation = masterRelation
+        Me.MasterRelation = masterRelation
         ' Tells the base which column and property link this price to its master product, as
         ' AddChild on CSAASProduct relies on.
         ForeignKey = "fk_product_id"
