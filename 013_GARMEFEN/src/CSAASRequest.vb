@@ -85,7 +85,7 @@ Public Class CSAASRequest
             Dim hasTabChars As Boolean = False
             ' Go through each of the line entries that have been stored away in the database
 
-            arrMainStatuses = ExecutionStatus.Split("|")
+            arrMainStatuses = If(ExecutionStatus, "").Split("|")
 
             hasTabChars = (InStr(ExecutionStatus, vbTab) > 0)
             For itrMainStatus As Integer = arrMainStatuses.GetLowerBound(0) To arrMainStatuses.GetUpperBound(0)
@@ -96,7 +96,7 @@ Public Class CSAASRequest
                     ' Split each of those entries by a Tab, as all components are tab serparated and the response section is bracketed
                     arrLineStatuses = arrMainStatuses(itrMainStatus).Split(vbTab)
                     ' Check if we have the correct number of fields.  If not the ignore the line.
-                    If arrLineStatuses.GetUpperBound(0) >= 1 Then
+                    If arrLineStatuses.GetUpperBound(0) >= 2 Then
                         ' Go throguh each of the fields
                         ' If the line is equivalent to a  repoprter response bracket then evaluate its value which is the 
                         ' Part in brackets and get the responses
