@@ -118,10 +118,11 @@ Public Class CSAASSale
     Public ReadOnly Property Currency() As CSAASCurrencyMaster
         Get
             If mobjCurrency Is Nothing Then
-                mobjCurrency = New CSAASCurrencyMaster
-                If Not mobjCurrency.GetByID(mlngFKCurrencyID) Then
+                Dim loCurrency As New CSAASCurrencyMaster
+                If Not loCurrency.GetByID(mlngFKCurrencyID) Then
                     Throw New Exception("Invalid currency id : " & mlngFKCurrencyID)
                 End If
+                mobjCurrency = loCurrency
             End If
             Return mobjCurrency
         End Get
