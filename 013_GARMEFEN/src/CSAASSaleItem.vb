@@ -207,7 +207,7 @@ Public Class CSAASSaleItem
     End Function
 
     Protected Overrides Sub SetForeignObjectExposers()
-        AddForeignObjectExposer("FkProductId", "Product", GUIEditMethodEnum.eEditDialog, New CSAASAddresstype)
+        AddForeignObjectExposer("FkProductId", "Product", GUIEditMethodEnum.eEditDialog, New CSAASProduct)
     End Sub
 
     Protected Overrides Sub SetChildObjectExposers()
