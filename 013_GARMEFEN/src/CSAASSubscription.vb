@@ -128,10 +128,10 @@ Public Class CSAASSubscription
             ' reload the report.
             Static ReportgetDone As Boolean
             If Not ReportgetDone Then
-                ReportgetDone = True
                 Dim objRep = New CSAASReport("")
                 If objRep.GetByID(mlngReportID) Then
                     mobjReport = objRep
+                    ReportgetDone = True
                 Else
                     Throw New Exception("Invalid report id : " & FKReportID)
                 End If
