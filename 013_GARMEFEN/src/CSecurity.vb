@@ -24,6 +24,7 @@ Public Class CSecurity
         mlngLoginID = 0
 
         oCmd.Connection.Open()
+        Try
         odRead = oCmd.ExecuteReader
         intCount = 0
         Dim bPasswordMatch As Boolean
@@ -47,11 +48,13 @@ Public Class CSecurity
 
 
         CheckUserExists = bPasswordMatch
-        odRead.Close()
+        Finally
+        If odRead IsNot Nothing Then odRead.Close()
         odRead = Nothing
         oCmd.Connection.Close()
         oCmd.Dispose()
         oCmd = Nothing
+        End Try
     End Function
 
     Public Function CheckSecurityOn() As Boolean
@@ -60,6 +63,7 @@ Public Class CSecurity
 
         oCmd = New OdbcCommand("Select security_on from master", New OdbcConnection(GConfig.SVDConnectionString))
         oCmd.Connection.Open()
+        Try
         intCount = oCmd.ExecuteScalar
 
 
@@ -68,10 +72,11 @@ Public Class CSecurity
         Else
             CheckSecurityOn = True
         End If
-
+        Finally
         oCmd.Connection.Close()
         oCmd.Dispose()
         oCmd = Nothing
+        End Try
     End Function
 
     Public Sub New(ByVal ConnectionString As String)
