@@ -143,6 +143,7 @@ Public Class FenveLinAccessDriverChecker
             End If
 
         Next i
+        reg.Close()
 
     End Function
 
@@ -160,6 +161,7 @@ Public Class FenveLinAccessDriverChecker
             sProviderList += oOleDbDataReader.GetValue(oOleDbDataReader.GetOrdinal("SOURCES_NAME")).ToString.ToUpper()
             sProviderList += "||"
         End While
+        oOleDbDataReader.Close()
 
         GetOLEDBProviderList = sProviderList.Split("|"c)
 
