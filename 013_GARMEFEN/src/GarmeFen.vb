@@ -147,6 +147,9 @@ Imports FENVELIN
           Case "@WORKSTATION@"
             'Virtual function to pass in the name of the workstation running the instance.
             Value = System.Environment.MachineName
+          Case Else
+            ' Tokens with no value here are left in place.
+            Value = arrVarIndex(i)
         End Select
       End If
       tmpCode = Replace(tmpCode, arrVarIndex(i), Value)
