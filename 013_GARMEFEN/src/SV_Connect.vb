@@ -814,14 +814,14 @@ Public Class CSAASConnectionCustomErrors
 	End Sub
 
 	Protected Overrides Sub SetFieldPropertyMappings()
-	End Sub
-
-	Protected Overrides Sub SetForeignObjectExposers()
 		AddFieldPropertyMap("fk_connection_info_id", "FKConnectionInfoID", SQLFormatEnum.SQLNumber)
 		AddFieldPropertyMap("ado_err_num", "ADOErrNumber", SQLFormatEnum.SQLNumber)
 		AddFieldPropertyMap("native_err_num", "NativeErrNumber", SQLFormatEnum.SQLNumber)
 		AddFieldPropertyMap("sqlstate_code", "SQLStateCode", SQLFormatEnum.SQLString)
 		AddFieldPropertyMap("custom_description", "CustomDescription", SQLFormatEnum.SQLString)
+	End Sub
+
+	Protected Overrides Sub SetForeignObjectExposers()
 	End Sub
 
 	Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
