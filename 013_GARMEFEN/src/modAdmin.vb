@@ -210,23 +210,23 @@ Module modAdmin
 			Case OleDbType.Currency
 				Value = CDec(Value)
 			Case OleDbType.Date
-				' The stripped prefix is put back in front of the formatted value, so the result
-				' carries the same marker the mask had.
-				Value = CStr(IIf(bDateShort, "{d", "") & IIf(bDateFull, "{ts", "") & IIf(bTimeOnly, "{t", "") & System.Enum.Format(Type.GetType("datetime"), CDate(Value), sFormat))
+				' Only checked: the comparator keeps the form it was written in, as VB's Format takes
+				' .NET patterns and would spoil an empty or an ODBC {d '...'} mask.
+				Cast = CDate(Value)
 
 			Case OleDbType.DBDate 'smalldatetime ?
-				Value = CStr(IIf(bDateShort, "{d", "") & IIf(bDateFull, "{ts", "") & IIf(bTimeOnly, "{t", "") & System.Enum.Format(Type.GetType("datetime"), CDate(Value), sFormat))
+				Cast = CDate(Value)
 			Case OleDbType.DBTime 'smalldatetime (SQL)
-				Value = CStr(IIf(bDateShort, "{d", "") & IIf(bDateFull, "{ts", "") & IIf(bTimeOnly, "{t", "") & System.Enum.Format(Type.GetType("datetime"), CDate(Value), sFormat))
+				Cast = CDate(Value)
 			Case OleDbType.DBTimeStamp 'Timestamp (SQL)
-				Value = CStr(IIf(bDateShort, "{d", "") & IIf(bDateFull, "{ts", "") & IIf(bTimeOnly, "{t", "") & System.Enum.Format(Type.GetType("datetime"), CDate(Value), sFormat))
+				Cast = CDate(Value)
 			Case OleDbType.Decimal
 				Value = CDec(Value)
 			Case OleDbType.Double
 				Value = CDbl(Value)
 			Case OleDbType.Empty
 			Case OleDbType.Error
-				Value = IsError(Value)
+				Value = IsError(VNULL)
 				' Error 5 is raised whenever IsError is False, which makes the check fail for this
 				' type.
 				If Value = False Then Err.Raise(5)
@@ -287,8 +287,8 @@ Module modAdmin
 		End If
 	End Function
 	''' <summary>
-	''' A creation failure is swallowed, so the caller gets Nothing instead of an error and must
-	''' test for it.
+	''' Unless RaiseErrorIfCant is set, a creation failure is swallowed, so the caller gets Nothing
+	''' instead of an error and must test for it.
 	''' </summary>
 	Public Function TryGetObject(ByVal CLASSID As String, ByVal RaiseErrorIfCant As Boolean) As Object
 		'Tries to get an object, if cannot then returns nothing
@@ -296,11 +296,14 @@ Module modAdmin
 		'So we purposefully want to catch this error
 		Dim Obj As Object
 		Dim Desc As String
+		Dim lNum As Integer
 		On Error Resume Next
 		Obj = CreateObject(CLASSID)
 		If Err.Number Then
 			Desc = Err.Description
+			lNum = Err.Number
 			On Error GoTo 0
+			If RaiseErrorIfCant Then Err.Raise(lNum, "TryGetObject", Desc)
 		End If
 		TryGetObject = Obj
 	End Function
