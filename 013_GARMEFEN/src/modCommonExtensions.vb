@@ -178,7 +178,7 @@ Module modCommonExtensions
             'loop the rows
             For DestRowPos = LBound(Data, 1) To UBound(Data, 1)
                 'column filter
-                If SpecificColumn = -1 Or SpecificColumn = DestRowPos Then
+                If SpecificColumn = -1 Or SpecificColumn = DestColPos Then
                     'increase array size by 1
                     If IsArray(NewData) Then
                         ' Each kept element grows the array by one with a full copy, so the time
