@@ -372,8 +372,11 @@ Module modFeatureSupport
         With daAny
             .SelectCommand = cmdAny
             .SelectCommand.Connection.Open()
-            GetDataValue = .SelectCommand.ExecuteScalar
-            .SelectCommand.Connection.Close()
+            Try
+                GetDataValue = .SelectCommand.ExecuteScalar
+            Finally
+                .SelectCommand.Connection.Close()
+            End Try
         End With
     End Function
 End Module
