@@ -26,21 +26,27 @@ PROC_ERR:
         End If
         ' Write a log
         EventLogger.Source = "Evdavia Web Application"
-        System.Diagnostics.EventLog.WriteEntry("Evdavia Web Application Log", "Unable to log to " & strLogFilename & " due to the following error: " & Err.Description & vbCrLf & "Attempted to the log the following: " & strLogMessage, System.Diagnostics.EventLogEntryType.Error)
+        EventLogger.WriteEntry("Unable to log to " & strLogFilename & " due to the following error: " & Err.Description & vbCrLf & "Attempted to the log the following: " & strLogMessage, System.Diagnostics.EventLogEntryType.Error)
         GoTo PROC_EXIT
     End Sub
 
     ''' <summary>
-    ''' Writes one entry block and flushes it before the caller closes the stream.
+    ''' Writes one entry block and flushes it before the caller closes the stream. If writing
+    ''' fails, the stream is closed here before the error is passed on.
     ''' </summary>
     Private Sub LogError(ByVal logMessage As String, ByVal strType As String, ByVal w As System.IO.TextWriter)
-        w.Write(vbCrLf & strType & ": ")
-        w.WriteLine(strType)
-        w.WriteLine("{0} {1}", DateTime.Now.ToLongTimeString(), DateTime.Now.ToLongDateString())
-        w.WriteLine("  :")
-        w.WriteLine("  :{0}", logMessage)
-        w.WriteLine("-------------------------------")
-        w.Flush()
+        Try
+            w.Write(vbCrLf & strType & ": ")
+            w.WriteLine(strType)
+            w.WriteLine("{0} {1}", DateTime.Now.ToLongTimeString(), DateTime.Now.ToLongDateString())
+            w.WriteLine("  :")
+            w.WriteLine("  :{0}", logMessage)
+            w.WriteLine("-------------------------------")
+            w.Flush()
+        Catch
+            w.Close()
+            Throw
+        End Try
     End Sub
 
 End Module
