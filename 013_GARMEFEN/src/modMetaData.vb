@@ -147,7 +147,7 @@ Public Module modMetaData
 
         ' A single id is wrapped in a one-element array so the loop below handles both forms.
         If Not IsArray(arrReportIDs) Then
-            Dim arrTemp(0) As Integer
+            Dim arrTemp(0) As Object
             arrTemp(0) = arrReportIDs
             arrReportIDs = arrTemp
         End If
