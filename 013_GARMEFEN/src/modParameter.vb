@@ -16,18 +16,18 @@ Friend Module modParameter
                 GSysVars = TryGetObject("PLPLUGD.CSystemVariable", False)
             End If
 
-            GSysVars.SysVarINIFile = GAPP.ININame
-
-            If ContainerVarList IsNot Nothing Then
-                GSysVars.ContainerVars = ContainerVarList
-            End If
-
-            ' Caches the forced value for Data before the branch below reads from GSysVars.
-            If ForceCacheVarValue IsNot Nothing Then
-                GSysVars.CacheSysVar(Data, ForceCacheVarValue)
-            End If
-
             If GSysVars IsNot Nothing Then
+                GSysVars.SysVarINIFile = GAPP.ININame
+
+                If ContainerVarList IsNot Nothing Then
+                    GSysVars.ContainerVars = ContainerVarList
+                End If
+
+                ' Caches the forced value for Data before the branch below reads from GSysVars.
+                If ForceCacheVarValue IsNot Nothing Then
+                    GSysVars.CacheSysVar(Data, ForceCacheVarValue)
+                End If
+
                 ' Checked in the order GetList, GetListString, UserSelect. Value(Data) runs only
                 ' when none of them is set.
                 If GetList Then
@@ -39,6 +39,8 @@ Friend Module modParameter
                 Else
                     SubstituteSysVars = GSysVars.Value(Data)
                 End If
+            Else
+                SubstituteSysVars = Data
             End If
         Else
             SubstituteSysVars = Data
