@@ -115,6 +115,7 @@ Public Class ucJalteVik
     Private Sub tvwObjects_NodeMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvwObjects.NodeMouseClick
         Try
 
+            tvwObjects.SelectedNode = e.Node
             HandleNodeClick(e.Node)
         Catch ex As Exception
             HandleError(ex)
@@ -215,6 +216,9 @@ Public Class ucJalteVik
                 If gblnLoaded Then
                     'dont allow last entry of removal
                     If CountCheckedItems(lstObjectScope) = 0 Then
+                        mblnByPassCheckEvent = True
+                        lvix.Checked = True
+                        mblnByPassCheckEvent = False
                         Throw New exNoneAssigned
                     End If
                     tenAccess.UnassignObjectFromTenant(tenId, CLng(SelectedObjectId), SelectedObjectTypeId)
