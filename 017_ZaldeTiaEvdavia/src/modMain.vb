@@ -116,9 +116,14 @@ Module modMain
             End If
 
         Catch ex As Exception
-            ' Any failure is reported in a message box, even when running silent, and the program
-            ' then ends without setting an exit code.
-            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ZaldeTia")
+            ' Any failure is reported in a message box, or on standard error when running silent,
+            ' and the program then ends with a non-zero exit code.
+            If RunSilent Then
+                Console.Error.WriteLine(ex.Message)
+            Else
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "ZaldeTia")
+            End If
+            Environment.ExitCode = 1
         End Try
     End Sub
 
