@@ -59,6 +59,7 @@ Public Class ALDateDimensionModeller
 
         mobjBuilderForm.ConnectionString = ConnectionString
         mobjBuilderForm.ShowDialog()
+        mobjBuilderForm.Dispose()
 
 
     End Sub
