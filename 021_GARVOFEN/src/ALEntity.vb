@@ -97,6 +97,7 @@ Public Class ALEntity
 				Return mobjObject.Children
 			Else
 				If mcolChildren Is Nothing Then
+					If mobjWorkerBase Is Nothing Then mobjWorkerBase = New ALEntityBase(mstrConn, mstrClsID, mobjUniqueID)
 					'Let us set the parent if we have one...
 					If Not Parent Is Nothing Then
 						' The parent is rebuilt as a worker from its ClsID and identifier so the
@@ -112,6 +113,7 @@ Public Class ALEntity
 								objNewNode = New ALEntity
 								With objNewNode
 									.Parent = Me  'My Parent - ME!!!
+									.ConnectionString = mstrConn
 									.Name = objChildren.Name
 									' Name is assigned first, so this setter does not replace it
 									' with the identifier text.
