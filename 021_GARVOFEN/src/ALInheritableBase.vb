@@ -95,7 +95,9 @@ Public Class ALInheritableBase
 					' "C:\Mods\Sales.dll" with class Order gives "C:\Mods\Sales.Order", which
 					' ALEntity splits back into dll and class name, provided the folders contain
 					' no dot.
-					Return .Assembly.Location.Replace(".dll", "") & "." & .Name
+					Dim strLocation As String = .Assembly.Location
+					If strLocation.EndsWith(".dll", System.StringComparison.OrdinalIgnoreCase) Then strLocation = strLocation.Substring(0, strLocation.Length - 4)
+					Return strLocation & "." & .Name
 				End With
 			End If
 		End Get
