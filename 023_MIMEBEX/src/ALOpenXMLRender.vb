@@ -10,6 +10,7 @@ Public Class ALOpenXMLRender
        
         Dim xlMainDoc As DocumentFormat.OpenXml.Packaging.SpreadsheetDocument = _
             DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(xlWorkbookFileName, True)
+        Try
 
         'Add our own date format to the styles
         Dim stylesDoc As XmlDocument = New XmlDocument
@@ -103,7 +104,7 @@ Public Class ALOpenXMLRender
                     Select bakCol
 
                 For Each rngColName In bakColNames
-                    CType(rngColName, XmlElement).InnerText = sheetName + "!" _
+                    CType(rngColName, XmlElement).InnerText = If(sheetName Like "*[!A-Za-z0-9_]*" OrElse sheetName Like "#*", "'" + sheetName.Replace("'", "''") + "'", sheetName) + "!" _
                         + "A1:" + GetColumnNameFromInt(colcnt) & curRowNum
                 Next
 
@@ -112,7 +113,9 @@ Public Class ALOpenXMLRender
             End If
         End If
 
-        xlMainDoc.Close()
+        Finally
+            xlMainDoc.Close()
+        End Try
 
     End Function
 
@@ -154,6 +157,7 @@ Public Class ALOpenXMLRender
                                       ByVal requestParameterString As String) As Object
         Dim xlMainDoc As DocumentFormat.OpenXml.Packaging.SpreadsheetDocument = _
             DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(xlWorkBookFileName, True)
+        Try
 
         Dim wsc As Collection = GetWorksheetXMLDoc(xlMainDoc, paramSheetName)
         Dim wsXMLDoc As XmlDocument = wsc(1)
@@ -195,7 +199,7 @@ Public Class ALOpenXMLRender
                                <%= GetCorrectXLColumnElement("Parameter " & paramNum, 2, rowNum) %>
                                <%= GetCorrectXLColumnElement(x.Name, 3, rowNum) %>
                                <%= GetCorrectXLColumnElement(x.Value, 4, rowNum) %>
-                           </row> %> _
+                           </row> %>
                       </sheetData>
 
         Dim finalDoc As String = workSheetBodyLevelInfo.ToString()
@@ -204,7 +208,9 @@ Public Class ALOpenXMLRender
         Dim sheetDataNode As XmlNode = wsXMLDoc.GetElementsByTagName("sheetData")(0)
         sheetDataNode.InnerXml = finalDoc
         wsXMLDoc.Save(xlMainDoc.WorkbookPart.GetPartById(sheetRelId).GetStream(System.IO.FileMode.Create))
-        xlMainDoc.Close()
+        Finally
+            xlMainDoc.Close()
+        End Try
 
     End Function
 
@@ -249,17 +255,27 @@ Public Class ALOpenXMLRender
                        </c>
             Else 'Handle formula string
                 Return <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> s="0">
-                           <f><%= val.ToString() %></f>
+                           <f><%= val.ToString().Substring(1) %></f>
                        </c>
             End If
         ElseIf Type.GetTypeCode(val.GetType()) = TypeCode.DateTime Then
-            val = CDate(val).ToOADate().ToString()
+            val = CDate(val).ToOADate().ToString(System.Globalization.CultureInfo.InvariantCulture)
             Return <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> s=<%= mlngDatenumFmtId %>>
                        <v><%= val %></v>
                    </c>
+        ElseIf Type.GetTypeCode(val.GetType()) = TypeCode.Boolean Then
+            Return <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> t="b">
+                       <v><%= If(CBool(val), "1", "0") %></v>
+                   </c>
+        ElseIf Type.GetTypeCode(val.GetType()) = TypeCode.Object Then
+            Return <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> t="inlineStr">
+                       <is>
+                           <t><%= val.ToString() %></t>
+                       </is>
+                   </c>
         Else
             Return <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %>>
-                       <v><%= val.ToString() %></v>
+                       <v><%= Convert.ToString(val, System.Globalization.CultureInfo.InvariantCulture) %></v>
                    </c>
         End If
 
@@ -278,7 +294,7 @@ Public Class ALOpenXMLRender
                        </c>
             Else 'Handle formula string
                 Return <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> s="0">
-                           <f><%= val.ToString() %></f>
+                           <f><%= val.ToString().Substring(1) %></f>
                        </c>
             End If
         ElseIf Type.GetTypeCode(val.GetType()) = TypeCode.DateTime Then
