@@ -13,7 +13,9 @@ Public Class BuiltinDocumentProperties
 #Region "Constructor, Init etc"
     Friend Sub New(ByVal OXMLDoc As SpreadsheetDocument)
         Me.mobjOXMLDoc = OXMLDoc
-        mxdocCore = XDocument.Load(New System.IO.StreamReader(mobjOXMLDoc.CoreFilePropertiesPart.GetStream))
+        Using reader As New System.IO.StreamReader(mobjOXMLDoc.CoreFilePropertiesPart.GetStream)
+            mxdocCore = XDocument.Load(reader)
+        End Using
     End Sub
 
     Friend ReadOnly Property XDoc() As System.Xml.Linq.XDocument
@@ -61,11 +63,11 @@ Public Class BuiltinDocumentProperties
     ''' </summary>
     Private Sub mobjDocCurrProp_ValueGet(ByVal elementTagName As String) Handles mobjDocCurrProp.ValueGet
         ' The prefix is dropped and elements are matched by local name only, so "dc:title" matches
-        ' any element named title, whatever its namespace. The first match wins, and the element
-        ' must exist.
+        ' any element named title, whatever its namespace. The first match wins, and a missing
+        ' element reads as an empty string.
         Dim tagName As String = Mid(elementTagName, InStr(elementTagName, ":") + 1)
         Dim xc As XElement = (From x As XElement In XDoc.Descendants Where x.Name.LocalName = tagName).FirstOrDefault
-        mobjDocCurrProp.SetReadValue(xc.Value)
+        mobjDocCurrProp.SetReadValue(If(xc Is Nothing, String.Empty, xc.Value))
     End Sub
 
     ''' <summary>
@@ -75,6 +77,10 @@ Public Class BuiltinDocumentProperties
         ' This searches below the root, so the root element itself is never matched.
         Dim tagName As String = Mid(elementTagName, InStr(elementTagName, ":") + 1)
         Dim xc As XElement = (From x As XElement In XDoc.Root.Descendants Where x.Name.LocalName = tagName).FirstOrDefault
+        If xc Is Nothing Then
+            xc = New XElement(XDoc.Root.GetNamespaceOfPrefix(Left(elementTagName, InStr(elementTagName, ":") - 1)) + tagName)
+            XDoc.Root.Add(xc)
+        End If
         xc.Value = value
         ' Writing back what the element now holds keeps the cached value the same as the XML.
         mobjDocCurrProp.SetReadValue(xc.Value)
@@ -90,7 +96,9 @@ Public Class BuiltinDocumentProperties
 
         ' FileMode.Create replaces the whole part, so the document in memory must hold every
         ' property.
-        XDoc.Save(New System.IO.StreamWriter(mobjOXMLDoc.CoreFilePropertiesPart.GetStream(System.IO.FileMode.Create, System.IO.FileAccess.Write)))
+        Using writer As New System.IO.StreamWriter(mobjOXMLDoc.CoreFilePropertiesPart.GetStream(System.IO.FileMode.Create, System.IO.FileAccess.Write))
+            XDoc.Save(writer)
+        End Using
         ' Mono's package writes its own copy of the core properties over this part when it closes, so
         ' the package's properties take the same values.
         mobjOXMLDoc.PackageProperties.Title = CoreValue("title")
