@@ -10,7 +10,9 @@ Partial Public Class Workbook
 
         '-- Load workbook part 
         wbDoc = New XmlDocument()
-        wbDoc.Load(Me.OXMLDocument.WorkbookPart.GetStream())
+        Using wbStream As System.IO.Stream = Me.OXMLDocument.WorkbookPart.GetStream()
+            wbDoc.Load(wbStream)
+        End Using
 
         ' WBXDocument is a parsed copy. Edits to it reach the package only when written back.
         Me.WBXDocument = XDocument.Parse(wbDoc.OuterXml)
@@ -22,7 +24,9 @@ Partial Public Class Workbook
         If chartsPart IsNot Nothing Then
             If chartsPart.SharedStringTable IsNot Nothing Then
                 Dim ssDoc As New XmlDocument
-                ssDoc.Load(chartsPart.GetStream)
+                Using ssStream As System.IO.Stream = chartsPart.GetStream()
+                    ssDoc.Load(ssStream)
+                End Using
                 mssxDoc = XDocument.Parse(ssDoc.OuterXml)
             End If
         End If
