@@ -20,9 +20,12 @@ Partial Public Class Workbook
             ' FileMode.Create truncates the part, so shorter XML leaves none of the old bytes
             ' behind.
             sheetStream = sheetXPart.GetStream(IO.FileMode.Create)
-            sheetXDoc.Save(sheetStream)
-            sheetXPart.GetStream().Flush()
-            sheetStream.Close()
+            Try
+                sheetXDoc.Save(sheetStream)
+                sheetStream.Flush()
+            Finally
+                sheetStream.Close()
+            End Try
         Next
     End Sub
 
