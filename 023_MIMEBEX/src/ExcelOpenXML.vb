@@ -44,7 +44,7 @@ Public Class ExcelOpenXML
     ''' </summary>
     Public Sub CheckStorageLimit()
         Dim perm As IsolatedStorageFilePermission = New IsolatedStorageFilePermission(PermissionState.None)
-        perm.UserQuota *= 20
+        perm.UserQuota = 5L * 1024 * 1024 * 20
         ' Demand throws a SecurityException when the callers lack this permission.
         perm.Demand()
     End Sub
