@@ -32,7 +32,9 @@ Public Class Workbook
             If mxdocWB Is Nothing = True Then
                 ' Loaded once and kept; visibility changes live only in this XDocument until Save
                 ' writes it back to the part.
-                mxdocWB = Xml.Linq.XDocument.Load(New System.IO.StreamReader(OXMLDocument.WorkbookPart.GetStream()))
+                Using srWB As New System.IO.StreamReader(OXMLDocument.WorkbookPart.GetStream())
+                    mxdocWB = Xml.Linq.XDocument.Load(srWB)
+                End Using
             End If
             Return mxdocWB
         End Get
@@ -42,7 +44,9 @@ Public Class Workbook
     Friend ReadOnly Property SharedStringXDocument() As Xml.Linq.XDocument
         Get
             If mxdocSharedString Is Nothing = True Then
-                mxdocSharedString = Xml.Linq.XDocument.Load(New System.IO.StreamReader(OXMLDocument.WorkbookPart.SharedStringTablePart.GetStream()))
+                Using srSS As New System.IO.StreamReader(OXMLDocument.WorkbookPart.SharedStringTablePart.GetStream())
+                    mxdocSharedString = Xml.Linq.XDocument.Load(srSS)
+                End Using
             End If
             Return mxdocSharedString
         End Get
@@ -111,7 +115,9 @@ Public Class Workbook
         If mblnDateNumFmtSet = True Then Exit Sub
         'Load the styles XML so we can search for the correct number format
         Dim dxml As Xml.XmlDocument = New Xml.XmlDocument
-        dxml.Load(mxlDoc.WorkbookPart.WorkbookStylesPart.GetStream())
+        Using stmStylesIn As IO.Stream = mxlDoc.WorkbookPart.WorkbookStylesPart.GetStream()
+            dxml.Load(stmStylesIn)
+        End Using
         'Search the styles part of the workbook for a match to our custom number format
         'If we need to add the numFmt element
         Dim xelnumfmts As Xml.XmlNodeList
@@ -144,15 +150,34 @@ Public Class Workbook
             lngNumFmtIdDateFmt = dismtids.First()
             'Search style XF records for a numFmtId that matches our dateformat
             xelnumfmts = CType(dxml.GetElementsByTagName("cellXfs")(0), Xml.XmlElement).GetElementsByTagName("xf")
+            Dim blnXfFound As Boolean = False
             For i As Integer = 0 To xelnumfmts.Count - 1
                 ' The xf whose numFmtId matches is found by position; the value kept below is that
-                ' position in cellXfs, not the numFmtId. If no xf uses the format, the position
-                ' stays 0, the first xf.
+                ' position in cellXfs, not the numFmtId. If no xf uses the format, a new xf is
+                ' added for it.
                 If CDbl(xelnumfmts(i).Attributes("numFmtId").Value) = lngNumFmtIdDateFmt Then
                     shtNumFmtIdDateFmt = i
+                    blnXfFound = True
                     Exit For
                 End If
             Next
+            If blnXfFound = False Then
+                xelCellXfs = CType(dxml.GetElementsByTagName("cellXfs")(0), Xml.XmlElement)
+                Dim xnDateXf As Xml.XmlNode = xelnumfmts(0).Clone()
+                xnDateXf.Attributes("numFmtId").Value = lngNumFmtIdDateFmt
+                xnDateXf.Attributes("xfId").Value = 0
+                If xnDateXf.Attributes("applyNumberFormat") Is Nothing Then
+                    xnDateXf.Attributes.Append(dxml.CreateAttribute("applyNumberFormat"))
+                End If
+                xnDateXf.Attributes("applyNumberFormat").Value = "1"
+                xelCellXfs.AppendChild(xnDateXf)
+                shtNumFmtIdDateFmt = xelCellXfs.Attributes("count").Value
+                Dim xacXfCount As Xml.XmlAttribute = xelCellXfs.Attributes("count")
+                xacXfCount.Value = xacXfCount.Value + 1
+                Using stmStylesXf As IO.Stream = mxlDoc.WorkbookPart.WorkbookStylesPart.GetStream(IO.FileMode.Create)
+                    dxml.Save(stmStylesXf)
+                End Using
+            End If
 
             'Have acquired the numFmt that matches we don't need to go any further
             mlngDateNumFmtId = shtNumFmtIdDateFmt
@@ -213,7 +238,9 @@ Public Class Workbook
             xar.Value = xar.Value + 1
             mblnDateNumFmtSet = True
             ' FileMode.Create empties the styles part before the new XML is written.
-            dxml.Save(mxlDoc.WorkbookPart.WorkbookStylesPart.GetStream(IO.FileMode.Create))
+            Using stmStylesOut As IO.Stream = mxlDoc.WorkbookPart.WorkbookStylesPart.GetStream(IO.FileMode.Create)
+                dxml.Save(stmStylesOut)
+            End Using
         End If
         'we're done!
     End Sub
@@ -295,15 +322,21 @@ Public Class Workbook
         ' The package must be closed before the file can be copied.
         Close()
         ' File.Copy without overwrite throws if fileName already exists.
-        System.IO.File.Copy(mstrFileName, fileName)
-        'Notice that we are opening the original file again !!
-        InitialiseMe(mstrFileName)
+        Try
+            System.IO.File.Copy(mstrFileName, fileName)
+        Finally
+            'Notice that we are opening the original file again !!
+            InitialiseMe(mstrFileName)
+        End Try
     End Sub
     Public Sub SaveCopyAs(ByVal fileName As String)
         Save()
         Close()
-        System.IO.File.Copy(mstrFileName, fileName)
-        InitialiseMe(mstrFileName)
+        Try
+            System.IO.File.Copy(mstrFileName, fileName)
+        Finally
+            InitialiseMe(mstrFileName)
+        End Try
     End Sub
     Public Sub Save()
         'At the moment this is a horrendous hack to ensure that the XML gets written out (apart from shared strings)
@@ -322,7 +355,9 @@ Public Class Workbook
         Next
         Me.BuiltinDocumentProperties.Save()
         'Note we don't need to actually save the shared string document strangely enough since it is held in SDK memory
-        WBXDocument.Save(New System.IO.StreamWriter(OXMLDocument.WorkbookPart.GetStream(IO.FileMode.Create, IO.FileAccess.Write)))
+        Using swWB As New System.IO.StreamWriter(OXMLDocument.WorkbookPart.GetStream(IO.FileMode.Create, IO.FileAccess.Write))
+            WBXDocument.Save(swWB)
+        End Using
 
 
 
