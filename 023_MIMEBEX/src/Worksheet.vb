@@ -99,7 +99,9 @@ Public Class Worksheet
     Friend ReadOnly Property SheetXDoc() As XDocument
         Get
             If mxdocSheet Is Nothing Then
-                mxdocSheet = XDocument.Load(New StreamReader(mobjWB.OXMLDocument.WorkbookPart.GetPartById(mstrSheetRelID).GetStream))
+                Using sheetReader As New StreamReader(mobjWB.OXMLDocument.WorkbookPart.GetPartById(mstrSheetRelID).GetStream)
+                    mxdocSheet = XDocument.Load(sheetReader)
+                End Using
             End If
             Return mxdocSheet
         End Get
@@ -192,7 +194,7 @@ Public Class Worksheet
         iPos = InStr(nameValue, "!")
         strName = Mid(nameValue, iPos + 1)
 
-        SetNamedRange(mobjWB, strName, "'" & Me.Name & "'!" & rng.Address, Me.Name, False, False)
+        SetNamedRange(mobjWB, strName, "'" & Me.Name.Replace("'", "''") & "'!" & rng.Address, Me.Name, False, False)
 
     End Sub
 
@@ -222,7 +224,7 @@ Public Class Worksheet
                 End If
             ElseIf correctNode.node.@s IsNot Nothing Then
                 If correctNode.node.@s.ToString = mobjWB.DateNumFmtId Then
-                    result = Date.FromOADate(result)
+                    result = Date.FromOADate(Double.Parse(CStr(result), Globalization.CultureInfo.InvariantCulture))
                 End If
             End If
         End If
@@ -271,22 +273,25 @@ Public Class Worksheet
                     Return xResElem
                 Else
                     '==== like '=...', treat val as formula in Excel
-                    Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> s="0"><f><%= val.ToString %></f></c>
+                    Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> s="0"><f><%= val.ToString.Substring(1) %></f></c>
                     Return xResElem
                 End If
             Case TypeCode.Boolean
                 Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> t="b"><v><%= IIf(val, 1, 0) %></v></c>
+                Return xResElem
+            Case TypeCode.Object
+                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> t="inlineStr"><is><t><%= val.ToString %></t></is></c>
                 Return xResElem
             Case TypeCode.DateTime
                 Dim datevalue As Date
                 Dim doubleval As Double
                 datevalue = CType(val, Date)
                 doubleval = datevalue.ToOADate
-                val = doubleval.ToString
+                val = doubleval.ToString(Globalization.CultureInfo.InvariantCulture)
                 Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %> s=<%= mobjWB.DateNumFmtId %>><v><%= val %></v></c>
                 Return xResElem
             Case Else
-                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %>><v><%= val.ToString %></v></c>
+                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex) & rowNum %>><v><%= Convert.ToString(val, Globalization.CultureInfo.InvariantCulture) %></v></c>
                 Return xResElem
         End Select
 
@@ -438,7 +443,7 @@ Public Class Worksheet
                     Return xResElem
                 Else
                     '==== like '=...', treat val as formula in Excel
-                    Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> s="0"><f><%= val.ToString %></f></c>
+                    Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> s="0"><f><%= val.ToString.Substring(1) %></f></c>
                     Return xResElem
                 End If
             Case TypeCode.DateTime
@@ -446,11 +451,17 @@ Public Class Worksheet
                 Dim doubleval As Double
                 datevalue = CType(val, Date)
                 doubleval = datevalue.ToOADate
-                val = doubleval.ToString
+                val = doubleval.ToString(Globalization.CultureInfo.InvariantCulture)
                 Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> s=<%= mobjWB.DateNumFmtId %>><v><%= val %></v></c>
                 Return xResElem
+            Case TypeCode.Boolean
+                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> t="b"><v><%= IIf(val, 1, 0) %></v></c>
+                Return xResElem
+            Case TypeCode.Object
+                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %> t="inlineStr"><is><t><%= val.ToString %></t></is></c>
+                Return xResElem
             Case Else
-                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %>><v><%= val.ToString %></v></c>
+                Dim xResElem As XElement = <c r=<%= GetColumnNameFromInt(colIndex + 1) & rowNum %>><v><%= Convert.ToString(val, Globalization.CultureInfo.InvariantCulture) %></v></c>
                 Return xResElem
         End Select
 
@@ -463,7 +474,9 @@ Public Class Worksheet
         For Each iElem As XElement In Me.SheetXDoc.Root.Descendants
             iElem.Attributes("xmlns").Remove()
         Next
-        Me.SheetXDoc.Save(New StreamWriter(mobjWB.OXMLDocument.WorkbookPart.GetPartById(mstrSheetRelID).GetStream(FileMode.Create, FileAccess.Write)))
+        Using sheetWriter As New StreamWriter(mobjWB.OXMLDocument.WorkbookPart.GetPartById(mstrSheetRelID).GetStream(FileMode.Create, FileAccess.Write))
+            Me.SheetXDoc.Save(sheetWriter)
+        End Using
 
     End Sub
 
