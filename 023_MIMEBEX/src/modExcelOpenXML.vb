@@ -45,7 +45,12 @@ Module modExcelOpenXML
             tmpNode = (From node In wb.WBXDocument...<workbook> _
                        Select node).FirstOrDefault
 
-            tmpNode.Add(definedNamesNodes)
+            Dim precedingNode As XElement = tmpNode.<sheets>.Concat(tmpNode.<functionGroups>).Concat(tmpNode.<externalReferences>).LastOrDefault
+            If precedingNode Is Nothing Then
+                tmpNode.Add(definedNamesNodes)
+            Else
+                precedingNode.AddAfterSelf(definedNamesNodes)
+            End If
         End If
 
         If sheet = "" Then
@@ -113,14 +118,18 @@ Module modExcelOpenXML
         nsManager.AddNamespace("d", worksheetSchema)
 
         wsDocument = New XmlDocument(nt)
-        wsDocument.Load(gMainWorkbook.OXMLDocument.WorkbookPart.GetPartById(sheetRelationshipId).GetStream())
+        Using sheetStream As System.IO.Stream = gMainWorkbook.OXMLDocument.WorkbookPart.GetPartById(sheetRelationshipId).GetStream()
+            wsDocument.Load(sheetStream)
+        End Using
         sheetRelId = sheetRelationshipId
 
         '-- Get Sheet Name
         Dim wbDoc As New XmlDocument
         ' Reads the workbook part stream, not WBXDocument, so unsaved edits to WBXDocument are not
         ' seen here.
-        wbDoc.Load(gMainWorkbook.OXMLDocument.WorkbookPart.GetStream)
+        Using wbStream As System.IO.Stream = gMainWorkbook.OXMLDocument.WorkbookPart.GetStream
+            wbDoc.Load(wbStream)
+        End Using
 
         Dim sheetsNodeList As XmlNodeList = wbDoc.GetElementsByTagName("sheet")
 
@@ -162,14 +171,16 @@ Module modExcelOpenXML
 
         ' Cleared first so callers can tell a failed lookup by an empty id.
         sheetRelID = ""
-        wbDoc.Load(gMainWorkbook.OXMLDocument.WorkbookPart.GetStream)
+        Using wbStream As System.IO.Stream = gMainWorkbook.OXMLDocument.WorkbookPart.GetStream
+            wbDoc.Load(wbStream)
+        End Using
 
         nt = New NameTable
         nsManager = New XmlNamespaceManager(nt)
         nsManager.AddNamespace("d", worksheetSchema)
 
         ' For example, ("name", "Data") gives //d:sheet[@name='Data'].
-        xPathSelector = String.Format("//d:sheet[@{0}='{1}']", searchByWhichSheetAttribute, searchAttributeValue)
+        xPathSelector = String.Format("//d:sheet[@{0}={1}]", searchByWhichSheetAttribute, ToXPathLiteral(searchAttributeValue))
 
         '-- Find sheet element having the sheetName
         sheetNode = wbDoc.SelectSingleNode(xPathSelector, nsManager)
@@ -181,13 +192,21 @@ Module modExcelOpenXML
 
                 ' Built on the same NameTable that the lookup namespace manager uses.
                 sheetDoc = New XmlDocument(nt)
-                sheetDoc.Load(gMainWorkbook.OXMLDocument.WorkbookPart.GetPartById(tmpStr).GetStream)
+                Using sheetStream As System.IO.Stream = gMainWorkbook.OXMLDocument.WorkbookPart.GetPartById(tmpStr).GetStream
+                    sheetDoc.Load(sheetStream)
+                End Using
 
                 sheetRelID = tmpStr
             End If
         End If
 
         Return sheetDoc
+    End Function
+
+    Private Function ToXPathLiteral(ByVal value As String) As String
+        If Not value.Contains("'") Then Return "'" & value & "'"
+        If Not value.Contains("""") Then Return """" & value & """"
+        Return "concat('" & value.Replace("'", "', ""'"", '") & "')"
     End Function
 
     Private Function _GetWorkSheetXDocument(ByVal searchByWhichSheetAttribute As String, _
