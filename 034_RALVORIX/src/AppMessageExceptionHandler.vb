@@ -88,7 +88,7 @@ Public Class AppMessageExceptionHandler
         ' The title and icon are fixed for every exception. The button pressed goes back to
         ' HandleException.
         Return MessageBox.Show(msg, "Evdavia.NET Application Error", _
-            MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+            MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Information)
     End Function
 
 End Class
