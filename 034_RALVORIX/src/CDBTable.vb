@@ -33,8 +33,12 @@ Public Class CDBTable
 
         sqlCon = CDB.GetConnection()
         sqlCon.Open()
-        sqlDatAdapt = New SqlDataAdapter("select * from " & msTblName, sqlCon)
-        sqlDatAdapt.FillSchema(tblSchema, SchemaType.Source)
+        Try
+            sqlDatAdapt = New SqlDataAdapter("select * from " & msTblName, sqlCon)
+            sqlDatAdapt.FillSchema(tblSchema, SchemaType.Source)
+        Finally
+            sqlCon.Close()
+        End Try
         Return tblSchema
     End Function
 
@@ -68,7 +72,7 @@ Public Class CDBTable
         sqlCon.Open()
         sqlCmd.Connection = sqlCon
         sqlCmd.CommandText = "select * from " & msTblName
-        sqlDtaRdr = sqlCmd.ExecuteReader
+        sqlDtaRdr = sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
         Return sqlDtaRdr
     End Function
 
