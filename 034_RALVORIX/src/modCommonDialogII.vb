@@ -30,7 +30,7 @@ Friend Module modCommonDialogII
 #Region "Fonctions PRIVEES"
     Private Declare Function SHBrowseForFolder Lib "shell32" (ByRef lpbi As BROWSEINFO) As IntPtr
     Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal pidl As IntPtr, ByVal pszPath As System.Text.StringBuilder) As Integer
-    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef pidl As Integer) As Integer
+    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef pidl As IntPtr) As Integer
     Private Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As IntPtr)
 #End Region
     Private Declare Function lstrcat Lib "kernel32" Alias "lstrcatA" (ByVal lpString1 As String, ByVal lpString2 As String) As Long
@@ -40,7 +40,7 @@ Friend Module modCommonDialogII
 #Region "Structure"
     Private Structure BROWSEINFO
         Public hwndOwner As IntPtr
-        Public pidlRoot As Integer
+        Public pidlRoot As IntPtr
         Public pszDisplayName As String
         Public lpszTitle As String
         Public ulFlags As Integer
@@ -103,6 +103,7 @@ Friend Module modCommonDialogII
             ' characters.
             BuffPath = New System.Text.StringBuilder(MAX_PATH)
             SHGetPathFromIDList(ListPtr, BuffPath)               'Retrieve the full folder path
+            CoTaskMemFree(New IntPtr(ListPtr))                   'Release the ITEMIDLIST returned by the dialog
 
             sPath = BuffPath.ToString                           'Extract a String from the null terminated string
 
@@ -121,7 +122,7 @@ Friend Module modCommonDialogII
         Dim bi As BROWSEINFO
         Dim sFindComputer As String
         Dim lPIDL As Long
-        Dim ListPtr As Integer
+        Dim ListPtr As IntPtr
         Dim isret As Integer
 
         ' The shell allocates the network-root pidl only when the call returns 0. That is why it
@@ -138,9 +139,11 @@ Friend Module modCommonDialogII
             bi.lpszTitle = sFindComputer
             bi.ulFlags = BIF_BROWSEFORCOMPUTER
 
-            If (SHBrowseForFolder(bi) <> 0) Then
+            Dim pidlSel As IntPtr = SHBrowseForFolder(bi)
+            If (pidlSel <> IntPtr.Zero) Then
                 sAns = bi.pszDisplayName
             End If
+            CoTaskMemFree(pidlSel)
             CoTaskMemFree(lPIDL)
         End If
 
@@ -233,10 +236,16 @@ Friend Module modCommonDialogII
                         GetFileName = Nothing
                     End If
 
-                ' In SAVE mode the dialog result is not read, so the function returns Nothing. Any
-                ' other Mode value shows no dialog and also returns Nothing.
+                ' In SAVE mode the chosen name is returned, or Nothing on Cancel. Any
+                ' other Mode value shows no dialog and returns Nothing.
                 Case "SAVE"
-                    cd.ShowDialog()
+                    cd.CheckFileExists = False
+                    If (cd.ShowDialog = DialogResult.OK) Then
+                        GetFileName = cd.FileName
+                        If (MapToUNC) Then GetFileName = PathToUNC(cd.FileName)
+                    Else
+                        GetFileName = Nothing
+                    End If
             End Select
         End With
 
