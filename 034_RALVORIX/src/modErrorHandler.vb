@@ -79,8 +79,6 @@ Module modErrorHandler
                     MsgBoxStyle.Information, "Access Denied")
                     AppEventErrorHandler = MsgBoxResult.Cancel
 
-                    MsgBox(strDescription, MsgBoxStyle.Exclamation, "Script Execution Error")
-
                     AppEventErrorHandler = MsgBoxResult.Cancel
 
                 ElseIf myAppError.IsSQLExecError(lngNumber) Then
