@@ -27,6 +27,7 @@ Public Class ucJoinableEntity
     ''' The array is kept by reference, so caller changes made before StartMe show in the list.
     ''' </summary>
     Public Sub New(ByVal strName As String, ByVal arrItemList() As String)
+        InitializeComponent()
         mstrName = strName
         marrItemList = arrItemList
     End Sub
@@ -93,6 +94,7 @@ Public Class ucJoinableEntity
 
         intPos = 0
         intPos = cmdHead.Height
+        lvwFields.Top = intPos
 
         ' The item list must not be Nothing, and i is a Short, so more than 32767 items overflow.
         For i = 0 To marrItemList.GetLength(0) - 1
@@ -245,23 +247,23 @@ Public Class ucJoinableEntity
 
             ' The event fires before MyBase.WndProc handles the message, so listeners see
             ' positions from before the scroll. Thumb codes are not checked.
-            If m.Msg.Equals(WM_VSCROLL) And wParam.ToInt32() = ScrollBarActions.SB_ENDSCROLL Then
+            If m.Msg.Equals(WM_VSCROLL) AndAlso wParam.ToInt32() = ScrollBarActions.SB_ENDSCROLL Then
                 RaiseEvent ScrollEvent()
             End If
 
-            If m.Msg.Equals(WM_VSCROLL) And wParam.ToInt32() = ScrollBarActions.SB_LINEUP Then
+            If m.Msg.Equals(WM_VSCROLL) AndAlso wParam.ToInt32() = ScrollBarActions.SB_LINEUP Then
                 RaiseEvent ScrollEvent()
             End If
 
-            If m.Msg.Equals(WM_VSCROLL) And wParam.ToInt32() = ScrollBarActions.SB_LINEDOWN Then
+            If m.Msg.Equals(WM_VSCROLL) AndAlso wParam.ToInt32() = ScrollBarActions.SB_LINEDOWN Then
                 RaiseEvent ScrollEvent()
             End If
 
-            If m.Msg.Equals(WM_VSCROLL) And wParam.ToInt32() = ScrollBarActions.SB_PAGEDOWN Then
+            If m.Msg.Equals(WM_VSCROLL) AndAlso wParam.ToInt32() = ScrollBarActions.SB_PAGEDOWN Then
                 RaiseEvent ScrollEvent()
             End If
 
-            If m.Msg.Equals(WM_VSCROLL) And wParam.ToInt32() = ScrollBarActions.SB_PAGEUP Then
+            If m.Msg.Equals(WM_VSCROLL) AndAlso wParam.ToInt32() = ScrollBarActions.SB_PAGEUP Then
                 RaiseEvent ScrollEvent()
             End If
 
