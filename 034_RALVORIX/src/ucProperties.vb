@@ -28,7 +28,12 @@ Public Class ucProperties
     Call Me.SuspendLayout()
 
     'Clear control
+    Dim arrOld(Me.Controls.Count - 1) As Control
+    Me.Controls.CopyTo(arrOld, 0)
     Call Me.Controls.Clear()
+    For Each cntrl In arrOld
+      cntrl.Dispose()
+    Next
 
     ' Stays Nothing when there is no object or no edit fields. Clear also removed the designer's
     ' btnSave, so a Save button is built below.
