@@ -42,13 +42,35 @@ Public Class ALCOMDLLChecker
         Dim strInstalledVersion As String
 
         strInstalledVersion = GetBIEngineRegisteredObjectVersion(ClsID, VersionPropertyName)
-        ' The two versions are compared as strings, so callers must pass the minimum in the same
-        ' text form the object reports.
-        If strInstalledVersion < MinCompatableVersion Then
+        ' The two versions are compared part by part, numerically where both parts are numbers, so
+        ' callers must pass the minimum in the same dotted form the object reports.
+        If CompareVersionText(strInstalledVersion, MinCompatableVersion) < 0 Then
             Throw New CoreDLLOutdatedException(DLLName, MinCompatableVersion, strInstalledVersion)
         End If
 
     End Sub
+
+    Private Function CompareVersionText(ByVal strA As String, ByVal strB As String) As Integer
+        Dim partsA() As String = (strA & "").Split("."c)
+        Dim partsB() As String = (strB & "").Split("."c)
+        Dim i As Integer
+        For i = 0 To Math.Max(partsA.Length, partsB.Length) - 1
+            Dim strPartA As String = "0"
+            Dim strPartB As String = "0"
+            If i < partsA.Length Then strPartA = partsA(i).Trim()
+            If i < partsB.Length Then strPartB = partsB(i).Trim()
+            Dim lngA As Long
+            Dim lngB As Long
+            Dim intResult As Integer
+            If Long.TryParse(strPartA, lngA) AndAlso Long.TryParse(strPartB, lngB) Then
+                intResult = lngA.CompareTo(lngB)
+            Else
+                intResult = String.CompareOrdinal(strPartA, strPartB)
+            End If
+            If intResult <> 0 Then Return intResult
+        Next
+        Return 0
+    End Function
 
     Private Sub ReleaseCOMObject(ByRef objCOM As Object)
         If Not objCOM Is Nothing Then
