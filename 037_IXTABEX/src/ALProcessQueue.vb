@@ -128,8 +128,8 @@ Public Class ALProcessQueue
 
                     mobjProcessCntrl.Start()
 
-                    ' The previous item's ProcessEnded is raised only once the next one starts,
-                    ' using the exit code held at that moment.
+                    ' The previous item's ProcessEnded is raised once the next one starts (or, for the
+                    ' last item, when the queue goes idle), using the exit code held at that moment.
                     If Not oLastQueItem Is Nothing Then
                         If oLastQueItem.KeyValue <> oQueueItem.KeyValue Then
                             RaiseEvent ProcessEnded(oLastQueItem.NameValue, oLastQueItem.KeyValue, mlngLasteExitCode)
@@ -170,6 +170,11 @@ Public Class ALProcessQueue
         Else
             If Not Me.Busy Then
                 timCheck.Enabled = False
+                If Not oQueueItem Is Nothing Then
+                    RaiseEvent ProcessEnded(oQueueItem.NameValue, oQueueItem.KeyValue, mlngLasteExitCode)
+                    oQueueItem = Nothing
+                    oLastQueItem = Nothing
+                End If
                 RaiseEvent DeActivated()
             End If
 
