@@ -36,9 +36,10 @@ Public Class CCompression
 
                         ' Asks again until the answer is longer than four characters and ends in
                         ' .zip in any letter case, such as "a.zip". The name is then placed in the
-                        ' source file's folder.
+                        ' source file's folder. An empty answer or Cancel writes nothing and returns "".
                         While Not (strTxt <> "" And Right(strTxt, 4).ToUpper = ".ZIP" And strTxt.Length > 4)
                             strTxt = InputBox("Enter New Filename: (*.zip)", "New Filename")
+                            If strTxt = "" Then Return ""
                         End While
 
                         NewFullPath = CCompression.FolderFromFileName(FullPath) & strTxt
