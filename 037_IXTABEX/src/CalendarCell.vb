@@ -12,7 +12,11 @@ Public Class CalendarCell
         ' Set the value of the editing control to the current cell value.
         MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
         Dim ctl As CalendarEditingControl = CType(DataGridView.EditingControl, CalendarEditingControl)
-        ctl.Value = CType(Me.Value, DateTime)
+        If Me.Value Is Nothing OrElse TypeOf Me.Value Is DBNull OrElse Me.Value.ToString() = "" Then
+            ctl.Value = CType(Me.DefaultNewRowValue, DateTime)
+        Else
+            ctl.Value = CType(Me.Value, DateTime)
+        End If
     End Sub
 
     Public Overrides ReadOnly Property EditType() As Type
