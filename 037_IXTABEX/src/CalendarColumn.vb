@@ -20,9 +20,9 @@ Public Class CalendarColumn
             Return MyBase.CellTemplate
         End Get
         Set(ByVal value As DataGridViewCell)
-            ' Only Nothing or a template assignable from CalendarCell is accepted; anything else
+            ' Only Nothing or a template that is a CalendarCell (or subclass) is accepted; anything else
             ' throws.
-            If (value IsNot Nothing) AndAlso Not value.[GetType]().IsAssignableFrom(GetType(CalendarCell)) Then
+            If (value IsNot Nothing) AndAlso Not GetType(CalendarCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a CalendarCell")
             End If
             MyBase.CellTemplate = value
