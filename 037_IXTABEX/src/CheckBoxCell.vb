@@ -20,9 +20,9 @@ Public Class CheckBoxColumn
             Return MyBase.CellTemplate
         End Get
         Set(ByVal value As DataGridViewCell)
-            ' Accepts Nothing, or a template whose type a CheckBoxCell can be assigned to; any
-            ' other template throws.
-            If (value IsNot Nothing) AndAlso Not value.[GetType]().IsAssignableFrom(GetType(CheckBoxCell)) Then
+            ' Accepts Nothing, or a template that is a CheckBoxCell (or subclass); any other
+            ' template throws.
+            If (value IsNot Nothing) AndAlso Not GetType(CheckBoxCell).IsAssignableFrom(value.[GetType]()) Then
                 Throw New InvalidCastException("Must be a CheckBoxCell")
             End If
             MyBase.CellTemplate = value
@@ -39,7 +39,7 @@ Public Class CheckBoxCell
         ' The cast holds because EditType makes the grid host a CheckBoxEditingControl for this
         ' cell.
         Dim ctl As CheckBoxEditingControl = CType(DataGridView.EditingControl, CheckBoxEditingControl)
-        ctl.Checked = CBool(Me.Value)
+        ctl.Checked = Not (TypeOf Me.Value Is String AndAlso CStr(Me.Value) = "") AndAlso CBool(Me.Value)
         ctl.CheckAlign = ContentAlignment.MiddleCenter
 
     End Sub
