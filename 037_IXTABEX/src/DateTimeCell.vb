@@ -27,8 +27,12 @@ Public Class DateTimeCell
         objDateTimePicker = CType(DataGridView.EditingControl, DateTimeEditingControl)
         objDateTimePicker.CustomFormat = gStrCustomFormat
         ' The picker takes the cell's stored Value rather than initialFormattedValue. That value
-        ' must convert to DateTime or the cast throws.
-        objDateTimePicker.Value = CType(Me.Value, DateTime)
+        ' must convert to DateTime or the cast throws. An empty value starts at the current date and time.
+        If Me.Value Is Nothing OrElse Convert.IsDBNull(Me.Value) OrElse String.IsNullOrEmpty(Me.Value.ToString()) Then
+            objDateTimePicker.Value = DateTime.Now
+        Else
+            objDateTimePicker.Value = CType(Me.Value, DateTime)
+        End If
     End Sub
 
     Public Overrides ReadOnly Property EditType() As System.Type
