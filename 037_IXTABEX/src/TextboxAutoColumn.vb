@@ -34,7 +34,7 @@ Public Class TextboxAutoColumn
         End Get
         Set
             ' Nothing is accepted. Any other cell type throws.
-            If Not value Is Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(TextboxAutoCell)) Then
+            If Not value Is Nothing AndAlso Not GetType(TextboxAutoCell).IsAssignableFrom(value.GetType()) Then
                 Throw New InvalidCastException("Must be a TextboxAutoCell")
             End If
             MyBase.CellTemplate = value
