@@ -139,6 +139,15 @@ Public Class UcEmail
         ' loading is included.
         oMsg.Send()
 
+        ' A sent item cannot be filled or sent again, so a new item is created for the next
+        ' message and the listed attachments are added to it again.
+        oMsg = oApp.CreateItem(Outlook.OlItemType.olMailItem)
+        txtAttachments.Text = ""
+        For Each arrAttachment As Collections.ArrayList In Attachments
+            arrAttachment(3) = True
+        Next
+        AddAttachmentBatch()
+
         ' Save the email address to the XML Address List.
         If AutoCompleteOption = ContactAutoCompleteOptions.SelfManagedXMLFile Then
             AddEmailAddressToXMLFile(Recipient)
@@ -155,14 +164,21 @@ Public Class UcEmail
         Try
             oApp = New Microsoft.Office.Interop.Outlook.ApplicationClass
             oMsg = oApp.CreateItem(Outlook.OlItemType.olMailItem)
-
-            AddAttachmentBatch()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Outlook Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub BackgroundWorkerOutlook_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerOutlook.RunWorkerCompleted
+        ' Attachments queued while the mail item did not exist are added here, on the UI thread,
+        ' where AddAttachment also runs.
+        If Not IsNothing(oMsg) Then
+            Try
+                AddAttachmentBatch()
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Outlook Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+        End If
         ' Loading Outlook contacts needs oApp, which exists only after the Outlook worker has run,
         ' so the contact load is started from here.
         If AutoCompleteOption = ContactAutoCompleteOptions.OutlookContacts Then
@@ -299,7 +315,7 @@ Public Class UcEmail
                         spanOpen = True
                     End If
                     ' Add character text.
-                    strLineHTML = strLineHTML & Box.SelectedText
+                    strLineHTML = strLineHTML & Box.SelectedText.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
                     ' Prepare to compare next character with current one.
                     fontBold = Box.SelectionFont.Bold
                     fontItalic = Box.SelectionFont.Italic
@@ -446,6 +462,7 @@ Public Class UcEmail
                     Dim FolderContacts As Outlook.MAPIFolder
                     Dim ItemsInFolder As Outlook.Items
                     Dim ContactItem As Outlook.ContactItem
+                    Dim objItem As Object
 
                     [NameSpace] = oApp.GetNamespace("mapi")
                     FolderContacts = [NameSpace].GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts)
@@ -453,10 +470,15 @@ Public Class UcEmail
 
                     gACColEmailAddresses = New AutoCompleteStringCollection
 
-                    For Each ContactItem In ItemsInFolder
-                        ' Only the address inside the parentheses of Email1DisplayName is offered
-                        ' as a suggestion.
-                        gACColEmailAddresses.Add(ResolvePureEmailAddress(ContactItem.Email1DisplayName))
+                    For Each objItem In ItemsInFolder
+                        If TypeOf objItem Is Outlook.ContactItem Then
+                            ContactItem = CType(objItem, Outlook.ContactItem)
+                            If Not String.IsNullOrEmpty(ContactItem.Email1DisplayName) Then
+                                ' Only the address inside the parentheses of Email1DisplayName is offered
+                                ' as a suggestion.
+                                gACColEmailAddresses.Add(ResolvePureEmailAddress(ContactItem.Email1DisplayName))
+                            End If
+                        End If
                     Next
 
                 Case ContactAutoCompleteOptions.SelfManagedXMLFile
@@ -508,13 +530,13 @@ Public Class UcEmail
         ' position.
         Attachment_01 = ColAttachments.Add(IIf(blnAttachCompress, strAttachNewFullPath, strAttachFullPath), _
                                            Missing.Value, 1, strAttachDisplayName)
-        ' This can run on the Outlook worker thread through AddAttachmentBatch, so the text boxes
-        ' are updated through AppendText and SetText, which marshal the call onto the UI thread.
+        ' This can be called from a thread other than the UI thread, so the text boxes are
+        ' updated through AppendText and SetText, which marshal the call onto the UI thread.
         AppendText(txtAttachments, IIf(blnAttachCompress, strAttachNewFullPath, strAttachFullPath) & "; ")
 
         ' The mail item's Size reflects the whole message as it stands after this attachment, and
-        ' that value is added to the running total.
-        gIntTotalAttachmentSize = gIntTotalAttachmentSize + oMsg.Size
+        ' that value replaces the running total.
+        gIntTotalAttachmentSize = oMsg.Size
 
         Dim intMessageSizeKB As Integer
         ' Assigning the Double quotient to an Integer rounds it to the nearest whole number, with
@@ -905,13 +927,12 @@ Public Class UcEmail
         Try
             If rtxBody.SelectionLength > 0 Then
                 If rtxBody.SelectionFont.Bold Then
-                    ' The new font is built from the combo texts with only Bold or Regular, so
-                    ' other styles on the selection, such as italic, are replaced. If the size
-                    ' text cannot be converted, the exception is swallowed and the selection is
-                    ' left as it was.
-                    rtxBody.SelectionFont = New Drawing.Font(tsComboFontNames.Text, CType(tsComboFontSizes.Text, Single), Drawing.FontStyle.Regular)
+                    ' The new font keeps the selection's font, size and other styles and only
+                    ' turns Bold on or off. If the selection has no single font, the exception is
+                    ' swallowed and the selection is left as it was.
+                    rtxBody.SelectionFont = New Drawing.Font(rtxBody.SelectionFont, rtxBody.SelectionFont.Style And Not Drawing.FontStyle.Bold)
                 Else
-                    rtxBody.SelectionFont = New Drawing.Font(tsComboFontNames.Text, CType(tsComboFontSizes.Text, Single), Drawing.FontStyle.Bold)
+                    rtxBody.SelectionFont = New Drawing.Font(rtxBody.SelectionFont, rtxBody.SelectionFont.Style Or Drawing.FontStyle.Bold)
                 End If
             End If
         Catch ex As Exception
@@ -923,9 +944,9 @@ Public Class UcEmail
         Try
             If rtxBody.SelectionLength > 0 Then
                 If rtxBody.SelectionFont.Italic Then
-                    rtxBody.SelectionFont = New Drawing.Font(tsComboFontNames.Text, CType(tsComboFontSizes.Text, Single), Drawing.FontStyle.Regular)
+                    rtxBody.SelectionFont = New Drawing.Font(rtxBody.SelectionFont, rtxBody.SelectionFont.Style And Not Drawing.FontStyle.Italic)
                 Else
-                    rtxBody.SelectionFont = New Drawing.Font(tsComboFontNames.Text, CType(tsComboFontSizes.Text, Single), Drawing.FontStyle.Italic)
+                    rtxBody.SelectionFont = New Drawing.Font(rtxBody.SelectionFont, rtxBody.SelectionFont.Style Or Drawing.FontStyle.Italic)
                 End If
             End If
         Catch ex As Exception
