@@ -3,7 +3,7 @@ Module modCommonDialogII
 
     Private Declare Function SHBrowseForFolder Lib "shell32" (ByRef lpbi As BROWSEINFO) As IntPtr
     Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal pidl As IntPtr, ByVal pszPath As System.Text.StringBuilder) As Integer
-    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef pidl As Integer) As Integer
+    Private Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef pidl As IntPtr) As Integer
     Private Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As IntPtr)
     Private Declare Function lstrcat Lib "kernel32" Alias "lstrcatA" (ByVal lpString1 As String, ByVal lpString2 As String) As Long
     ''' <summary>
@@ -82,7 +82,7 @@ Module modCommonDialogII
     ''' </summary>
     Private Structure BROWSEINFO
         Dim hwndOwner As IntPtr
-        Dim pidlRoot As Integer
+        Dim pidlRoot As IntPtr
         Dim pszDisplayName As String
         Dim lpszTitle As String
         Dim ulFlags As Integer
@@ -117,6 +117,7 @@ Module modCommonDialogII
         If lngIDL Then
             stbPath = New System.Text.StringBuilder(MAX_PATH)
             SHGetPathFromIDList(lngIDL, stbPath)
+            CoTaskMemFree(New IntPtr(lngIDL))
             strPath = stbPath.ToString
             If MapToUNC Then strPath = PathToUNC(strPath)
             GetUserSelectPath = strPath
@@ -136,7 +137,7 @@ Module modCommonDialogII
         Dim sBuffer As String 'Receing String Buffer
         Dim lResult As Long 'Result From SHGetSpecialFolderLocation
         Dim iNull As Integer
-        Dim lpIDList As Long 'Long Pointer to ID List (PIDL) system
+        Dim lpIDList As IntPtr 'Long Pointer to ID List (PIDL) system
         Dim udtBrowseInfo As BROWSEINFO 'API's BrowseInfo Structure
         Dim Message As String
 
@@ -157,9 +158,11 @@ Module modCommonDialogII
                 .ulFlags = BIF_BROWSEFORCOMPUTER
             End With
             '-- Show the Browse for Folder dialog
-            If SHBrowseForFolder(udtBrowseInfo) <> IntPtr.Zero Then
+            Dim lpSelected As IntPtr = SHBrowseForFolder(udtBrowseInfo)
+            If lpSelected <> IntPtr.Zero Then
                 '-- Only look at the display name
                 GetBrowseNetworkWorkstation = udtBrowseInfo.pszDisplayName
+                CoTaskMemFree(lpSelected)
             End If
             ' The root PIDL must stay valid while the dialog runs, so it is freed only after
             ' SHBrowseForFolder returns.
@@ -188,8 +191,8 @@ Module modCommonDialogII
     End Function
 
     ''' <summary>
-    ''' Mode must be exactly "OPEN" in upper case to get a file name back. Cancelling returns
-    ''' Nothing.
+    ''' Mode must be exactly "OPEN" or "SAVE" in upper case to get a file name back. Cancelling
+    ''' returns Nothing.
     ''' </summary>
     Public Function GetFileName(ByVal Mode As String, Optional ByVal Filter As String = "", _
                                 Optional ByVal InitialDir As String = "", _
@@ -247,7 +250,13 @@ Module modCommonDialogII
                         GetFileName = Nothing
                     End If
                 Case "SAVE"
-                    .ShowDialog()
+                    .CheckFileExists = False
+                    If .ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                        GetFileName = .FileName
+                        If MapToUNC Then GetFileName = PathToUNC(.FileName)
+                    Else
+                        GetFileName = Nothing
+                    End If
             End Select
         End With
         dlgOpen = Nothing
