@@ -65,7 +65,7 @@ Module modPVDB
 
         Dim objPVDBTool As Object
 
-        objPVDBTool = CreateObject(CLSID_PVDB_TOOL, False)
+        objPVDBTool = CreateObject(CLSID_PVDB_TOOL)
         If Not objPVDBTool Is Nothing Then
             With objPVDBTool
                 UserSelectPVDB = .GetPVDBList(Server)
