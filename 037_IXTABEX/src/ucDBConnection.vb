@@ -44,19 +44,21 @@ Public Class ucDBConnection
 
     Public Property UserID() As String
         Get
+            If Me.ctlUserName Is Nothing Then Return mstrUID
             UserID = Me.ctlUserName.myvalue()
         End Get
         Set(ByVal Value As String)
-            ctlUserName.myvalue() = Value
+            If ctlUserName Is Nothing Then mstrUID = Value Else ctlUserName.myvalue() = Value
         End Set
     End Property
 
     Public Property Password() As String
         Get
+            If ctlPassword Is Nothing Then Return mstrPwd
             Password = ctlPassword.MyValue()
         End Get
         Set(ByVal Value As String)
-            ctlPassword.MyValue() = Value
+            If ctlPassword Is Nothing Then mstrPwd = Value Else ctlPassword.MyValue() = Value
         End Set
     End Property
 
