@@ -61,6 +61,7 @@ Public Class ucDataEntitySelector
             ' was.
             For Each objItem As ListViewItem In lstObjects.Items
                 If objItem.Tag = value Then
+                    lstObjects.SelectedItems.Clear()
                     objItem.Selected = True
                     Exit For
                 End If
