@@ -110,7 +110,7 @@ Partial Class ucProcessController
         'picExecuting
         '
         Me.picExecuting.Image = CType(resources.GetObject("picExecuting.Image"), System.Drawing.Image)
-        Me.picExecuting.Location = New System.Drawing.Point(100, 100)
+        Me.picExecuting.Location = New System.Drawing.Point(176, 17)
         Me.picExecuting.Name = "picExecuting"
         Me.picExecuting.Size = New System.Drawing.Size(16, 16)
         Me.picExecuting.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
