@@ -12,6 +12,7 @@ Public Class ucProcessController
     Dim mstrArguments As String
     Dim mblnTerminateProcessOnClose As Boolean
     Dim mlngProcessExitCode As Long
+    Dim mblnExitReported As Boolean
 
     Dim mblnAllowTerminate As Boolean
 
@@ -75,14 +76,15 @@ Public Class ucProcessController
 
         ' Process.Start can return Nothing when no new process is started, so every later use
         ' checks for it. EnableRaisingEvents must be True for Exited to fire.
+        Dim objPrevious As Process = mobjProcess
         mobjProcess = Process.Start(mstrLaunchCommand, mstrArguments)
-        If mobjProcess IsNot Nothing Then mobjProcess.EnableRaisingEvents = True
-        ' Exited runs on a thread-pool thread and updates labels from there. This setting is
-        ' shared by every control in the application.
-        Control.CheckForIllegalCrossThreadCalls = False
-        Control.CheckForIllegalCrossThreadCalls = False
-        Control.CheckForIllegalCrossThreadCalls = False
-        Control.CheckForIllegalCrossThreadCalls = False
+        mblnExitReported = False
+        If objPrevious IsNot Nothing Then objPrevious.Dispose()
+        ' Exited is marshalled to this control's thread before it updates labels.
+        If mobjProcess IsNot Nothing Then
+            mobjProcess.SynchronizingObject = Me
+            mobjProcess.EnableRaisingEvents = True
+        End If
         If Not mobjProcess Is Nothing Then
             ' A process that has already exited leaves the labels unchanged.
             If Not mobjProcess.HasExited Then
@@ -135,14 +137,21 @@ Public Class ucProcessController
     End Sub
 
     ''' <summary>
-    ''' This is raised on a thread-pool thread, not the UI thread, so ProcessClosed handlers run
-    ''' there too.
+    ''' This is marshalled to the control's thread through SynchronizingObject, so ProcessClosed
+    ''' handlers run there too. Busy reports the exit instead when it sees it first; each exit is
+    ''' reported once, and a late one of an earlier process not at all.
     ''' </summary>
     Private Sub mobjProcess_Exited(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mobjProcess.Exited
+        If sender IsNot mobjProcess OrElse mblnExitReported Then Exit Sub
+        mblnExitReported = True
         mlngProcessExitCode = mobjProcess.ExitCode
         lblExitCode.Text = mlngProcessExitCode
         picExecuting.Visible = False
         RaiseEvent ProcessClosed(mlngProcessExitCode)
+    End Sub
+
+    Private Sub ucProcessController_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If mobjProcess IsNot Nothing Then mobjProcess.Dispose()
     End Sub
 
     Public Sub New()
@@ -166,6 +175,7 @@ Public Class ucProcessController
             ' Busy is False until Start has produced a process.
             If Not mobjProcess Is Nothing Then
                 Busy = Not mobjProcess.HasExited
+                If Not Busy Then mobjProcess_Exited(mobjProcess, EventArgs.Empty)
             Else
                 Busy = False
             End If
