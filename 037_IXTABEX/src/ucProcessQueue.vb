@@ -78,10 +78,10 @@ Public Class ucProcessQueue
     End Property
     Public Property ShowProcessDetails
         Get
-            Return objProcessController
+            Return Not SplitContainer1.Panel2Collapsed
         End Get
         Set(ByVal value)
-            objProcessController.AllowTerminate = value
+            SplitContainer1.Panel2Collapsed = Not CBool(value)
         End Set
     End Property
     ''' <summary>
