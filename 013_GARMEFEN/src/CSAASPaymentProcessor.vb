@@ -43,7 +43,7 @@ Imports FENVELIN
 
     Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
 
-        MasterRelation = masterRelation
+        Me.MasterRelation = masterRelation
 
     End Function
 

@@ -34,7 +34,7 @@ Imports FENVELIN
 
     Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
 
-        MasterRelation = masterRelation
+        Me.MasterRelation = masterRelation
 
     End Function
 
