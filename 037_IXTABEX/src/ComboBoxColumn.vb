@@ -35,7 +35,7 @@ Public Class ComboBoxColumn
     End Get
     Set
         ' Nothing is accepted. Any other cell type throws.
-        If Not value Is Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(ComboBoxCell)) Then
+        If Not value Is Nothing AndAlso Not GetType(ComboBoxCell).IsAssignableFrom(value.GetType()) Then
             Throw New InvalidCastException("Must be a ComboBoxCell")
         End If
         MyBase.CellTemplate = value

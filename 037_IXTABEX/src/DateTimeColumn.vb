@@ -40,8 +40,8 @@ Public Class DateTimeColumn
     Set
         ' Nothing is accepted. Any other cell type throws.
         If Not value Is Nothing AndAlso _
-            Not value.GetType.IsAssignableFrom(GetType(DateTimeCell)) AndAlso _
-            Not value.GetType.IsAssignableFrom(GetType(TimeCell)) Then
+            Not GetType(DateTimeCell).IsAssignableFrom(value.GetType) AndAlso _
+            Not GetType(TimeCell).IsAssignableFrom(value.GetType) Then
 
             Throw New InvalidCastException("Must be a DateTimeCell or a TimeCell")
 
