@@ -31,8 +31,13 @@ Public Class TimeCell
         ' The up-down spinner replaces the drop-down calendar, which would only let the user pick
         ' a date.
         objDateTimePicker.ShowUpDown = True
-        ' The stored Value must convert to DateTime or the cast throws.
-        objDateTimePicker.Value = CType(Me.Value, DateTime)
+        ' The stored Value must convert to DateTime or the cast throws. An empty value starts at the
+        ' current time.
+        If Me.Value Is Nothing OrElse Convert.IsDBNull(Me.Value) OrElse String.IsNullOrEmpty(Me.Value.ToString()) Then
+            objDateTimePicker.Value = DateTime.Now
+        Else
+            objDateTimePicker.Value = CType(Me.Value, DateTime)
+        End If
     End Sub
 
     Public Overrides ReadOnly Property EditType() As System.Type
