@@ -43,6 +43,15 @@ Public Class ALEntityTests
     End Sub
 
     <Fact>
+    Public Sub ALEntity_OfAPLClass_ListsTheChildrenOfItsChildren()
+        Dim root As New ALEntity(conn, "PLTests.Tree", 1)
+
+        Dim child As IAEntity = Assert.Single(root.Children.Cast(Of IAEntity)())
+        Assert.Equal("Child", child.Name)
+        Assert.Equal("Grandchild", Assert.Single(child.Children.Cast(Of IAEntity)()).Name)
+    End Sub
+
+    <Fact>
     Public Sub ALEntity_RelaysTheStatusOfItsNode()
         Dim id = NewTenant("GV-S", "Status")
         Dim node As New ALEntity(conn, "FenvelinTests.TenantNode", id)

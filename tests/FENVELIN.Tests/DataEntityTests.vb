@@ -69,6 +69,33 @@ Public Class DataEntityTests
     End Sub
 
     <Fact>
+    Public Sub AnIdColumnNamedOtherThanItsProperty_IsUsedToSaveSearchAndDelete()
+        RepositoryFixture.Exec("CREATE TABLE IF NOT EXISTS renamed_id (row_id INT NOT NULL AUTO_INCREMENT PRIMARY KEY, label VARCHAR(50))")
+        Dim r As New RenamedIdEntity(conn)
+        r.Label = "Renamed"
+        r.Save()
+
+        Dim found = New RenamedIdEntity(conn).GetSearchedListOf(New Object(,) {{"ID"}, {r.ID}})
+        Assert.Equal("Renamed", Assert.Single(found.Cast(Of RenamedIdEntity)()).Label)
+
+        r.DeleteCurrent()
+        Assert.Equal(0L, CLng(RepositoryFixture.Scalar("SELECT COUNT(*) FROM renamed_id WHERE row_id = ?", r.ID)))
+    End Sub
+
+    <Fact>
+    Public Sub GetNewClonedInstance_CopiesTheRowAsNew_AndLeavesItsSourceInsertable()
+        Dim source = NewTenant("CLN", "Cloned")
+        Dim blank As New TenantEntity(conn)
+
+        Assert.Equal("Cloned", blank.GetNewClonedInstance(source.ID).Name)
+
+        blank.Code = "CLN-2"
+        blank.Name = "Blank"
+        blank.Save()
+        Assert.Equal("Blank", RepositoryFixture.Scalar("SELECT name FROM tenant WHERE code = ?", "CLN-2"))
+    End Sub
+
+    <Fact>
     Public Sub GetListOf_ReturnsTheFilteredRowsInOrder()
         NewTenant("LST-B", "Bravo")
         NewTenant("LST-A", "Alpha")

@@ -136,3 +136,46 @@ Public Class RoleEntity
     Public Overrides Sub AddChild(ByVal obj As Object)
     End Sub
 End Class
+
+''' <summary>
+''' A record whose id column is not named after its ID property (table made by the test that uses it).
+''' </summary>
+Public Class RenamedIdEntity
+    Inherits CDataEntity
+    Private mstrLabel As String
+
+    Public Sub New(ByVal connectionString As String)
+        MyBase.New("renamed_id", "row_id", "ID", connectionString, True)
+    End Sub
+
+    Public Property Label() As String
+        Get
+            Return mstrLabel
+        End Get
+        Set(ByVal value As String)
+            mstrLabel = value
+        End Set
+    End Property
+
+    Protected Overrides Sub SetFieldPropertyMappings()
+        AddFieldPropertyMap("label", "Label", CData.SQLFormatEnum.Text)
+    End Sub
+
+    Protected Overrides Sub SetForeignObjectExposers()
+    End Sub
+
+    Protected Overrides Sub SetChildObjectExposers()
+    End Sub
+
+    Public Overrides Function GetNewInstance() As Object
+        Return New RenamedIdEntity(ConnectionString)
+    End Function
+
+    Public Overrides Function SetMasterRelationShip(ByVal masterRelation As Object) As Object
+        Me.MasterRelation = masterRelation
+        Return Me
+    End Function
+
+    Public Overrides Sub AddChild(ByVal obj As Object)
+    End Sub
+End Class
