@@ -56,6 +56,7 @@ Public Class ReportRequestTests
         Dim request As New CRequest(RepositoryFixture.ConnectionString)
 
         Assert.True(request.CancelRequest(first))
+        Assert.True(request.CancelRequest(first))
         request = New CRequest(RepositoryFixture.ConnectionString)
         request.GetRequestsByUser("cat", "pw")
         Dim browse As IBrowsable = request.CastBrowsable()
@@ -65,6 +66,26 @@ Public Class ReportRequestTests
         Assert.Equal(first, browse.ID)
         Assert.Equal("Your request was cancelled", request.Status)
         Assert.True(request.Completed)
+    End Sub
+
+    <Fact>
+    Public Sub AReportOverTwoContainersSelectsFromBoth()
+        Dim typeID = RepositoryFixture.Insert("INSERT INTO connection_type (name, format, distinct_support, literals_support) VALUES ('MariaDB', " &
+            "'Driver={MariaDB Unicode};Server=%SERVER%;Database=%CAT%;Uid=%UID%;Pwd=%PWD%', 1, 1)")
+        Dim connectionID = RepositoryFixture.Insert("INSERT INTO connection_info (name, connection_type_id, server, catalog, uid, pwd) VALUES " &
+            "('Shop', ?, '127.0.0.1', ?, 'enterprise', 'enterprise')", typeID, RepositoryFixture.DatabaseName)
+        Dim countriesID = RepositoryFixture.Insert("INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('Countries', ?, 'saas_country', 0)", connectionID)
+        Dim reportsID = RepositoryFixture.Insert("INSERT INTO container (name, connection_info_id, source, is_join) VALUES ('Reports', ?, 'report', 0)", connectionID)
+        Dim nameID = RepositoryFixture.Insert("INSERT INTO expression (container_id, name, source, is_raw_field, adType) VALUES (?, 'Name', 'saas_country.name', 1, 202)", countriesID)
+        Dim reportID As Long = NewReport("Countries and reports")
+        RepositoryFixture.Exec("UPDATE report SET distinct_rows = 0 WHERE id = ?", reportID)
+        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id) VALUES (?, 1, ?, 'Countries', 1)", reportID, countriesID)
+        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id) VALUES (?, 1, ?, 'Reports', 2)", reportID, reportsID)
+        RepositoryFixture.Insert("INSERT INTO report_entity (report_id, report_entity_type_id, entity_id, name, sequence_id, Aggregator) VALUES (?, 2, ?, 'Name', 3, 0)", reportID, nameID)
+
+        Dim sql As String = ""
+        Assert.True(New CReportManager(RepositoryFixture.ConnectionString).GetReportSQL(CInt(reportID), sql))
+        Assert.Equal("SELECT saas_country.name FROM saas_country, report", System.Text.RegularExpressions.Regex.Replace(sql, "\s+", " ").Trim())
     End Sub
 
 End Class

@@ -90,4 +90,25 @@ Public Class SaasTests
         Assert.False(expired.Active)
     End Sub
 
+    ''' <summary>
+    ''' As the Security Manager does with the repository it was opened on (-REPOS), not the one
+    ''' garmefen.ini names: the customer and the user are looked up in that repository.
+    ''' </summary>
+    <Fact>
+    Public Sub ACustomerIsLinkedToAUserInTheirOwnRepository()
+        Dim otherName As String = RepositoryFixture.DatabaseName & "_other"
+        RepositoryDatabase.Create(RepositoryDatabase.Server, otherName)
+        Dim other As New CData(RepositoryDatabase.Server & ";Database=" & otherName)
+        other.ExecTransaction("INSERT INTO saas_customer (id, firstname) VALUES (900001, 'Sam')")
+        other.ExecTransaction("INSERT INTO accesor (id, name) VALUES (900002, 'sam')")
+
+        Dim link As New CSAASCustomerAccessor(RepositoryDatabase.Server & ";Database=" & otherName)
+        link.FkCustomerId = 900001
+        link.FkAccesorId = 900002
+        link.BActive = 1
+        link.Save()
+
+        Assert.Equal(1, CInt(other.ExecuteScalar("SELECT COUNT(*) FROM saas_customer_accesor WHERE fk_customer_id = 900001 AND fk_accesor_id = 900002")))
+    End Sub
+
 End Class
