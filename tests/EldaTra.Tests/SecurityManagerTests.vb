@@ -39,6 +39,15 @@ Public Class SecurityManagerTests
         Roles().SelectedNode = Roles().Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
     End Sub
 
+    ''' <summary>
+    ''' As the Rename menu item does: the edit begins, the name is typed in the tree's edit box, the edit ends.
+    ''' </summary>
+    Private Sub RenameSelectedRole(ByVal name As String)
+        Ui.Call(mForm, "ToolStripMenuItemRoles_Click", Nothing, EventArgs.Empty)
+        Roles().Controls.OfType(Of TextBox)().First().Text = name
+        Roles().SelectedNode.EndEdit(False)
+    End Sub
+
     Private Function Users() As CheckedListBox
         Return Ui.Find(Of CheckedListBox)(mForm, "lstUsers")
     End Function
@@ -91,13 +100,17 @@ Public Class SecurityManagerTests
         Dim roleId = Count("SELECT MAX(id) FROM role")
         Start()
         Dim node = Roles().Nodes(CStr(roleId))
+        Roles().SelectedNode = node
 
-        Ui.Call(mForm, "treeRoles_AfterLabelEdit", Roles(), New NodeLabelEditEventArgs(node, "Purchasing"))
-        Using New Ui.Prompts(DialogResult.OK)
-            Ui.Call(mForm, "treeRoles_AfterLabelEdit", Roles(), New NodeLabelEditEventArgs(node, New String("y"c, 51)))
+        RenameSelectedRole("Purchasing")
+        Using prompts As New Ui.Prompts(DialogResult.OK)
+            RenameSelectedRole(New String("y"c, 51))
+            ' The too-long message, not an error box.
+            Assert.Equal({"Rename Role"}, prompts.Seen)
         End Using
 
         Assert.Equal("Purchasing", RepositoryFixture.Scalar("SELECT name FROM role WHERE id = ?", roleId))
+        Assert.Equal("Purchasing", node.Text)
     End Sub
 
     <Fact>

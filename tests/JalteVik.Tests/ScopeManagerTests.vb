@@ -66,7 +66,7 @@ Public Class ScopeManagerTests
         Tenants().Items("T2").Checked = True
         Assert.Equal(2, Rows("object_id = 2 AND object_type_id = 6"))
 
-        ' A refused untick of the last tick leaves the box unticked and the row stored.
+        ' A refused untick of the last tick leaves the box ticked and the row stored.
         Tenants().Items("T2").Checked = False
         Using New Ui.Prompts(DialogResult.OK)
             Tenants().Items("T1").Checked = False
@@ -111,6 +111,21 @@ Public Class ScopeManagerTests
         End Using
 
         Assert.Equal(1, Rows("object_id = 1 AND object_type_id = 5 AND tenant_id = 2"))
+        Assert.True(Tenants().Items("T2").Checked)
+    End Sub
+
+    <Fact>
+    Public Sub ClickingANodeWithTheRightButton_ShowsAndAssignsThatNode()
+        RepositoryFixture.Exec("INSERT INTO tenant_access (object_id, object_type_id, tenant_id) VALUES (2, 6, 1)")
+        SelectObject("R1")
+        Dim tree = Ui.Find(Of TreeView)(mScope, "tvwObjects")
+        Ui.Call(mScope, "tvwObjects_NodeMouseClick", tree, New TreeNodeMouseClickEventArgs(tree.Nodes.Find("R2", True).First(), MouseButtons.Right, 1, 0, 0))
+        Assert.True(Tenants().Items("T1").Checked)
+
+        Tenants().Items("T2").Checked = True
+
+        Assert.Equal(1, Rows("object_id = 2 AND object_type_id = 6 AND tenant_id = 2"))
+        Assert.Equal(0, Rows("object_id = 1"))
     End Sub
 
 End Class
