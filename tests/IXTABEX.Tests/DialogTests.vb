@@ -12,6 +12,7 @@ Public Class DialogTests
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.SetEnvironmentVariable("ODBCINI", Nothing)
         Environment.SetEnvironmentVariable("W3DBAV_DBNAMES", Nothing)
+        Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", Nothing)
         Directory.Delete(folder, True)
     End Sub
 
@@ -55,6 +56,49 @@ Public Class DialogTests
         DialogDriver.WhenShown("frmInputString", Sub(f) DialogDriver.Find(Of Button)(f, "Cancel_Button").PerformClick())
         Assert.Equal("", ALGUIFunctions.ALInputBox("Name", "typed", Cancelled:=cancelled))
         Assert.True(cancelled)
+    End Sub
+
+    <Fact>
+    Public Sub Email_SendsTheBodyAsTyped_WithEachAttachmentOnce_AndAgainOnASecondSend()
+        Dim outbox = Path.Combine(folder, "outbox")
+        Environment.SetEnvironmentVariable("OUTLOOK_OUTBOX", outbox)
+        Dim first = Path.Combine(folder, "first.txt")
+        Dim second = Path.Combine(folder, "second.txt")
+        File.WriteAllText(first, New String("a"c, 3000))
+        File.WriteAllText(second, New String("b"c, 3000))
+        Using f As New Form() With {.Name = "host"}
+            Dim mail As New UcEmail()
+            ' Added while the mail item is still being made, so it waits for the batch.
+            mail.AddAttachment(first, CompressFile:=False)
+            f.Controls.Add(mail)
+            f.Show()
+            Dim deadline = Date.Now.AddSeconds(20)
+            Do While Not mail.Button_Send.Enabled AndAlso Date.Now < deadline
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            mail.AddAttachment(second, CompressFile:=False)
+            Assert.Equal("6kb", mail.Panel_AttachmentSize.Controls.OfType(Of TextBox)().Single().Text)
+            mail.CloseOnComplete = False
+            mail.Textbox_To.Text = "someone@example.com"
+            mail.Textbox_Body.Text = "1 < 2 & 3 > 0"
+
+            For i As Integer = 1 To 2
+                Dim sent = DialogDriver.WhenShown("", Sub(box) box.Close())
+                mail.Button_Send.PerformClick()
+                Assert.True(sent.Shown)
+            Next
+        End Using
+
+        Dim messages = Directory.GetFiles(outbox, "*.eml")
+        Assert.Equal(2, messages.Length)
+        For Each message In messages
+            Dim eml = File.ReadAllText(message)
+            Dim html = Text.RegularExpressions.Regex.Match(eml, "text/html; charset=utf-8\r\nContent-Transfer-Encoding: base64\r\n\r\n([^-]*)").Groups(1).Value
+            Assert.Contains("1 &lt; 2 &amp; 3 &gt; 0", Text.Encoding.UTF8.GetString(Convert.FromBase64String(html)))
+            Assert.Contains("filename=""first.txt""", eml)
+            Assert.Contains("filename=""second.txt""", eml)
+        Next
     End Sub
 
     <Fact>

@@ -162,6 +162,41 @@ Public Class GridTests
     End Sub
 
     <Fact>
+    Public Sub EditingANewRowsCheckBoxCell_OpensItsEditor()
+        Using f As New Form()
+            Dim grid As New UcDataGrid()
+            grid.Datasource = New cTenant(conn)
+            grid.SaveMode = UcDataGrid.SaveModeType.AtSaveMethodCall
+            grid.AddColumn("Code", "Code", 80, "NEW")
+            grid.AddColumn("Name")
+            grid.AddColumnExtender("Name", UcDataGrid.ColumnExtenderType.Checkbox)
+            grid.RenderGrid()
+            f.Controls.Add(grid)
+            f.Show()
+            grid.AddRow()
+
+            Dgv(grid).CurrentCell = Dgv(grid).Rows(grid.RowCount - 1).Cells(1)
+
+            Assert.False(CType(Dgv(grid).EditingControl, CheckBox).Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataEntitySelector_GivesBackTheRecordChosenByID()
+        NewTenant("PICK1", "One")
+        Dim chosen = NewTenant("PICK2", "Two")
+        Using f As New Form()
+            Dim selector As New ucDataEntitySelector(New cTenant(conn))
+            f.Controls.Add(selector)
+            f.Show()
+
+            selector.SelectedObjectID = chosen.ID
+
+            Assert.Equal(chosen.ID, selector.SelectedObjectID)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AfterASort_EditsAndSaveGoToEachRowsOwnRecord()
         Dim a = NewTenant("SORTA", "First")
         Dim b = NewTenant("SORTB", "Second")

@@ -67,6 +67,26 @@ Public Class ProcessQueueTests
     End Sub
 
     <Fact>
+    Public Sub OnAShownForm_EachCommandsExitCodeIsReportedBeforeTheNextStarts()
+        Using f As New Form()
+            Dim view As New ucProcessQueue()
+            Dim queue As New ALProcessQueue()
+            view.ProcessQueue = queue
+            f.Controls.Add(view)
+            f.Show()
+            Dim ended As New List(Of String)
+            AddHandler queue.ProcessEnded, Sub(name, key, code) ended.Add(name & "=" & code)
+
+            For i As Integer = 1 To 4
+                queue.AddProcess("step" & i, "/bin/sh", Shell("sleep 0.1; exit " & i))
+            Next
+            RunUntilIdle(queue)
+
+            Assert.Equal({"step1=1", "step2=2", "step3=3", "step4=4"}, ended)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Start_WithoutACommand_Throws()
         Assert.Throws(Of Exception)(Sub() Call New ucProcessController().Start())
     End Sub
