@@ -4,10 +4,15 @@ Imports DocumentFormat.OpenXml.Packaging
 ''' <summary>
 ''' Writes a small workbook with the SDK: sheets "Data" (rId1) and "Other" (rId2), a shared string in
 ''' Data!A1, a number in Data!B1, the defined name RawData, a styles part with
-''' one number format, and the core document properties.
+''' one number format, and the core document properties. An edit, if given, changes the XML of each part
+''' before it is written.
 ''' </summary>
 Public Module GeneratedWorkbook
-    Public Function Make(ByVal path As String, Optional ByVal type As SpreadsheetDocumentType = SpreadsheetDocumentType.Workbook) As String
+    Private medit As Func(Of String, String)
+
+    Public Function Make(ByVal path As String, Optional ByVal type As SpreadsheetDocumentType = SpreadsheetDocumentType.Workbook,
+                         Optional ByVal edit As Func(Of String, String) = Nothing) As String
+        medit = edit
         Using doc = SpreadsheetDocument.Create(path, type)
             Dim wb = doc.AddWorkbookPart()
             WritePart(wb, "<workbook xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main"" xmlns:r=""http://schemas.openxmlformats.org/officeDocument/2006/relationships""><sheets>" &
@@ -28,6 +33,7 @@ Public Module GeneratedWorkbook
     End Function
 
     Private Sub WritePart(ByVal part As OpenXmlPart, ByVal xml As String)
+        If medit IsNot Nothing Then xml = medit(xml)
         Using w As New StreamWriter(part.GetStream(FileMode.Create, FileAccess.Write))
             w.Write(xml)
         End Using

@@ -25,6 +25,25 @@ Public Class WorkbookTests
         Return excel.OpenWorkbook(file)
     End Function
 
+    ' Runs the action in a culture that writes a decimal comma.
+    Private Shared Sub InGerman(ByVal action As Action)
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    ' The numFmtId of the cell format that the stored cell takes, as Excel reads the file.
+    Private Shared Function StoredNumFmtId(ByVal file As String, ByVal relId As String, ByVal cellRef As String) As UInteger
+        Using doc = Packaging.SpreadsheetDocument.Open(file, False)
+            Dim cell = CType(doc.WorkbookPart.GetPartById(relId), Packaging.WorksheetPart).Worksheet.Descendants(Of Spreadsheet.Cell)().First(Function(c) c.CellReference.Value = cellRef)
+            Return doc.WorkbookPart.WorkbookStylesPart.Stylesheet.CellFormats.Elements(Of Spreadsheet.CellFormat)().ElementAt(CInt(cell.StyleIndex.Value)).NumberFormatId.Value
+        End Using
+    End Function
+
     <Fact>
     Public Sub CellValues_AreReadAndWritten_AndKeptBySave()
         Dim file = NewBook()
@@ -66,6 +85,25 @@ Public Class WorkbookTests
         Assert.Equal(#3/15/2011#, ws.Cells(3, 3).Value)
         Assert.Equal("$A$2:$C$3", ws.UsedRange.Address)
         wb.Close()
+
+        ' Styles that hold the date format already, with no cell format using it; written where a
+        ' decimal comma is the custom, read back as Excel reads it.
+        file = GeneratedWorkbook.Make(Path.Combine(folder, "datefmt.xlsx"), , Function(x) x.Replace("formatCode=""0.00""", "formatCode=""dd/mm/yyyy;@"""))
+        dt = New DataTable()
+        dt.Columns.Add("Sum", GetType(String))
+        dt.Columns.Add("Qty", GetType(Double))
+        dt.Columns.Add("Day", GetType(Date))
+        dt.Rows.Add("=B2*2", 2.5, #3/14/2011 12:00:00 PM#)
+        wb = excel.OpenWorkbook(file)
+        InGerman(Sub() wb.Sheets("Other").CopyFromDataHolder(dt, 2))
+        wb = Reopen(wb, file)
+
+        ws = wb.Sheets("Other")
+        Assert.Equal("B2*2", ws.Cells(2, 1).Value)
+        Assert.Equal("2.5", ws.Cells(2, 2).Value)
+        Assert.Equal(#3/14/2011 12:00:00 PM#, ws.Cells(2, 3).Value)
+        wb.Close()
+        Assert.Equal(164UI, StoredNumFmtId(file, "rId2", "C2"))
     End Sub
 
     <Fact>
@@ -115,6 +153,18 @@ Public Class WorkbookTests
         Assert.Throws(Of Exception)(Function() wb.Names("Total"))
         Assert.Throws(Of Exception)(Function() wb.Application.Range("Total"))
         wb.Close()
+
+        ' The first name of a workbook that has calculation settings goes before them.
+        file = GeneratedWorkbook.Make(Path.Combine(folder, "calc.xlsx"), , Function(x) x.Replace("<definedNames><definedName name=""RawData"">Data!$A$1:$B$1</definedName></definedNames>", "<calcPr calcId=""145621""/>"))
+        wb = excel.OpenWorkbook(file)
+        ws = wb.Sheets("Data")
+        ws.Range(ws.Cells(3, 1), ws.Cells(4, 2)).Name = "Data!Block"
+        wb = Reopen(wb, file)
+        Assert.Equal("$A$3:$B$4", wb.Application.Range("Block").Address)
+        wb.Close()
+        Using doc = Packaging.SpreadsheetDocument.Open(file, False)
+            Assert.Equal({"sheets", "definedNames", "calcPr"}, doc.WorkbookPart.Workbook.ChildElements.Select(Function(e) e.LocalName))
+        End Using
     End Sub
 
     <Fact>
@@ -148,6 +198,15 @@ Public Class WorkbookTests
         Assert.Equal("Made by the tests", wb.BuiltinDocumentProperties.Item("Comments").Value)
         Assert.Equal("Generator", wb.BuiltinDocumentProperties.Item("Author").Value)
         Assert.Throws(Of Exception)(Function() wb.BuiltinDocumentProperties.Item("Subject"))
+        wb.Close()
+
+        ' A core.xml without title and description, as Excel often writes it.
+        file = GeneratedWorkbook.Make(Path.Combine(folder, "bare.xlsx"), , Function(x) x.Replace("<dc:title>Template</dc:title>", "").Replace("<dc:description></dc:description>", ""))
+        wb = excel.OpenWorkbook(file)
+        Assert.Equal("", wb.BuiltinDocumentProperties.Item("Comments").Value)
+        wb.BuiltinDocumentProperties.Item("Title").Value = "Added"
+        wb = Reopen(wb, file)
+        Assert.Equal("Added", wb.BuiltinDocumentProperties.Item("Title").Value)
         wb.Close()
     End Sub
 
@@ -229,6 +288,37 @@ Public Class WorkbookTests
         Assert.Equal(#3/14/2011#, ws.Cells(2, 2).Value)
         Assert.Equal("Data!A1:B3", wb.Names("RawData").Value)
         wb.Close()
+
+        ' A sheet name with a space and a quote; values written where a decimal comma is the custom.
+        file = GeneratedWorkbook.Make(Path.Combine(folder, "quoted.xlsx"), , Function(x) x.Replace("name=""Data""", "name=""Sales '11"""))
+        dt = New DataTable()
+        dt.Columns.Add("Sum", GetType(String))
+        dt.Columns.Add("Qty", GetType(Double))
+        dt.Columns.Add("Day", GetType(Date))
+        dt.Columns.Add("Paid", GetType(Boolean))
+        dt.Rows.Add("=B2*2", 2.5, #3/14/2011 12:00:00 PM#, True)
+        InGerman(Sub() Call New ALOpenXMLRender().DataToSheet(dt, file, "Sales '11"))
+
+        wb = excel.OpenWorkbook(file)
+        ws = wb.Sheets("Sales '11")
+        Assert.Equal("B2*2", ws.Cells(2, 1).Value)
+        Assert.Equal("2.5", ws.Cells(2, 2).Value)
+        Assert.Equal(#3/14/2011 12:00:00 PM#, ws.Cells(2, 3).Value)
+        Assert.Equal("1", ws.Cells(2, 4).Value)
+        Assert.Equal("'Sales ''11'!A1:D2", wb.Names("RawData").Value)
+        wb.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SaveAs_OntoAnExistingFile_Throws_AndLeavesTheWorkbookOpen()
+        Dim file = NewBook()
+        Dim taken = GeneratedWorkbook.Make(Path.Combine(folder, "taken.xlsx"))
+        Dim wb = excel.OpenWorkbook(file)
+        wb.Sheets("Data").Cells(2, 1).Value = "kept"
+
+        Assert.ThrowsAny(Of IOException)(Sub() wb.SaveAs(taken))
+        Assert.Equal("kept", wb.Sheets("Data").Cells(2, 1).Value)
+        wb.Close()
     End Sub
 
     <Fact>
@@ -244,6 +334,10 @@ Public Class WorkbookTests
         Assert.Equal("Region", ws.Cells(3, 3).Value)
         Assert.Equal("2011", ws.Cells(4, 4).Value)
         wb.Close()
+        Using doc = Packaging.SpreadsheetDocument.Open(file, False)
+            Dim sheetData = Xml.Linq.XDocument.Load(doc.WorkbookPart.GetPartById("rId2").GetStream()).Root.Elements().First()
+            Assert.Equal("", String.Concat(sheetData.Nodes().OfType(Of Xml.Linq.XText)()).Trim())
+        End Using
         Assert.Throws(Of Exception)(Function() New ALOpenXMLRender().ParametersToSheet(file, "Missing", ""))
     End Sub
 End Class
