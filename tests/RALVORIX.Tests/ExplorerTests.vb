@@ -101,6 +101,17 @@ Public Class ExplorerTests
         Assert.Equal("Archive", archived.Text)
         Assert.Equal("Tenant Threaded (renamed) is in use", archived.Nodes(0).Text)
         Assert.Equal({"Archive: Tenant Threaded (renamed) is in use"}, errors)
+
+        ' Two jobs at once: each node shows its own job's outcome, not the other's.
+        explorer.ContextMenuStrip.Items(0).PerformClick()
+        Dim renamedAgain As TreeNode = threads.Tree.Nodes.Cast(Of TreeNode)().Last()
+        explorer.ContextMenuStrip.Items(1).PerformClick()
+        Dim archivedAgain As TreeNode = threads.Tree.Nodes.Cast(Of TreeNode)().Last()
+        Threading.Thread.Sleep(1000)
+        WaitFor(Function() renamedAgain.Nodes.Count > 0 AndAlso archivedAgain.Nodes.Count > 0)
+        Assert.Equal("Completed", renamedAgain.Nodes(0).Text)
+        Assert.Equal("Fail", archivedAgain.Nodes(0).ImageKey)
+        Assert.Equal(2, errors.Count)
     End Sub
 
     <Fact>
