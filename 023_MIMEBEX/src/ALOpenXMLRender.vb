@@ -52,7 +52,7 @@ Public Class ALOpenXMLRender
         nsm.AddNamespace("s", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
 
         'get the sheet node with the specified name
-        Dim sheetNodeXPath As String = String.Format("//d:sheet[@name='{0}']", sheetName)
+        Dim sheetNodeXPath As String = String.Format("//d:sheet[@name={0}]", ToXPathLiteral(sheetName))
         Dim sheetNode As XmlNode = wbDoc.SelectSingleNode(sheetNodeXPath, nsm)
         If sheetNode IsNot Nothing Then
             Dim sheetRelId As XmlAttribute = sheetNode.Attributes("r:id")
@@ -320,7 +320,7 @@ Public Class ALOpenXMLRender
         nsm.AddNamespace("d", "http://schemas.openxmlformats.org/spreadsheetml/2006/main")
 
         'get the sheet node with the specified name
-        Dim sheetNodeXPath As String = String.Format("//d:sheet[@name='{0}']", sheetName)
+        Dim sheetNodeXPath As String = String.Format("//d:sheet[@name={0}]", ToXPathLiteral(sheetName))
         Dim sheetNode As XmlNode = wbDoc.SelectSingleNode(sheetNodeXPath, nsm)
         Dim sheetDoc As New XmlDocument(nt)
         If sheetNode IsNot Nothing Then

@@ -203,7 +203,7 @@ Module modExcelOpenXML
         Return sheetDoc
     End Function
 
-    Private Function ToXPathLiteral(ByVal value As String) As String
+    Friend Function ToXPathLiteral(ByVal value As String) As String
         If Not value.Contains("'") Then Return "'" & value & "'"
         If Not value.Contains("""") Then Return """" & value & """"
         Return "concat('" & value.Replace("'", "', ""'"", '") & "')"
