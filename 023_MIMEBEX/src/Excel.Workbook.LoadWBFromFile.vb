@@ -18,13 +18,13 @@ Partial Public Class Workbook
         Me.WBXDocument = XDocument.Parse(wbDoc.OuterXml)
 
         '-- Load the shared strings.
-        Dim chartsPart As SharedStringTablePart = gMainWorkbook.OXMLDocument.WorkbookPart.SharedStringTablePart
+        Dim sharedStringPart As SharedStringTablePart = gMainWorkbook.OXMLDocument.WorkbookPart.SharedStringTablePart
 
         ' A package may have no shared string part, and then mssxDoc is left as it was.
-        If chartsPart IsNot Nothing Then
-            If chartsPart.SharedStringTable IsNot Nothing Then
+        If sharedStringPart IsNot Nothing Then
+            If sharedStringPart.SharedStringTable IsNot Nothing Then
                 Dim ssDoc As New XmlDocument
-                Using ssStream As System.IO.Stream = chartsPart.GetStream()
+                Using ssStream As System.IO.Stream = sharedStringPart.GetStream()
                     ssDoc.Load(ssStream)
                 End Using
                 mssxDoc = XDocument.Parse(ssDoc.OuterXml)
