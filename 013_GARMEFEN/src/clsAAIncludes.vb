@@ -220,16 +220,15 @@ Public Class CSAASSubscriptionPackage
         End Set
     End Property
     ''' <summary>
-    ''' Loaded once on first read; later changes to FKDummyCurrencyID do not reload it. Throws if
-    ''' the first lookup fails.
+    ''' Loaded once on first read; later changes to FKDummyCurrencyID do not reload it. Throws while
+    ''' the lookup fails.
     ''' </summary>
     Public ReadOnly Property DummyCurrency() As CSAASCurrency
         Get
             If mobjCurrency Is Nothing Then
                 mobjCurrency = New CSAASCurrency
-                ' The object is cached before this check, so only the first read after a failed
-                ' lookup throws.
                 If Not mobjCurrency.GetByID(mlngFKCurrencyID) Then
+                    mobjCurrency = Nothing
                     Throw New Exception("Invalid currency id : " & CStr(mlngFKCurrencyID))
                 End If
             End If
