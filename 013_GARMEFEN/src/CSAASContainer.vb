@@ -51,7 +51,7 @@ Public Class CSAASContainer
     ''' </summary>
     Public ReadOnly Property ContainerConnection() As CSAASConnection
         Get
-            ContainerConnection = New CSAASConnection("")
+            ContainerConnection = New CSAASConnection(ConnectionString)
             ContainerConnection.GetByID(ConnectionId)
         End Get
     End Property
