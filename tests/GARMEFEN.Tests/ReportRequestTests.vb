@@ -56,6 +56,7 @@ Public Class ReportRequestTests
         Dim request As New CRequest(RepositoryFixture.ConnectionString)
 
         Assert.True(request.CancelRequest(first))
+        ' Cancelling again changes no value and still succeeds.
         Assert.True(request.CancelRequest(first))
         request = New CRequest(RepositoryFixture.ConnectionString)
         request.GetRequestsByUser("cat", "pw")

@@ -107,6 +107,7 @@ Public Class ExplorerTests
         Dim renamedAgain As TreeNode = threads.Tree.Nodes.Cast(Of TreeNode)().Last()
         explorer.ContextMenuStrip.Items(1).PerformClick()
         Dim archivedAgain As TreeNode = threads.Tree.Nodes.Cast(Of TreeNode)().Last()
+        ' Both jobs end before either completion is handled on this thread.
         Threading.Thread.Sleep(1000)
         WaitFor(Function() renamedAgain.Nodes.Count > 0 AndAlso archivedAgain.Nodes.Count > 0)
         Assert.Equal("Completed", renamedAgain.Nodes(0).Text)
