@@ -191,6 +191,8 @@ Public Class CData
 
         Catch obException As System.Exception
             Try
+                ' Likewise a string without a driver or DSN is no ODBC string: a SQL Server one goes on.
+                If connString.IndexOf("Driver=", StringComparison.OrdinalIgnoreCase) < 0 AndAlso connString.IndexOf("DSN=", StringComparison.OrdinalIgnoreCase) < 0 Then Throw New ArgumentException("No ODBC driver")
                 Dim con As New OdbcConnection(connString)
                 mstrProviderType = "ODBC"
                 Return con
@@ -298,16 +300,17 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Any provider type other than SQL or OLEDB is treated as ODBC.
+    ''' Any provider type other than SQL or OLEDB is treated as ODBC. The command joins the open
+    ''' transaction, if any.
     ''' </summary>
     Private Function _GetRightAdapter(ByVal strSQL As String) As IDataAdapter
         Select Case Me.ProviderType
             Case "SQL"
-                Return New SqlDataAdapter(New SqlCommand(strSQL, DirectCast(Connection, SqlConnection)))
+                Return New SqlDataAdapter(New SqlCommand(strSQL, DirectCast(Connection, SqlConnection), If(mblnInTrans, mtrnTrans, Nothing)))
             Case "OLEDB"
-                Return New OleDbDataAdapter(New OleDbCommand(strSQL, DirectCast(Connection, OleDbConnection)))
+                Return New OleDbDataAdapter(New OleDbCommand(strSQL, DirectCast(Connection, OleDbConnection), If(mblnInTrans, mtrnTrans, Nothing)))
             Case Else 'ODBC
-                Return New OdbcDataAdapter(New OdbcCommand(strSQL, DirectCast(Connection, OdbcConnection)))
+                Return New OdbcDataAdapter(New OdbcCommand(strSQL, DirectCast(Connection, OdbcConnection), If(mblnInTrans, mtrnTrans, Nothing)))
         End Select
 
     End Function
@@ -347,9 +350,11 @@ L0:
         _EnsureConnOpen()
         Dim oCmd As DbCommand = Connection.CreateCommand()
         oCmd.CommandText = strSQL
+        If mblnInTrans Then oCmd.Transaction = mtrnTrans
         ' Returns the first column of the first row, or Nothing when there are no rows.
         Dim val As Object = oCmd.ExecuteScalar
-        Connection.Close()
+        ' Closing would roll an open transaction back.
+        If Not mblnInTrans Then Connection.Close()
         Return val
     End Function
 
@@ -360,7 +365,7 @@ L0:
         da = _GetRightAdapter(strSQL)
         _EnsureConnOpen()
         da.Fill(ds)
-        Connection.Close()
+        If Not mblnInTrans Then Connection.Close()
 
         ' Returns Nothing when the statement yields no result set.
         If ds.Tables.Count > 0 Then
@@ -401,7 +406,7 @@ L0:
             nCount = nCount + 1
         End While
 
-        Connection.Close()
+        If Not mblnInTrans Then Connection.Close()
 
 
         Return arrStr
@@ -543,6 +548,7 @@ L0:
         Catch ex As ArgumentNullException
             ' Mono's OdbcConnection has no schema collections: the information_schema view answers instead.
             Dim cmd As DbCommand = Connection.CreateCommand()
+            If mblnInTrans Then cmd.Transaction = mtrnTrans
             cmd.CommandText = "SELECT COUNT(*) FROM information_schema.tables WHERE table_name = ? AND (table_schema = ? OR table_catalog = ?)"
             For Each strVal As String In New String() {Name, Connection.Database, Connection.Database}
                 Dim prm As DbParameter = cmd.CreateParameter()

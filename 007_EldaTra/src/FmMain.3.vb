@@ -318,10 +318,10 @@ Partial Public Class FmMain
             ' The selected index maps into gArrUserIds. With no selection the lookup throws and
             ' the error handler reports it.
             If objUser.GetByID(Me.gArrUserIds.Item(Me.lstUsers.SelectedIndex)) = True Then
-                ' The current password is offered as the default. Cancelling leaves it unchanged,
-                ' but the name is still returned. An empty entry that is not cancelled saves an
-                ' empty password.
-                StrInput = alInputBox(My.Resources.ENTER_NEW_PASSWORD, objUser.Password, True, False, False, blnCancelled)
+                ' The box starts empty: the current password is not shown. Cancelling leaves it
+                ' unchanged, but the name is still returned. An empty entry that is not cancelled
+                ' saves an empty password.
+                StrInput = alInputBox(My.Resources.ENTER_NEW_PASSWORD, "", True, False, False, blnCancelled)
                 strName = objUser.Name
                 If blnCancelled = False Then
                     objUser.Password = StrInput

@@ -340,9 +340,9 @@ Public Class ALJournal
         ' Null and empty values both become an empty field.
         If String.IsNullOrEmpty(FieldStr) Then Return ""
 
-        ' Only values containing a comma are wrapped in double quotes. All other values pass
-        ' through unchanged.
-        If FieldStr.Contains(",") Then FieldStr = """" & FieldStr & """"
+        ' Values containing a comma, a double quote or a line break are wrapped in double quotes,
+        ' with embedded quotes doubled. All other values pass through unchanged.
+        If FieldStr.Contains(",") Or FieldStr.Contains("""") Or FieldStr.Contains(vbCr) Or FieldStr.Contains(vbLf) Then FieldStr = """" & FieldStr.Replace("""", """""") & """"
         Return FieldStr
     End Function
 

@@ -712,6 +712,7 @@ Public Class CSAASConnectionCustomErrorGroupItem
 		AddFieldPropertyMap("ado_err_num", "ADOErrNumber", SQLFormatEnum.SQLNumber)
 		AddFieldPropertyMap("native_err_num", "NativeErrNumber", SQLFormatEnum.SQLNumber)
 		AddFieldPropertyMap("sqlstate_code", "SQLStateCode", SQLFormatEnum.SQLString)
+		AddFieldPropertyMap("custom_description", "CustomDescription", SQLFormatEnum.SQLString)
 	End Sub
 
 	Protected Overrides Sub SetForeignObjectExposers()

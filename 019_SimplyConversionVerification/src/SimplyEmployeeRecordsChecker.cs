@@ -329,7 +329,7 @@ namespace Simply.Conversion.Verification
                             DataTable table = new DataTable();
                             adapter.Fill(table);
                             bool fixOK = CreateMissingRows(table, invalidRecord);
-                            if (fixOK)
+                            if (fixOK && table.GetChanges() != null)
                             {
                                 DataTable changes = table.GetChanges();
                                 foreach (DataRow row in changes.Rows)

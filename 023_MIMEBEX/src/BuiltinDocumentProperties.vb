@@ -9,7 +9,7 @@ Imports System.Linq
 Public Class BuiltinDocumentProperties
     Private mobjOXMLDoc As SpreadsheetDocument
     Private mxdocCore As XDocument
-    Private WithEvents mobjDocCurrProp As BuiltinDocumentProperty
+    Private mobjDocCurrProp As BuiltinDocumentProperty  '==== the property whose event is being answered
 #Region "Constructor, Init etc"
     Friend Sub New(ByVal OXMLDoc As SpreadsheetDocument)
         Me.mobjOXMLDoc = OXMLDoc
@@ -51,17 +51,24 @@ Public Class BuiltinDocumentProperties
     ''' <returns>BuiltinDocumentProperty</returns>
     Public ReadOnly Property Item(ByVal Index As Object) As BuiltinDocumentProperty
         Get
-            ' Each call replaces the single WithEvents field, so only the most recently returned
-            ' property is still wired to the handlers below.
-            mobjDocCurrProp = New BuiltinDocumentProperty(GetBuiltInPropTagName(Index))
-            Return mobjDocCurrProp
+            ' Each property handed out gets its own handlers, so every one stays wired to this document.
+            Dim objProp As New BuiltinDocumentProperty(GetBuiltInPropTagName(Index))
+            AddHandler objProp.ValueGet, Sub(t As String)
+                                             mobjDocCurrProp = objProp
+                                             mobjDocCurrProp_ValueGet(t)
+                                         End Sub
+            AddHandler objProp.ValueSet, Sub(t As String, v As String)
+                                             mobjDocCurrProp = objProp
+                                             mobjDocCurrProp_ValueSet(t, v)
+                                         End Sub
+            Return objProp
         End Get
     End Property
 
     ''' <summary>
     ''' Gets value from file core.xml element 
     ''' </summary>
-    Private Sub mobjDocCurrProp_ValueGet(ByVal elementTagName As String) Handles mobjDocCurrProp.ValueGet
+    Private Sub mobjDocCurrProp_ValueGet(ByVal elementTagName As String)
         ' The prefix is dropped and elements are matched by local name only, so "dc:title" matches
         ' any element named title, whatever its namespace. The first match wins, and a missing
         ' element reads as an empty string.
@@ -73,7 +80,7 @@ Public Class BuiltinDocumentProperties
     ''' <summary>
     ''' Sets String value for elemnt in xml file docProps/core.xml 
     ''' </summary>
-    Private Sub mobjDocCurrProp_ValueSet(ByVal elementTagName As String, ByVal value As String) Handles mobjDocCurrProp.ValueSet
+    Private Sub mobjDocCurrProp_ValueSet(ByVal elementTagName As String, ByVal value As String)
         ' This searches below the root, so the root element itself is never matched.
         Dim tagName As String = Mid(elementTagName, InStr(elementTagName, ":") + 1)
         Dim xc As XElement = (From x As XElement In XDoc.Root.Descendants Where x.Name.LocalName = tagName).FirstOrDefault

@@ -15,7 +15,7 @@ Public Class Worksheet
     Private mobjWB As Workbook
     Private mobjNames As Names  '==== Holding all NAME elements for this worksheet
 
-    Private WithEvents mobjCell As Cell
+    Private mobjCell As Cell  '==== the cell whose ValueGet is being answered
 
     Public ReadOnly Property Index() As Integer
         Get
@@ -126,8 +126,14 @@ Public Class Worksheet
 
     Default Public ReadOnly Property Cells(ByVal rowNr As Long, ByVal colNr As Long) As Cell
         Get
-            mobjCell = New Cell(rowNr, colNr)
-            Return mobjCell
+            '==== each cell gets its own handlers, so every cell handed out stays wired to this sheet
+            Dim objCell As New Cell(rowNr, colNr)
+            AddHandler objCell.ValueGet, Sub(r As Long, c As Long)
+                                             mobjCell = objCell
+                                             mobjCell_ValueGet(r, c)
+                                         End Sub
+            AddHandler objCell.ValueSet, AddressOf mobjCell_ValueSet
+            Return objCell
         End Get
     End Property
 
@@ -209,7 +215,7 @@ Public Class Worksheet
         Return False
     End Function
 
-    Private Sub mobjCell_ValueGet(ByVal rowNr As Long, ByVal colNr As Long) Handles mobjCell.ValueGet
+    Private Sub mobjCell_ValueGet(ByVal rowNr As Long, ByVal colNr As Long)
         Dim strCellID As String = ""
         strCellID = GetColumnNameFromInt(colNr) & CType(rowNr, String)
         Dim correctNode = (From node In Me.SheetXDoc.<worksheet>.<sheetData>.<row>.<c> Select New With {.node = node, .iCellNr = CType(GetIntFromColumnName(GetAlphaPart(CType(node.@r.ToString, String))), Long)}).FirstOrDefault(Function(no) no.node.@r.ToString = strCellID)
@@ -378,7 +384,7 @@ Public Class Worksheet
 
 #End Region
 
-    Private Sub mobjCell_ValueSet(ByVal rowNr As Long, ByVal colNr As Long, ByVal value As Object) Handles mobjCell.ValueSet
+    Private Sub mobjCell_ValueSet(ByVal rowNr As Long, ByVal colNr As Long, ByVal value As Object)
         Dim oldStyleVal As String = Nothing
         Dim cellID As String
         cellID = GetCellId(rowNr, colNr)

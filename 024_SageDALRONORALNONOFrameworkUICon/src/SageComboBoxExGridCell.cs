@@ -61,9 +61,10 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             if (c != null)
             {
                 c.DropDownStyle = DropDownStyle;
-                c.DataSource = null;
-                foreach (object o in Items)
-                    c.Items.Add(o);
+                c.DataSource = DataSource;
+                if (DataSource == null)
+                    foreach (object o in Items)
+                        c.Items.Add(o);
 
                 c.Text = initialFormattedValue != null ? initialFormattedValue.ToString() : string.Empty;
                 c.BorderStyle = BorderStyle;

@@ -54,6 +54,14 @@ namespace Sage.DALRONO.RALNONO.Framework.UI.Controls
             }
         }
 
+        /// <remarks/>
+        protected override void OnDataGridViewChanged()
+        {
+            base.OnDataGridViewChanged();
+            if (m_hotspotRegion != null && DataGridView == null)
+                m_hotspotRegion.Parent = null;
+        }
+
         internal HotSpotRegion HotSpotRegion
         {
             get

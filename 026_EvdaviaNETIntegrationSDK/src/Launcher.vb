@@ -438,9 +438,7 @@ Public Class Launcher
 
     Public Function LaunchReportRequest(ByVal RequestID As Long) As Integer Implements ILauncher.LaunchReportRequest
         Assertions.RequestAssertions(_ConnectionString, RequestID)
-        ' ShowCommand is True, so the command is always shown first. Clearing or cancelling it
-        ' skips the launch and returns 0.
-        Return LaunchBICore("-RQ" & RequestID.ToString, False, True, True)
+        Return LaunchBICore("-RQ" & RequestID.ToString, False)
     End Function
 
     Public Function LaunchReportRequestUnattended(ByVal RequestID As Long) As Integer Implements ILauncher.LaunchReportRequestUnattended

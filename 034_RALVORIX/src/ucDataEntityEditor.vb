@@ -30,13 +30,13 @@ Public Class ucDataEntityEditor
         Dim lngTopIncrement As Integer = 30
         Dim lngTop As Integer = 10
         Dim objEntity As Object
-        Dim objList As Collection
+        Dim objList As IEnumerable
         Dim blnExposedAsForeignClass As Boolean
         Dim objForeignClassInstance As Object
         Dim objListView As ListView
         Dim objItem As ListViewItem
         Dim objChildClassInstance As Object
-        Dim objChildItems As Collection
+        Dim objChildItems As IEnumerable
         Dim objChildFieldPropertyConfig As Object
 
 
@@ -311,8 +311,8 @@ Public Class ucDataEntityEditor
                     objComboBox = objControl
                     ' The stored value is read from the selected item's ValueMember, which
                     ' ShowData sets to "ID", so a pick list saves the chosen record's ID rather
-                    ' than its display text.
-                    CallByName(Me.DataEntity, objControl.Tag, CallType.Let, CallByName(objComboBox.SelectedItem, objComboBox.ValueMember, CallType.Get))
+                    ' than its display text. With nothing selected the property keeps its value.
+                    If objComboBox.SelectedItem IsNot Nothing Then CallByName(Me.DataEntity, objControl.Tag, CallType.Let, CallByName(objComboBox.SelectedItem, objComboBox.ValueMember, CallType.Get))
                 ElseIf TypeOf (objControl) Is TextBox Then
                     CallByName(Me.DataEntity, objControl.Tag, CallType.Let, objControl.Text)
                 End If

@@ -101,8 +101,8 @@ Public Class ucJoiner
             End Get
         End Property
         ''' <summary>
-        ''' LeftTable, RightTable, LeftField, RightField, LeftLocation and RightLocation swap their
-        ''' two sources when polarity is reversed.
+        ''' LeftTable, RightTable, LeftField, RightField, LeftLocation, RightLocation, LeftHeight and
+        ''' RightHeight swap their two sources when polarity is reversed.
         ''' </summary>
         Public ReadOnly Property LeftTable() As String
             Get
@@ -160,12 +160,12 @@ Public Class ucJoiner
         End Property
         Public ReadOnly Property LeftHeight() As Int32
             Get
-                Return mctlLeftEntityControl.Height
+                Return If(mblnLeftToRight, mctlLeftEntityControl, mctlRightEntityControl).Height
             End Get
         End Property
         Public ReadOnly Property RightHeight() As Int32
             Get
-                Return mctlRightEntityControl.Height
+                Return If(mblnLeftToRight, mctlRightEntityControl, mctlLeftEntityControl).Height
             End Get
         End Property
 
@@ -646,10 +646,9 @@ Public Class ucJoiner
 
             ctlRight.Location = New Point(vLeftBegin, vRightBegin)
             ctlRight.Height = lRightHeight
+            ' The stored left and right already follow the saved polarity, so the join is built
+            ' from them as a normal, left-to-right join.
             objJoin = New CJoin(pnlHolder, varLeftTable, strLeftField, varRightTable, strRightField, enumJoinType)
-            ' Polarity is reversed whenever the stored right box lies further right than the
-            ' stored left box.
-            If vLeftBegin > lngLeftTableX Then objJoin.TogglePolarity()
             AddJoin(objJoin)
         Next
         DrawJoins()

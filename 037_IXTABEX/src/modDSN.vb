@@ -35,11 +35,12 @@ Module modDSN
         sDSNType = UCase(sDSNType)
         If Not SQLAllocEnv(hEnv) = -1 Then
             ' rc starts at 0, so the first fetch always runs, and any nonzero return ends the
-            ' loop.
+            ' loop before the buffers are read.
             Do Until Not rc = 0
                 rc = SQLDataSources(hEnv, 1, GetDSN, _
                                           1024, cbDSN, GetDesc, _
                                           1024, cbDesc)
+                If Not rc = 0 Then Exit Do
                 ' Trims the space-filled buffers to the lengths the driver manager reported.
                 sDSN = Left(GetDSN, cbDSN)
                 sDesc = Left(GetDesc, cbDesc)

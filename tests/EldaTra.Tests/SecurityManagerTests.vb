@@ -156,6 +156,23 @@ Public Class SecurityManagerTests
     End Sub
 
     <Fact>
+    Public Sub ChangeUserPassword_ShowsNotTheStoredPassword_SavesTheNewOne_AndCancelKeepsIt()
+        RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('fred', 'f-old', 1, 0)")
+        Start()
+        Users().SelectedItem = "fred"
+        Using prompts As New Ui.Prompts("f-new")
+            Assert.Equal("fred", Ui.Call(mForm, "ChangeUserPassword"))
+            Assert.Equal("", prompts.Defaults.Single())
+        End Using
+        Assert.Equal("f-new", RepositoryFixture.Scalar("SELECT pswd FROM accesor WHERE name = 'fred'"))
+
+        Using New Ui.Prompts(New Object() {Nothing})
+            Ui.Call(mForm, "ChangeUserPassword")
+        End Using
+        Assert.Equal("f-new", RepositoryFixture.Scalar("SELECT pswd FROM accesor WHERE name = 'fred'"))
+    End Sub
+
+    <Fact>
     Public Sub DeleteUser_RemovesTheUserAndItsRoleAssignments()
         RepositoryFixture.Exec("INSERT INTO accesor (name, pswd, type_id, barred) VALUES ('erin', 'e', 1, 0)")
         Dim userId = Count("SELECT MAX(id) FROM accesor")

@@ -9,7 +9,7 @@ Public Class Ui
     ''' <summary>
     ''' Answers the next modal forms in turn: a String types into an input box and presses OK,
     ''' Nothing presses its Cancel, a DialogResult answers a message box. The captions of the
-    ''' forms answered are kept in Seen.
+    ''' forms answered are kept in Seen, and the text each input box showed in Defaults.
     ''' </summary>
     Public Class Prompts
         Implements IDisposable
@@ -17,6 +17,7 @@ Public Class Ui
         Private ReadOnly mqueAnswers As Queue(Of Object)
         Private ReadOnly mlstAnswered As New List(Of Form)
         Public ReadOnly Seen As New List(Of String)
+        Public ReadOnly Defaults As New List(Of String)
 
         Public Sub New(ByVal ParamArray answers() As Object)
             mqueAnswers = New Queue(Of Object)(answers)
@@ -30,6 +31,7 @@ Public Class Ui
                 Seen.Add(f.Text)
                 Dim answer As Object = If(mqueAnswers.Count > 0, mqueAnswers.Dequeue(), DialogResult.Cancel)
                 If TypeOf f Is IXTABEX.frmInputString Then
+                    Defaults.Add(CType(f, IXTABEX.frmInputString).Value)
                     Dim buttons = f.Controls.OfType(Of IXTABEX.ucOKCancel)().First()
                     If answer Is Nothing Then
                         buttons.CancelButton.PerformClick()

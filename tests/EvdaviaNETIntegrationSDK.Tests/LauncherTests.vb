@@ -42,6 +42,21 @@ Public Class LauncherTests
         Assert.True(integrator.Launcher.LaunchReportRequestUnattended(requestID) > 0)
         Assert.NotNull(RepositoryFixture.EngineLine("-RQU" & requestID & " -Iann"))
 
+        ' An attended launch runs at once: no window stands in its way (a shown one is closed, which would cancel it).
+        Dim timer As New Windows.Forms.Timer With {.Interval = 500}
+        AddHandler timer.Tick, Sub()
+                                   For Each form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToArray()
+                                       form.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            Assert.True(integrator.Launcher.LaunchReportRequest(requestID) > 0)
+        Finally
+            timer.Stop()
+        End Try
+        Assert.NotNull(RepositoryFixture.EngineLine("-RQ" & requestID & " -Iann"))
+
         ' The same command, for a request server to run later, is handed over encrypted.
         Dim encrypted As String = integrator.Launcher.GetCommandEncrypted_LaunchReportRequestUnattended(requestID)
         Assert.NotEmpty(encrypted)

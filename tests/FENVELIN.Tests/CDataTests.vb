@@ -5,6 +5,8 @@ Public Class CDataTests
     <Fact>
     Public Sub UnderMono_TheConnectionFallsBackToOdbc()
         Assert.Equal("ODBC", New CData(conn).ProviderType)
+        ' A SQL Server string names neither an OLE DB provider nor an ODBC driver.
+        Assert.Equal("SQL", New CData("Server=127.0.0.1;Database=evdavia;User Id=enterprise;Password=enterprise").ProviderType)
     End Sub
 
     <Fact>
@@ -39,6 +41,18 @@ Public Class CDataTests
 
         Assert.Equal("Already in a transaction", ex.Message)
         db.RollBackTrans()
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteScalarAndGetDataTable_RunInsideAnOpenTransaction_AndCommitKeepsTheRow()
+        Dim db As New CData(conn)
+        db.BeginTrans()
+
+        db.ExecuteScalar("INSERT INTO licence (name, lic_type) VALUES ('TRN1', 3)")
+        Assert.Equal(1, db.GetDataTable("SELECT name FROM licence WHERE name = 'TRN1'").Rows.Count)
+        db.CommitTrans()
+
+        Assert.Equal(1L, CLng(New CData(conn).ExecuteScalar("SELECT COUNT(*) FROM licence WHERE name = 'TRN1'")))
     End Sub
 
     <Fact>

@@ -36,6 +36,11 @@ namespace Framework.Tests
             Assert.True(loaded.IsModified);
             loaded.Save();
             Assert.Equal(20m, Contact.Load(contact.ID).CreditLimit);
+            int open = DbOperationContext.OpenConnectionCount;
+            Assert.True(loaded.Lock());
+            Assert.True(loaded.TryLock());
+            Assert.True(loaded.LockAndCheckConcurrency());
+            Assert.Equal(open, DbOperationContext.OpenConnectionCount);
 
             loaded.Delete();
             Assert.False(loaded.DoesEntityExist(new KeyInfo<int>(contact.ID)));

@@ -166,6 +166,12 @@ namespace Framework.Tests
             contact.Name = "Somebody";
             Assert.Equal("reserved", Refused(() => contact.Name = "Nobody").Message);
 
+            contact.Validating += delegate(object sender, ValidatingEventArgs e)
+            {
+                e.ProblemList.Add(new ValidationProblem(ValidationResult.Error, e.TargetObject, "Name", "whole object"));
+            };
+            Assert.Equal("whole object", Assert.Throws<ValidationException>(() => contact.Validate()).ProblemList[0].Message);
+
             ValidationProblemList warnings = new ValidationProblemList();
             warnings.Add(new ValidationProblem(ValidationResult.Warning, contact, "Name", "just a warning"));
             Assert.True(warnings.HadNoErrors);

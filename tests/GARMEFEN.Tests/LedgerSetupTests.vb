@@ -39,4 +39,16 @@ Public Class LedgerSetupTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AJournalExportQuotesQuotesAndLineBreaks()
+        RepositoryFixture.Insert("INSERT INTO journals (description, reference, account_code, period, jrnl_year) VALUES (?, ?, '4000', 1, 2031)", "Pay ""Ann""", "R1" & vbLf & "R2")
+        Dim file = IO.Path.GetTempFileName()
+        Try
+            Call New ALJournal(RepositoryFixture.ConnectionString).ExportToCSV(file, 2031, False)
+            Assert.Contains(",'R1{LF}R2','Pay ''Ann''',".Replace("'", """").Replace("{LF}", vbLf), IO.File.ReadAllText(file))
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
 End Class

@@ -111,4 +111,16 @@ Public Class SaasTests
         Assert.Equal(1, CInt(other.ExecuteScalar("SELECT COUNT(*) FROM saas_customer_accesor WHERE fk_customer_id = 900001 AND fk_accesor_id = 900002")))
     End Sub
 
+    <Fact>
+    Public Sub AnErrorGroupItemKeepsItsDescription()
+        Dim item As New CSAASConnectionCustomErrorGroupItem
+        item.SQLStateCode = "08S01"
+        item.CustomDescription = "The link dropped"
+        item.Save()
+
+        Dim read As New CSAASConnectionCustomErrorGroupItem
+        Assert.True(read.GetByID(item.ID))
+        Assert.Equal("The link dropped", read.CustomDescription)
+    End Sub
+
 End Class

@@ -39,6 +39,7 @@ Public Class DialogTests
         Assert.True(driver.Shown)
         Assert.Contains("IxtabexSales=MariaDB Unicode", listed)
         Assert.Contains("IxtabexStock=MariaDB Unicode", listed)
+        Assert.Equal(listed.Distinct().Count(), listed.Count)
         Assert.Equal("IxtabexStock", picker.MyValue)
     End Sub
 

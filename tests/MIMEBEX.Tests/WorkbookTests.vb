@@ -55,9 +55,13 @@ Public Class WorkbookTests
         ws.Cells(1, 2).Value = 7
         ws.Cells(2, 3).Value = "new text"
         ws.Cells(2, 1).Value = "before"
+        Dim first = ws.Cells(1, 1), second = ws.Cells(2, 2)
+        Assert.Equal("Heading", first.Value)
+        first.Value = "kept"
         wb = Reopen(wb, file)
 
         ws = wb.Sheets(1)
+        Assert.Equal("kept", ws.Cells(1, 1).Value)
         Assert.Equal("7", ws.Cells(1, 2).Value)
         Assert.Equal("new text", ws.Cells(2, 3).Value)
         Assert.Equal("before", ws.Cells(2, 1).Value)
@@ -190,8 +194,9 @@ Public Class WorkbookTests
         Dim wb = excel.OpenWorkbook(file)
         Assert.Equal("Template", wb.BuiltinDocumentProperties.Item("Title").Value)
 
-        wb.BuiltinDocumentProperties.Item("title").Value = "Sales report"
+        Dim title = wb.BuiltinDocumentProperties.Item("title")
         wb.BuiltinDocumentProperties.Item("Comments").Value = "Made by the tests"
+        title.Value = "Sales report"
         wb = Reopen(wb, file)
 
         Assert.Equal("Sales report", wb.BuiltinDocumentProperties.Item("Title").Value)

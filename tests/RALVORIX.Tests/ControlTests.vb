@@ -41,7 +41,8 @@ Public Class ControlTests
     <Fact>
     Public Sub DataEntityEditor_SaveToAMaster_AndCancel_CloseTheEditorsWindow()
         For Each button In {"Save", "Cancel"}
-            Dim editor As New ucDataEntityEditor With {.DataEntity = New cTenant(conn) With {.Code = "ED", .Name = "Edited", .MasterRelation = New cTenant(conn)}}
+            ' The new record's ParentId matches no tenant, so its pick list has nothing selected.
+            Dim editor As New ucDataEntityEditor With {.DataEntity = New PickingTenant(conn) With {.Code = "ED", .Name = "Edited", .MasterRelation = New cTenant(conn)}}
             editor.ShowData()
             Dim window As New Form
             window.Controls.Add(editor)
@@ -51,6 +52,26 @@ Public Class ControlTests
 
             Assert.True(window.IsDisposed, button)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub Joiner_RestoresASavedJoinAsSaved()
+        Dim saved As String = String.Join(ucJoiner.PERSIST_FIELD_DELIMITER, {"1", "A", "id", "B", "a_id", "0", "0", "2", "200", "0", "100", "150"})
+        Dim joiner As New ucJoiner(0, True)
+        Dim holder As Control = joiner.Controls.Find("pnlHolder", True)(0)
+        For Each name In {"A", "B"}
+            Dim box As New ucJoinableEntity(name, {"id", "a_id"})
+            holder.Controls.Add(box)
+            box.StartMe()
+        Next
+
+        joiner.DePersist(saved)
+        Assert.Equal(saved, joiner.PersistJoinString())
+
+        ' Reversing the join ("Reverse Polarity") swaps the boxes' heights along with their places.
+        Dim joins As Collection = GetType(ucJoiner).GetField("mclnJoins", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(joiner)
+        joins(1).TogglePolarity()
+        Assert.Equal(String.Join(ucJoiner.PERSIST_FIELD_DELIMITER, {"1", "B", "a_id", "A", "id", "200", "0", "2", "0", "0", "150", "100"}), joiner.PersistJoinString())
     End Sub
 End Class
 
@@ -97,4 +118,36 @@ Public Class EditableThing
         End Select
         Return ""
     End Function
+End Class
+
+''' <summary>
+''' A tenant whose ParentId is picked from a list of the tenants, with its children (an ArrayList) in a grid.
+''' </summary>
+Public Class PickingTenant
+    Inherits cTenant
+    Public Property ParentId As Long
+    Public ReadOnly Property Children As New ArrayList
+
+    Public Sub New(ByVal conn As String)
+        MyBase.New(conn)
+    End Sub
+
+    Public ReadOnly Property Parent As cTenant
+        Get
+            Return Nothing
+        End Get
+    End Property
+
+    Protected Overrides Sub SetFieldPropertyMappings()
+        MyBase.SetFieldPropertyMappings()
+        AddFieldPropertyMap("parent_id", "ParentId", FENVELIN.CData.SQLFormatEnum.eNumeric)
+    End Sub
+
+    Protected Overrides Sub SetForeignObjectExposers()
+        AddForeignObjectExposer("ParentId", "Parent", GUIEditMethodEnum.ForeignClassList, New cTenant(ConnectionString))
+    End Sub
+
+    Protected Overrides Sub SetChildObjectExposers()
+        AddChildObjectExposer("Children", GUIEditMethodEnum.ChildClassGrid, New cTenant(ConnectionString))
+    End Sub
 End Class

@@ -65,6 +65,25 @@ namespace Simply.Conversion.Verification.Tests
         }
 
         [Fact]
+        public void EmployeeWithMoreDetailRowsThanExpectedIsNoError()
+        {
+            DbEngine dbEngine = SampleDatabase.Engine(SampleDatabase.Create());
+            SampleDatabase.Scalar("CREATE TABLE tCompPy5 (lId int, lLnkAcAcc int, nType smallint) SELECT seq AS lId, 0 AS lLnkAcAcc, 0 AS nType FROM seq_1_to_29");
+            SampleDatabase.Scalar("CREATE TABLE tCompPy6 (lId int, lLnkAcAcc int) SELECT seq AS lId, 0 AS lLnkAcAcc FROM seq_1_to_29");
+            SampleDatabase.Scalar("CREATE TABLE tEmpPy1 (lEmpId int, nType smallint, lIncId int)");
+            SampleDatabase.Scalar("CREATE TABLE tPySLY1 (lEmpId int, nType smallint, lIncId int)");
+            SampleDatabase.Scalar("CREATE TABLE tEmpPy2 (lEmpId int, nType smallint, lDedId int)");
+            SampleDatabase.Scalar("CREATE TABLE tPySLY2 (lEmpId int, nType smallint, lDedId int)");
+            SampleDatabase.Scalar("INSERT INTO tEmpPy1 SELECT 1, 0, seq FROM seq_1_to_29 UNION ALL SELECT 1, 0, 5");
+            SimplyEmployeeRecordsChecker checker = VerificationEngine.Instance.CheckEmployeeRecords(dbEngine, SampleDatabase.Version(dbEngine));
+            Assert.True(checker.HasRecordsToFix);
+
+            Assert.True(VerificationEngine.Instance.FixEmployeeRecords(checker));
+
+            Assert.Equal(30, SampleDatabase.Count("SELECT COUNT(*) FROM tEmpPy1"));
+        }
+
+        [Fact]
         public void WrongNextIdIsFoundAndReset()
         {
             DbEngine dbEngine = SampleDatabase.Engine(SampleDatabase.Create());

@@ -1131,13 +1131,15 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 		public virtual bool Lock()
 		{
 			bool lockSuccessful;
+			DbOperationContext dbOperation = null;
 			if (Log.IsInfoEnabled && Logger.IsCategoryEnabled(LogCategory.ObjectModel))
 			{
 				Log.InfoFormat(LogCategory.ObjectModel, "Locking {0}", this);
 			}
 			try
 			{
-				lockSuccessful = this.LockInternal(GetDefaultOperation(true));
+				dbOperation = GetDefaultOperation(true);
+				lockSuccessful = this.LockInternal(dbOperation);
 			}
 			catch (Exception e)
 			{
@@ -1146,6 +1148,13 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 					Log.ErrorFormat(LogCategory.ObjectModel, "Error during lock: {0}", e.ToString());
 				}
 				throw;
+			}
+			finally
+			{
+				if (dbOperation != null)
+				{
+					DisposeDefaultOperation(dbOperation);
+				}
 			}
 			return lockSuccessful;
 		}
@@ -1157,13 +1166,15 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 		public bool LockAndCheckConcurrency()
 		{
 			bool lockSuccessful;
+			DbOperationContext dbOperation = null;
 			if (Log.IsInfoEnabled && Logger.IsCategoryEnabled(LogCategory.ObjectModel))
 			{
 				Log.InfoFormat(LogCategory.ObjectModel, "Locking {0}", this);
 			}
 			try
 			{
-				lockSuccessful = this.LockAndCheckConcurrencyInternal(GetDefaultOperation(true));
+				dbOperation = GetDefaultOperation(true);
+				lockSuccessful = this.LockAndCheckConcurrencyInternal(dbOperation);
 			}
 			catch (Exception e)
 			{
@@ -1172,6 +1183,13 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
 					Log.ErrorFormat(LogCategory.ObjectModel, "Error during lock: {0}", e.ToString());
 				}
 				throw;
+			}
+			finally
+			{
+				if (dbOperation != null)
+				{
+					DisposeDefaultOperation(dbOperation);
+				}
 			}
 			return lockSuccessful;
 		}

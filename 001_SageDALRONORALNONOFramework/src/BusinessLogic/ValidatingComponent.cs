@@ -966,9 +966,9 @@ namespace Sage.DALRONO.RALNONO.Framework.BusinessLogic
                   }
                }
                // end foreach
-               OnValidating(problemList);
             }
          }
+         OnValidating(problemList);
          return problemList.HadNoErrors;
       }
 

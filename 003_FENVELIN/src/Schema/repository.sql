@@ -335,7 +335,8 @@ CREATE TABLE saas_connection_info_customerrorgroupitems (
   fk_errorgroup_id INT,
   ado_err_num INT,
   native_err_num INT,
-  sqlstate_code VARCHAR(255)
+  sqlstate_code VARCHAR(255),
+  custom_description VARCHAR(255)
 );
 
 CREATE TABLE saas_connection_info_customerrors (
