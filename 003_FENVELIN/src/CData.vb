@@ -61,27 +61,27 @@ Public Class CData
                     shadow = "Null"
                 Else
                     ' ISO order, which every database here reads whatever its language.
-                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd HH:mm:ss") & "'"
+                    shadow = "'" & CDate(sqlValue).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
             ElseIf type = SQLFormatEnum.eDateTime Then
                 If sqlValue = DateTime.MinValue Then
                     shadow = "Null"
                 Else
-                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd HH:mm:ss") & "'"
+                    shadow = "'" & CDate(sqlValue).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
             ElseIf type = SQLFormatEnum.eDateOnly Then
                 If sqlValue = DateTime.MinValue Then
                     shadow = "Null"
                 Else
                     ' The time of day is dropped here.
-                    shadow = "'" & Format(sqlValue, "yyyy-MM-dd") & "'"
+                    shadow = "'" & CDate(sqlValue).ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
             ElseIf type = SQLFormatEnum.eNumber Then
                 ' CLng writes the number, where ToString on an enum would give the member name.
                 If IsEnumValue(sqlValue) Then
                     shadow = CLng(sqlValue).ToString()
                 Else
-                    shadow = sqlValue.ToString()
+                    shadow = Convert.ToString(sqlValue, Globalization.CultureInfo.InvariantCulture)
                 End If
             Else
                 Throw New Exception("Invalid type passed to SQLFormatVal")

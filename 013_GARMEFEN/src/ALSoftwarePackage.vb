@@ -1049,10 +1049,12 @@ Public Class ALSoftwarePackage
         ns.Add("", "")
         Dim xmlS As New XmlSerializer(GetType(ALSoftwarePackage))
         ' XmlSerializer builds the result through the parameterless constructor, so the returned
-        ' object is in disconnected mode. Its ConnectionTypeId setter also runs during
-        ' deserialization and throws for an id that the lookup does not find.
+        ' object is in disconnected mode and then takes this instance's connection string. Its
+        ' ConnectionTypeId setter runs during deserialization, still on the default connection,
+        ' and throws for an id that the lookup does not find.
         Try
             DePersistsFromFile = CType(xmlS.Deserialize(s), ALSoftwarePackage)
+            DePersistsFromFile.ConnectionString = Me.ConnectionString
         Finally
             s.Close()
             s.Dispose()

@@ -67,6 +67,8 @@ namespace Simply.Conversion.Verification
 
             m_srcTableData = SrcXmlData.Tables[DatabaseTable.TableName];
             m_destTableData = DestXmlData.Tables[DatabaseTable.TableName];
+            if (DestTableData.PrimaryKey.Length == 0)
+                DestTableData.PrimaryKey = Array.ConvertAll(SrcTableData.PrimaryKey, column => DestTableData.Columns[column.ColumnName]);
 
             m_recordsToRemove = (DestTableData.Rows.Count > 0) ? new List<object[]>(DestTableData.Rows.Count) : new List<object[]>();
             m_recordsToAdd = (SrcTableData.Rows.Count > 0) ? new List<object[]>(SrcTableData.Rows.Count) : new List<object[]>();

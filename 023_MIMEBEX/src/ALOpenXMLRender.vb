@@ -20,13 +20,19 @@ Public Class ALOpenXMLRender
                         Select fmtid _
                         Order By fmtid Descending
         Dim numFmtsEl As XmlElement = stylesDoc.GetElementsByTagName("numFmts")(0)
+        If numFmtsEl Is Nothing Then
+            ' numFmts must be the first child of styleSheet.
+            numFmtsEl = stylesDoc.DocumentElement.PrependChild(stylesDoc.CreateElement("numFmts", stylesDoc.DocumentElement.NamespaceURI))
+            numFmtsEl.SetAttribute("count", "0")
+        End If
         numFmtsEl.Attributes("count").Value += 1
         Dim numFmtNodes As XmlNodeList = numFmtsEl.GetElementsByTagName("numFmt")
         Dim lastNumFmt As XmlNode = numFmtNodes(numFmtNodes.Count - 1)
-        Dim newNumFmt As XmlNode = lastNumFmt.Clone()
-        newNumFmt.Attributes("numFmtId").Value = CStr(numFmtIds.First() + 1)
-        newNumFmt.Attributes("formatCode").Value = "dd/mm/yyyy;@"
-        lastNumFmt.ParentNode.AppendChild(newNumFmt)
+        Dim newNumFmt As XmlElement = If(lastNumFmt IsNot Nothing, lastNumFmt.Clone(), stylesDoc.CreateElement("numFmt", numFmtsEl.NamespaceURI))
+        ' Custom number formats take ids from 164 on.
+        newNumFmt.SetAttribute("numFmtId", CStr(numFmtIds.DefaultIfEmpty(163).First() + 1))
+        newNumFmt.SetAttribute("formatCode", "dd/mm/yyyy;@")
+        numFmtsEl.AppendChild(newNumFmt)
 
         Dim cellXfsEl As XmlElement = stylesDoc.GetElementsByTagName("cellXfs")(0)
         Dim xfNodes As XmlNodeList = cellXfsEl.GetElementsByTagName("xf")

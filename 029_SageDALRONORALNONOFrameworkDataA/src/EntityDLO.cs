@@ -1543,6 +1543,7 @@ namespace Sage.DALRONO.RALNONO.Framework.DataAccess
             switch (parts)
             {
                 case SqlParts.Nothing:
+                case SqlParts.Limit:
                     sqlStr = SQL.Select;
                     break;
                 case SqlParts.Where:

@@ -7,8 +7,8 @@ Public Class ucJoiner
     ''' One row of the join type drop-down. Value holds the enumJoinType number.
     ''' </summary>
     Public Class JoinDropDownItem
-        Public DisplayText As String
-        Public Value As Long
+        Public Property DisplayText As String
+        Public Property Value As Long
     End Class
 
     Private Class CJoin
@@ -595,7 +595,8 @@ Public Class ucJoiner
     Public Sub DePersist(ByVal PersistString As String)
         ' Requires the entity controls to be on pnlHolder already, as after SetJoinSource.
         ' FindEntityControlByName returns Nothing for an unknown table, and the next use of that
-        ' control then fails. An empty string still splits into one row with too few fields.
+        ' control then fails. An empty string is a model saved with no joins, so there is nothing to restore.
+        If PersistString = "" Then Exit Sub
         Dim aJoinRows() As String = Split(PersistString, PERSIST_ROW_DELIMITER)
         Dim avFields
         Dim lCtr As Long

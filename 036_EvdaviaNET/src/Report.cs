@@ -297,7 +297,8 @@ namespace Evdavia.NET
                 evdaviaIntegration.DatabaseConnectionDetails.Password = dbc.Password;
             }
 
-            int iResult = evdaviaIntegration.Launcher.LaunchReport(System.Convert.ToInt64(base.ID));
+            // Parameter values reach the engine on a request, logged as LogRequest does (Excel, the default format).
+            int iResult = ParameterValues != null && ParameterValues.Length > 0 ? evdaviaIntegration.Launcher.LaunchReportRequest(LogRequest(1, ParameterValues)) : evdaviaIntegration.Launcher.LaunchReport(System.Convert.ToInt64(base.ID));
 
             return iResult;
         }

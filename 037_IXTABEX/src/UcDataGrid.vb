@@ -653,8 +653,8 @@ Partial Public Class UcDataGrid
     End Function
 
     Public Sub DeleteRecord(ByVal RowId As Integer)
-        'Added to deal with a potential exception if attempting to delete the last record in the grid
-        If RowId < thisDataGridView.RowCount - 1 Then
+        'Indexes past the last record (such as a grid's new-row slot) have no record in garrRows
+        If RowId < garrRows.Count Then
             Dim objData As CDataEntity = garrRows(RowId)
             objData.DeleteCurrent()
             thisDataGridView.Rows.RemoveAt(RowId)

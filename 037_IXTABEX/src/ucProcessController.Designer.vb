@@ -90,7 +90,7 @@ Partial Class ucProcessController
         '
         'btnStart
         '
-        Me.btnStart.Location = New System.Drawing.Point(328, 9)
+        Me.btnStart.Location = New System.Drawing.Point(107, 45)
         Me.btnStart.Name = "btnStart"
         Me.btnStart.Size = New System.Drawing.Size(85, 21)
         Me.btnStart.TabIndex = 3

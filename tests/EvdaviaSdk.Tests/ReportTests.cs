@@ -103,5 +103,14 @@ namespace EvdaviaSdk.Tests
             Assert.True(Report(repository, "1", "1").Run() > 0);
             Assert.NotNull(RepositoryFixture.EngineLine("-R1 -Iann"));
         }
+
+        [Fact]
+        public void RunningAReportWithAParameterValueRunsItsRequest()
+        {
+            Repository repository = Open();
+            Assert.True(Report(repository, "1", "1").Run("bob") > 0);
+            Request request = repository.PendingRequests.Cast<Request>().Single(r => r.ParameterString == "bob");
+            Assert.NotNull(RepositoryFixture.EngineLine("-RQ" + request.ID + " -Iann"));
+        }
     }
 }

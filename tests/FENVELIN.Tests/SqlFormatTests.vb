@@ -17,6 +17,19 @@ Public Class SqlFormatTests
     End Sub
 
     <Fact>
+    Public Sub SQLFormatVal_WritesTheInvariantLiteralWhateverTheCulture()
+        Dim saved = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            ' fi-FI writes a decimal comma and a dot between hours, minutes and seconds.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fi-FI")
+            Assert.Equal("1.5", CData.SQLFormatVal(1.5, CData.SQLFormatEnum.eNumber))
+            Assert.Equal("'2020-01-02 03:04:05'", CData.SQLFormatVal(#1/2/2020 3:04:05 AM#, CData.SQLFormatEnum.eDate))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SQLFormatVal_WritesNullForNothingAndNoDate_AndRefusesAnUnknownType()
         Assert.Equal("Null", CData.SQLFormatVal(Nothing, CData.SQLFormatEnum.eString))
         Assert.Equal("Null", CData.SQLFormatVal(DateTime.MinValue, CData.SQLFormatEnum.sqlDate))

@@ -80,6 +80,9 @@ namespace Framework.Tests
                 KeyInfoBase last = dlo.GetLastKey(out isFirst, SortedBy(ContactProperty.ID, PropertySortDirection.Ascending), operation);
                 Assert.Equal(new KeyInfo<int>(high.ID), last);
                 Assert.False(isFirst);
+                Assert.NotNull(dlo.GetFirstKey(out isLast, null, operation));
+                Assert.False(isLast);
+                Assert.NotNull(dlo.GetLastKey(out isFirst, new EntityFilter(), operation));
             }
 
             ContactList list = new ContactList();

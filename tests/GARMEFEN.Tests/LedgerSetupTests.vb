@@ -40,6 +40,18 @@ Public Class LedgerSetupTests
     End Sub
 
     <Fact>
+    Public Sub ANewPackageIsSavedToTheDatabaseOfTheInstanceLoadingIt()
+        Dim update = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(update, "<ALSoftwarePackage><Name>Cash pack</Name><GuidKey>{CASH-PACK}</GuidKey><Code>CASH</Code></ALSoftwarePackage>")
+        Try
+            Call New ALSoftwarePackage(RepositoryFixture.ConnectionString).LoadNewPackage(update)
+            Assert.Equal("CASH", RepositoryFixture.Scalar("SELECT code FROM software_package_type WHERE guid_key = '{CASH-PACK}'"))
+        Finally
+            IO.File.Delete(update)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AJournalExportQuotesQuotesAndLineBreaks()
         RepositoryFixture.Insert("INSERT INTO journals (description, reference, account_code, period, jrnl_year) VALUES (?, ?, '4000', 1, 2031)", "Pay ""Ann""", "R1" & vbLf & "R2")
         Dim file = IO.Path.GetTempFileName()

@@ -155,6 +155,10 @@ Public Class GridTests
 
             Dgv(grid).CurrentCell = Dgv(grid).Rows(RowOf(grid, "DEL2")).Cells(0)
             grid.DeleteRecord(RowOf(grid, "DEL2"))
+            Dim rows As Integer = grid.RowCount
+            grid.DeleteRecord(rows - 1)
+            Assert.Equal(rows - 1, grid.RowCount)
+            Assert.Equal(rows - 1, New cTenant(conn).GetListOf().Count)
         End Using
 
         Assert.False(New cTenant(conn).GetByID(t2.ID))

@@ -87,6 +87,14 @@ Public Class ProcessQueueTests
     End Sub
 
     <Fact>
+    Public Sub ShownStartButton_LiesWithinItsPanel()
+        Dim c As New ucProcessController()
+        c.ShowStartButton = True
+        Dim b = DialogDriver.Find(Of Button)(c, "btnStart")
+        Assert.True(b.Parent.ClientRectangle.Contains(b.Bounds), b.Bounds.ToString() & " in " & b.Parent.ClientRectangle.ToString())
+    End Sub
+
+    <Fact>
     Public Sub Start_WithoutACommand_Throws()
         Assert.Throws(Of Exception)(Sub() Call New ucProcessController().Start())
     End Sub

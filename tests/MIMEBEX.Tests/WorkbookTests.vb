@@ -312,6 +312,16 @@ Public Class WorkbookTests
         Assert.Equal("1", ws.Cells(2, 4).Value)
         Assert.Equal("'Sales ''11'!A1:D2", wb.Names("RawData").Value)
         wb.Close()
+
+        ' A template whose styles part holds no number formats of its own.
+        file = GeneratedWorkbook.Make(Path.Combine(folder, "nofmts.xlsx"), , Function(x) x.Replace("<numFmts count=""1""><numFmt numFmtId=""164"" formatCode=""0.00""/></numFmts>", ""))
+        dt = New DataTable()
+        dt.Columns.Add("Day", GetType(Date))
+        dt.Rows.Add(#3/14/2011#)
+        Call New ALOpenXMLRender().DataToSheet(dt, file, "Data")
+        wb = excel.OpenWorkbook(file)
+        Assert.Equal(#3/14/2011#, wb.Sheets("Data").Cells(2, 1).Value)
+        wb.Close()
     End Sub
 
     <Fact>

@@ -65,6 +65,8 @@ Public Class ControlTests
             box.StartMe()
         Next
 
+        ' A model saved with no joins restores to none.
+        joiner.DePersist(joiner.PersistJoinString())
         joiner.DePersist(saved)
         Assert.Equal(saved, joiner.PersistJoinString())
 
@@ -72,6 +74,11 @@ Public Class ControlTests
         Dim joins As Collection = GetType(ucJoiner).GetField("mclnJoins", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(joiner)
         joins(1).TogglePolarity()
         Assert.Equal(String.Join(ucJoiner.PERSIST_FIELD_DELIMITER, {"1", "B", "a_id", "A", "id", "200", "0", "2", "0", "0", "150", "100"}), joiner.PersistJoinString())
+
+        ' The join's pop-up menu lists the join types by caption, the current one selected.
+        GetType(ucJoiner).GetMethod("JoinClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(joiner, {joins(1), New Label, Nothing})
+        Dim menu As ContextMenuStrip = GetType(ucJoiner).GetProperty("cmnuJoinPopUp", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(joiner)
+        Assert.Equal("Outer Join", menu.Items.OfType(Of ToolStripComboBox)().Single().ComboBox.Text)
     End Sub
 End Class
 

@@ -1,7 +1,9 @@
 using System;
 using System.Data;
 using System.Data.Odbc;
+using System.Globalization;
 using System.IO;
+using System.Threading;
 using SQL_Planner.SQL_Execution;
 using Xunit;
 
@@ -125,6 +127,47 @@ namespace SQLPlanner.Tests
                 {
                     new OdbcCommand("DELETE FROM customers WHERE id = 9", conn).ExecuteNonQuery();
                 }
+            }
+        }
+
+        [Fact]
+        public void LeftJoinedTableWithSpacedNamesIsCopiedToTheWorkerDatabase()
+        {
+            using (OdbcConnection conn = new OdbcConnection(SourceDatabase.ConnectionString))
+            {
+                conn.Open();
+                new OdbcCommand("CREATE TABLE `notes 044` (id INT, `the key` VARCHAR(10), big BIGINT)", conn).ExecuteNonQuery();
+                try
+                {
+                    new OdbcCommand("INSERT INTO `notes 044` VALUES (1, 'k1', 3000000000)", conn).ExecuteNonQuery();
+                    SQLExecuter executer = new SQLExecuter(SourceDatabase.ConnectionString + ";InitStmt=SET sql_mode='ANSI_QUOTES'", false);
+                    executer.EvdaviaSQLStandardID = 8; // names double-quoted; a LEFT JOIN table gets its own worker table
+                    DataTable result = (DataTable)executer.Execute("SELECT orders.id, \"notes 044\".\"the key\", \"notes 044\".big FROM orders " +
+                        "LEFT JOIN \"notes 044\" ON orders.id = \"notes 044\".id WHERE orders.id < 3 ORDER BY orders.id");
+
+                    Assert.Equal(new[] { "1|k1|3000000000", "2||" }, Rows(result));
+                }
+                finally
+                {
+                    new OdbcCommand("DROP TABLE `notes 044`", conn).ExecuteNonQuery();
+                }
+            }
+        }
+
+        [Fact]
+        public void AmountsAreCopiedToTheWorkerDatabaseWhereTheCultureWritesADecimalComma()
+        {
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                DataTable result = (DataTable)Executer().Execute("SELECT orders.id, orders.amount FROM orders WHERE orders.customer_id = 2 ORDER BY orders.id");
+
+                Assert.Equal(new[] { "3|45,50", "7|15,00" }, Rows(result));
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
             }
         }
 

@@ -47,6 +47,15 @@ namespace Simply.Conversion.Verification.Tests
         }
 
         [Fact]
+        public void CabinetThatCannotBeWrittenIsAFailure()
+        {
+            CabSdk.CabCompress cab = new CabSdk.CabCompress();
+            Assert.True(cab.BeginCabFile(Path.Combine(Path.GetTempPath(), "simply-missing-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar, "verified.cab"));
+
+            Assert.Throws<IOException>(() => cab.FinishCabFile());
+        }
+
+        [Fact]
         public void RestoreCopiesTheBackupBackAndRemovesIt()
         {
             string name = "B" + Guid.NewGuid().ToString("N").Substring(0, 8);

@@ -101,6 +101,14 @@ namespace Simply.Conversion.Verification.Tests
 
             Assert.Equal(1, SampleDatabase.Count("SELECT lNextId FROM tNxtPIds WHERE lId = 2"));
             Assert.Equal(3, SampleDatabase.Count("SELECT COUNT(*) FROM tNxtPIds"));
+
+            // A table that lost its primary key is compared by the reference's key.
+            SampleDatabase.Scalar("ALTER TABLE tNxtPIds DROP PRIMARY KEY");
+            SampleDatabase.Scalar("UPDATE tNxtPIds SET lNextId = 0 WHERE lId = 2");
+            database = new SimplySchemaXml();
+            database.LoadSchemaXml(dbEngine);
+            comparer = VerificationEngine.Instance.CompareNextPIds(reference, database, dbEngine);
+            Assert.Equal(new object[] { 2 }, Assert.Single(comparer.RecordsToModify));
         }
 
         [Fact]

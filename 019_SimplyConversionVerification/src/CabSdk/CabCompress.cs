@@ -295,9 +295,13 @@ namespace Simply.Conversion.Verification.CabSdk
         {
             if (Handle != IntPtr.Zero)
             {
-                CabSdkInterop.FCIFlushCabinet(Handle, false, FnFciGetNextCabinet, FnFciStatus);
+                bool flushed = CabSdkInterop.FCIFlushCabinet(Handle, false, FnFciGetNextCabinet, FnFciStatus);
                 CabSdkInterop.FCIDestroy(Handle);
                 Handle = IntPtr.Zero;
+                if (!flushed)
+                {
+                    throw new IOException("The cabinet " + CabFolder + CabName + " could not be written.");
+                }
             }
         }
 

@@ -954,7 +954,7 @@ namespace SQL_Planner.SQL_Execution
             if (mergedTable)
                 return "WORKERTABLE";
             else
-                return tableName;
+                return "[" + tableName + "]";
         }
 
         private string CorrectField(TABLEFIELDSPECIFIER tblfld)
@@ -974,7 +974,7 @@ namespace SQL_Planner.SQL_Execution
             if (mergedTable)
                 return "[" + indexpos.ToString() + "_" + tblfld.FieldName + "]";
             else
-                return tblfld.FieldName;
+                return "[" + tblfld.FieldName + "]";
         }
 
         public string Renamer(SQL_Planner.Interfaces.ISQLPatternEater tblfld)

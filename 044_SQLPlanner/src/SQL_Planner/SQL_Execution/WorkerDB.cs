@@ -89,7 +89,7 @@ namespace SQL_Planner.SQL_Execution
                 {
                     // Fall back to copying the blank database shipped with the application
                     var blankFile = assemblyPath + "\\blank.sdf";
-                    string New_MDB_File = assemblyPath + "\\alcworker_" + DateTime.Now.Ticks + ".sdf";
+                    string New_MDB_File = mydocs + "\\alcworker_" + DateTime.Now.Ticks + ".sdf";
                     File.Copy(blankFile, New_MDB_File);
                     _workerDBFile = New_MDB_File;
 
@@ -139,13 +139,13 @@ namespace SQL_Planner.SQL_Execution
                     {
                         fieldSQL += String.Format("[{0}] TEXT({1}) NULL", selectedFields[i].FieldName, 255);
                     }
-                    if (col.DataType == typeof(Int16) || col.DataType == typeof(Int32) || col.DataType == typeof(Int64))
+                    if (col.DataType == typeof(Int16) || col.DataType == typeof(Int32) || col.DataType == typeof(Int64) || col.DataType == typeof(Byte) || col.DataType == typeof(bool))
                     {
                         fieldSQL += String.Format("[{0}] LONG NULL", selectedFields[i].FieldName);
                     }
-                    if (col.DataType == typeof(double) || col.DataType == typeof(float))
+                    if (col.DataType == typeof(double) || col.DataType == typeof(float) || col.DataType == typeof(decimal))
                     {
-                        fieldSQL += string.Format("{0} Double NULL", selectedFields[i].FieldName);
+                        fieldSQL += string.Format("[{0}] Double NULL", selectedFields[i].FieldName);
                     }
                     if (col.DataType == typeof(DateTime))
                     {
@@ -167,7 +167,7 @@ namespace SQL_Planner.SQL_Execution
             {
                 foreach (string tbl in tableList)
                 {
-                    string InsertSQL = "INSERT INTO " + tbl;
+                    string InsertSQL = "INSERT INTO [" + tbl + "]";
                     string InsertSQLValues = "";
                     string InsertSQLFields = "";
                     for (int z = 0; z < selectedFields.Count; z++)
@@ -193,12 +193,12 @@ namespace SQL_Planner.SQL_Execution
                         {
                             if (_dbType == "ACCESS")
                             {
-                                InsertSQLValues += "#" + row[z].ToString() + "#";
+                                InsertSQLValues += "#" + ((DateTime)row[z]).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "#";
                             }
                             else
                             {
                                 System.DateTime formattedDateValue = (DateTime)row[z];
-                                InsertSQLValues += "'" + formattedDateValue.ToString("dd/MMM/yyyy HH:mm:ss") + "'";
+                                InsertSQLValues += "'" + formattedDateValue.ToString("dd/MMM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'";
                             }
                         }
                         else if (dataTable.Columns[z].DataType == typeof(string))
@@ -207,7 +207,7 @@ namespace SQL_Planner.SQL_Execution
                         }
                         else
                         {
-                            InsertSQLValues += row[z].ToString();
+                            InsertSQLValues += Convert.ToString(row[z], System.Globalization.CultureInfo.InvariantCulture);
                         }
                     }
                     InsertSQL += "(" + InsertSQLFields + ") VALUES(" + InsertSQLValues + ")";
@@ -256,7 +256,7 @@ namespace SQL_Planner.SQL_Execution
                 }
                 else
                 {
-                    fieldSQL = String.Format("[{0}] int NULL", nameForColumn);
+                    fieldSQL = String.Format(col.DataType == typeof(Int64) ? "[{0}] bigint NULL" : "[{0}] int NULL", nameForColumn);
                 }
             }
             else if (col.DataType == typeof(Byte))
@@ -373,12 +373,12 @@ namespace SQL_Planner.SQL_Execution
                     {
                         if (_dbType == "ACCESS")
                         {
-                            InsertSQLValues += "#" + row[z].ToString() + "#";
+                            InsertSQLValues += "#" + ((DateTime)row[z]).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "#";
                         }
                         else
                         {
                             System.DateTime formattedDateValue = (DateTime)row[z];
-                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss") + "'";
+                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'";
                         }
                     }
                     else if (dataTable.Columns[z].DataType == typeof(bool))
@@ -394,7 +394,7 @@ namespace SQL_Planner.SQL_Execution
                     }
                     else
                     {
-                        InsertSQLValues += row[z].ToString();
+                        InsertSQLValues += Convert.ToString(row[z], System.Globalization.CultureInfo.InvariantCulture);
                     }
                 }
 
@@ -470,7 +470,7 @@ namespace SQL_Planner.SQL_Execution
                 {
                     fieldNames += ",";
                 }
-                fieldNames += col.ColumnName;
+                fieldNames += "[" + col.ColumnName + "]";
                
                 string sqlOfColumn = GetFieldSQLDefinition(col, col.ColumnName);
                 indexes.Add(string.Format("CREATE INDEX idx{0} ON [{1}] ([{2}])", indexes.Count, tableName, col.ColumnName));
@@ -490,7 +490,7 @@ namespace SQL_Planner.SQL_Execution
                 ProgressForm.ShowCancel();
             foreach (System.Data.DataRow row in dataTable.Rows)
             {
-                string InsertSQL = @"INSERT INTO " + tableName + "(" + fieldNames + ") VALUES(";
+                string InsertSQL = @"INSERT INTO [" + tableName + "](" + fieldNames + ") VALUES(";
 
                 string InsertSQLValues = "";
                 for (int z = 0; z < (dataTable.Columns.Count); z++)
@@ -508,12 +508,12 @@ namespace SQL_Planner.SQL_Execution
                     {
                         if (_dbType == "ACCESS")
                         {
-                            InsertSQLValues += "#" + row[z].ToString() + "#";
+                            InsertSQLValues += "#" + ((DateTime)row[z]).ToString("yyyy-MM-dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "#";
                         }
                         else
                         {
                             System.DateTime formattedDateValue = (DateTime)row[z];
-                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss") + "'";
+                            InsertSQLValues += "'" + formattedDateValue.ToString(_workerDBServer != null ? "yyyy-MM-dd HH:mm:ss" : "dd/MMM/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) + "'";
                         }
                     }
                     else if (dataTable.Columns[z].DataType == typeof(bool))
@@ -531,7 +531,7 @@ namespace SQL_Planner.SQL_Execution
                     }
                     else
                     {
-                        InsertSQLValues += row[z].ToString();
+                        InsertSQLValues += Convert.ToString(row[z], System.Globalization.CultureInfo.InvariantCulture);
                     }
                 }
 
