@@ -25,7 +25,9 @@ namespace SQLPlanner.Tests
                 OdbcCommand cmd = conn.CreateCommand();
                 cmd.CommandText = "CREATE DATABASE IF NOT EXISTS sqlplanner";
                 cmd.ExecuteNonQuery();
-                conn.ChangeDatabase("sqlplanner");
+                // USE rather than ChangeDatabase: the MariaDB driver's catalog switch fails now and then with HY001.
+                cmd.CommandText = "USE sqlplanner";
+                cmd.ExecuteNonQuery();
                 string path = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sqlplanner.sql");
                 string script = string.Join("\n", Array.FindAll(File.ReadAllLines(path), line => !line.StartsWith("--")));
                 foreach (string statement in script.Split(';'))
